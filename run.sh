@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Builds RalmeVan, starts MariaDB and the stand-ins if they are not running, loads the schema and
-# seed once, and serves the API in its host (stubs/AspNetHost) on http://127.0.0.1:8080/.
+# seed once, and serves the API in its host (stubs/AspNetHost) on http://127.0.0.1:8080/
+# (RALMEVAN_PORT sets another port).
 set -euo pipefail
 cd "$(dirname "$0")"
 root=$(pwd)
@@ -24,4 +25,9 @@ if [ -z "$(mysql -N ralmevan -e "SHOW TABLES LIKE 'APILogs'")" ]; then
   mysql ralmevan < 002_RalmeVanData/db/seed.sql
 fi
 
-exec mono stubs/AspNetHost/bin/Debug/net48/AspNetHost.exe 001_RalmeVan/src 8080
+bash stubs/start-stubs.sh
+
+# HttpClient under Mono (Twilio's calls) takes its proxy from these, not from Web.config's defaultProxy.
+export https_proxy=http://127.0.0.1:8888 no_proxy=127.0.0.1,localhost
+
+exec mono stubs/AspNetHost/bin/Debug/net48/AspNetHost.exe 001_RalmeVan/src "${RALMEVAN_PORT:-8080}"

@@ -2,11 +2,13 @@
 # Builds, starts the API (run.sh) in the background, runs the xunit tests against it, stops it.
 set -euo pipefail
 cd "$(dirname "$0")"
+export RALMEVAN_PORT=${RALMEVAN_PORT:-8080}
+export RALMEVAN_URL=http://127.0.0.1:$RALMEVAN_PORT/
 bash run.sh > api.log 2>&1 &
 api=$!
-trap 'kill $api 2>/dev/null; pkill -f AspNetHost.exe 2>/dev/null || true' EXIT
+trap 'kill $api 2>/dev/null || true' EXIT
 for i in $(seq 1 300); do
-  curl -s -o /dev/null http://127.0.0.1:8080/ && break
+  curl -s -o /dev/null "$RALMEVAN_URL" && break
   kill -0 $api 2>/dev/null || { cat api.log; exit 1; }
   sleep 1
 done

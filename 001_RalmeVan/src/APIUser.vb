@@ -16,7 +16,7 @@ Public Class APIUser
         <Required> Public Property CreatedBy As String
     End Class
 
-    Public Class axu
+    Public Class APIUserInfo
         Public Property Username As String
         Public Property [ReadOnly] As Boolean
         Public Property PartnerCode As String

@@ -149,7 +149,7 @@ Public Class Hypervisor
             Dim foundsize As Hypervisors.MachineSize = Nothing
             ' Without a series name, the first series containing a size of that name decides
             ' the storage type check.
-            For Each ms In series
+            For Each ms As Hypervisors.MachineSeries In series
                 foundsize = ms.MachineSizes.Find(Function(f) f.Name = machineSizeName)
                 If foundsize IsNot Nothing Then
                     found = True

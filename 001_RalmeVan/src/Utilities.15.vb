@@ -1,4 +1,4 @@
-Imports ASAP
+Imports RalmeVan.ASAP
 Imports RalmeVan.Data
 
 Partial Public Class Utilities

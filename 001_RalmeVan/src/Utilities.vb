@@ -1,6 +1,6 @@
 Imports RalmeVan.QuadaRix
 Imports RalmeVan.Users
-Imports Groups
+Imports RalmeVan.Groups
 Imports System.Data.Entity
 Imports System.Runtime.CompilerServices
 

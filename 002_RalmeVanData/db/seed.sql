@@ -20,8 +20,8 @@ VALUES
   (2, 'RalmeVan Sub Partner', 'rvs', '2 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0101', 'https://example.com',
    0, 'seed', UTC_TIMESTAMP(), 0, 1, 1, 0, 'Sam', 'Sub', 'sub@example.com', 1);
 
--- HeartBeatTimeUTC with a long HeartBeatIntervalMin keeps the data centre online
--- (Helpers.DataCenter.isDataCenterOnline); the QuadaRix address is the local stand-in.
+-- The QuadaRix address is the local stand-in (stubs/QuadaRixService), which stamps HeartBeatTimeUTC
+-- every minute, so the data centre stays online (Helpers.DataCenter.isDataCenterOnline).
 INSERT IGNORE INTO `dradario_DataCenters`
   (`DataCenterId`, `DataCenterCode`, `QuadaRixWebServiceAddress`, `Location`, `Domain`, `ServerConnectionDomain`,
    `SecureGatewayAddress`, `h5PortalGatewayAddress`, `RemoteAppWebAddress`, `MobileDriveAddress`, `FTPServerAddress`,
@@ -31,13 +31,28 @@ VALUES
   (1, 'dc1', 'https://127.0.0.1:8443/QuadaRix.asmx', 'Local', 'dc1.local', 'dc1.local',
    '127.0.0.1', '127.0.0.1', '127.0.0.1', '127.0.0.1', '127.0.0.1',
    'Fixed', 'AzureRM', 0, 0, 'Online', 'Development',
-   UTC_TIMESTAMP(), 100000000, 0, 0);
+   UTC_TIMESTAMP(), 5, 0, 0);
 
 INSERT IGNORE INTO `DataCenterSites`
   (`DataCenterSiteId`, `DataCenterId`, `Name`, `HypervisorType`, `SecureGatewayAddress`, `h5PortalGatewayAddress`,
    `RemoteAppWebAddress`, `Location`, `IsDefault`, `Enabled`, `IsDeleted`, `Status`, `LastWriteDateTimeUtc`)
 VALUES
   (1, 1, 'Site1', 'AzureRM', '127.0.0.1', '127.0.0.1', '127.0.0.1', 'Local', 1, 1, 0, 'Online', UTC_TIMESTAMP());
+
+-- dc1's Azure AD apps, which the login.microsoftonline.com stand-in knows (stubs/OutsideServices/settings.json):
+-- tenant 7d3c5a1e-2b4f-4e6a-9c8d-0f1e2d3c4b5a; the default site's app 2a6f0c1d-5e3b-4a7c-8d9e-1b2c3d4e5f60
+-- (Helpers.AzureAuthenticate; secret RvSite~Graph.Secret-2024) and the WVD app 3b7e1d2c-6f4a-4b8d-9e0f-2c3d4e5f6a71
+-- (Helpers.WVD; secret RvWvd~App.Secret-2024). The secrets are stored as Helpers.encryptionHelper.EncryptData
+-- makes them. AzureAD_TenantID stays NULL, so dc1 keeps the ActiveDirectory directory type.
+UPDATE `DataCenterSites` SET `TenantId` = '7d3c5a1e-2b4f-4e6a-9c8d-0f1e2d3c4b5a',
+  `ClientId` = '2a6f0c1d-5e3b-4a7c-8d9e-1b2c3d4e5f60',
+  `HypervisorPasswordEncrypted` = '0QtCuPbzJB22Q3i4S4gx/ZHy2Sw110uO1cxoyO5p9kQn9hia5sOeWMpVYaNNYkKXM0G/NOAZqiA='
+WHERE `DataCenterSiteId` = 1;
+UPDATE `dradario_DataCenters` SET `AzureAD_ClientID` = '2a6f0c1d-5e3b-4a7c-8d9e-1b2c3d4e5f60',
+  `AzureAD_SecretKeyEncrypted` = '0QtCuPbzJB22Q3i4S4gx/ZHy2Sw110uO1cxoyO5p9kQn9hia5sOeWMpVYaNNYkKXM0G/NOAZqiA=',
+  `AzureAD_WVDTenantId` = '7d3c5a1e-2b4f-4e6a-9c8d-0f1e2d3c4b5a', `AzureAD_WVDClientID` = '3b7e1d2c-6f4a-4b8d-9e0f-2c3d4e5f6a71',
+  `AzureAD_WVDSecretKeyEncrypted` = 'NLujpx+KgBv/3cPdp/c9h31LFdTBop17tAYUxFMCs5A9RVCYVFXBufQ/bMmSNCi3'
+WHERE `DataCenterId` = 1;
 
 INSERT IGNORE INTO `cwbradeza_ResellerConfiguredDataCenter` (`ResellerConfiguredDataCenterId`, `ResellerID`, `DataCenterCode`) VALUES
   (1, 1, 'dc1'), (2, 2, 'dc1');

@@ -150,7 +150,7 @@ Namespace Controllers
             Dim _manager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(_entity))
             Dim _response As New List(Of APIUser.APIUserInfo)
             Using _context As New RalmeVanDbContext
-                For Each user In (From t In _context.APIUsers Join
+                For Each user As Object In (From t In _context.APIUsers Join
                                      tPartner In _context.dradario_Reseller On t.PartnerID Equals tPartner.ID
                                   Where tPartner.ID = _PartnerId Or tPartner.MasterPartner = _PartnerId)
                     Dim _APIUsers As New APIUser.APIUserInfo

@@ -7,7 +7,7 @@ Imports System.Web.Http
 Imports RalmeVan.QuadaRix
 Imports RalmeVan.Data
 Imports System.Web.Http.Description
-Imports ASAP
+Imports RalmeVan.ASAP
 Imports RalmeVan.authServices
 
 #End Region

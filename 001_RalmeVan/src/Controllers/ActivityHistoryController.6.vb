@@ -11,7 +11,7 @@ Imports System.Data.Entity
 Imports System.Security.Principal
 Imports RalmeVan.Utilities.ExceptionHelper
 Imports RalmeVan.WebApi.ActionFilters
-Imports ActivityHistoryRecord
+Imports RalmeVan.ActivityHistoryRecord
 Imports System.Transactions
 
 Namespace Controllers

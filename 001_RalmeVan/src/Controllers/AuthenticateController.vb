@@ -44,7 +44,7 @@ Namespace Controllers
                         Dim reseller As dradario_Reseller
                         Dim DistributorId As Integer
                         Dim PartnerId As Integer
-                        Dim DataCenterProvisioning As DataCenterProvisioning
+                        Dim DataCenterProvisioning As Data.DataCenterProvisioning
                         If Request.Headers.TryGetValues("PartnerCode", hlValue) Then
                             ' Single expects the header to carry exactly one value. A repeated
                             ' header throws here.

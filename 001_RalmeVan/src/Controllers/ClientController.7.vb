@@ -7,7 +7,7 @@ Imports Microsoft.AspNet.Identity
 Imports Swashbuckle.Swagger.Annotations
 Imports System.Data.Entity
 Imports System.Web.UI.WebControls
-Imports ApplicationMonitoring
+Imports RalmeVan.ApplicationMonitoring
 Imports RalmeVan.ApplicationServices
 Imports RalmeVan.Data
 Imports RalmeVan.dapperModels

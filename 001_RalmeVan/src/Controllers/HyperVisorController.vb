@@ -4,7 +4,7 @@ Imports System.Web.Http
 Imports System.Web.Http.Description
 Imports RalmeVan.WebApi.ActionFilters
 Imports RalmeVan.Validators.Partner
-Imports Hypervisors
+Imports RalmeVan.Hypervisors
 
 Namespace Controllers
     ''' <summary>

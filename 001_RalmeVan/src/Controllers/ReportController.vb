@@ -1,5 +1,5 @@
 Imports RalmeVan.WebApi.ActionFilters
-Imports Reports
+Imports RalmeVan.Reports
 Imports System.Web.Http
 Imports Dapper
 Imports System.Collections.Generic

@@ -1,7 +1,7 @@
 Imports System.Web.Http
 Imports RalmeVan.Data
 Imports RalmeVan.WebApi.ActionFilters
-Imports Telemetry
+Imports RalmeVan.Telemetry
 
 Namespace Controllers
     <RoutePrefix("Telemetry")>

@@ -9,7 +9,7 @@ Imports RalmeVan.Users
 Imports System.ComponentModel.DataAnnotations
 Imports System.Web.Http.Description
 Imports RalmeVan.WebApi.ActionFilters
-Imports ActivityHistories
+Imports RalmeVan.ActivityHistories
 Imports RalmeVan.Helpers
 Imports RalmeVan.QuadaRix
 

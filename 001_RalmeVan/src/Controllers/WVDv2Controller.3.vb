@@ -6,7 +6,7 @@ Imports RalmeVan.Helpers
 Imports RalmeVan.Models.WVDv2
 Imports RalmeVan.WebApi
 Imports RalmeVan.WebApi.ActionFilters
-Imports ResourceManagment
+Imports RalmeVan.ResourceManagment
 
 Namespace Controllers
     Partial Public Class WVDv2Controller

@@ -13,8 +13,8 @@ Imports RalmeVan.Helpers.Utils
 Imports RalmeVan.WebApi.ActionFilters
 Imports RalmeVan.Validators
 Imports RalmeVan.QuadaRix
-Imports ResourceManagment
-Imports Hypervisors
+Imports RalmeVan.ResourceManagment
+Imports RalmeVan.Hypervisors
 
 Namespace Controllers
     Partial Public Class WVDv2Controller

@@ -4,7 +4,7 @@ Imports System.Threading.Tasks
 Imports System.Web.Http
 Imports RalmeVan.Helpers.Group
 Imports RalmeVan.Models.WVDv2
-Imports Groups
+Imports RalmeVan.Groups
 
 Namespace Controllers
     Partial Public Class WVDv2Controller

@@ -78,7 +78,7 @@ Public Class DataCenter
                 ' keeps the blank stored value.
                 If String.IsNullOrWhiteSpace(DataCenter.HyperVisor) Then
                     Try
-                        Dim DCDetail = Helpers.Utilities.GetDataCenterDetails(DataCenterModel.DataCenterCode)
+                        Dim DCDetail = Utilities.GetDataCenterDetails(DataCenterModel.DataCenterCode)
                         DataCenterModel.Hypervisor = DCDetail.Hypervisor
                         DataCenter.HyperVisor = DCDetail.Hypervisor
                         db.SaveChanges()

@@ -6,7 +6,7 @@ Imports System.Net
 Imports Newtonsoft.Json
 Imports RalmeVan.Models.WVD
 Imports System.Linq.Dynamic
-Imports ResourceManagment
+Imports RalmeVan.ResourceManagment
 Imports System.Net.Http
 Imports System.Threading.Tasks
 

@@ -19,7 +19,7 @@ Imports System.IdentityModel.Tokens.Jwt
 Imports System.Web.Hosting
 Imports Newtonsoft.Json
 Imports System.Data.SqlClient
-Imports ResourceManagment
+Imports RalmeVan.ResourceManagment
 Imports RalmeVan.QuadaRix
 Imports RalmeVan.Helpers
 Imports RalmeVan.DatabaseLib.CacheDB

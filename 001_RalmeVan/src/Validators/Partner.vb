@@ -111,7 +111,7 @@ Public Class Partner
         If partnerId = Nothing Then
             Return False
         End If
-        Dim res As IQueryable(Of DataCenterProvisioning)
+        Dim res As IQueryable(Of Data.DataCenterProvisioning)
 
         Using dbContext As New RalmeVanDbContext()
 
