@@ -15,7 +15,7 @@ Public Class TwoFactorAuth
         Dim response As String = ""
 
         Using context As New RalmeVanDbContext
-            Dim dbUser As CustomAuthenticationUser = (From t In context.CustomAuthenticationUsers Where t.UserId = UserId).FirstOrDefault
+            Dim dbUser As Data.CustomAuthenticationUser = (From t In context.CustomAuthenticationUsers Where t.UserId = UserId).FirstOrDefault
             Try
                 If dbUser Is Nothing Then
                     Return "Username not valid."

@@ -91,3 +91,45 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
 
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (1, '6f1b2d4e-8a3c-4b5d-9e7f-0a1b2c3d4e5f', '981407bf55c08d4cf58e601c0b9eb50d', 1, 0, UTC_TIMESTAMP(), 'seed');
+
+-- issue 7
+-- Dashboard back-end API user: dashapi / RalmeVan-Dash-2024! (Identity role Admin, partner rvm),
+-- APIKey b6aea8391216f9fe0a293b700fb7b742; it calls CustomAuthenticationUser/Authenticate.
+-- Dashboard (custom-authentication) user of partner rvm: dash.admin@example.com / RalmeVan-Dashboard-2024!
+-- with the custom-authentication role Admin. Hashes: ASP.NET Identity v2 PBKDF2 format as above.
+INSERT IGNORE INTO `AspNetUsers`
+  (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumber`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
+   `LockoutEndDateUtc`, `LockoutEnabled`, `AccessFailedCount`, `UserName`)
+VALUES
+  ('7a0d1b2c-3e4f-4a5b-8c6d-000000000700', NULL, 0,
+   'AKMzF/k59SkjKygPCC/XM/TwUAHGOecZZHjOjA+61dLRBuxEn9doges/xMJdX9MU3w==',
+   '7a0d1b2c-3e4f-4a5b-8c6d-100000000700', NULL, 0, 0, NULL, 1, 0, 'dashapi'),
+  ('7a0d1b2c-3e4f-4a5b-8c6d-000000000701', 'dash.admin@example.com', 1,
+   'AHp0nUgXa4Sixo/WCHC/MhdvTxJvbHM/zzzN5r6C2LOWBIZ/2RaNXAddYTrozoDL6g==',
+   '7a0d1b2c-3e4f-4a5b-8c6d-100000000701', '+15555550142', 0, 0, NULL, 1, 0, 'dash.admin@example.com');
+
+INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
+  SELECT '7a0d1b2c-3e4f-4a5b-8c6d-000000000700', `Id` FROM `AspNetRoles` WHERE `Name` = 'Admin';
+INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
+  SELECT '7a0d1b2c-3e4f-4a5b-8c6d-000000000701', `Id` FROM `AspNetRoles` WHERE `Name` = 'CustomAuthenticationUser';
+
+INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
+  (700, '7a0d1b2c-3e4f-4a5b-8c6d-000000000700', 'b6aea8391216f9fe0a293b700fb7b742', 1, 0, UTC_TIMESTAMP(), 'seed');
+
+INSERT IGNORE INTO `CustomAuthenticationRoles` (`CustomAuthenticationRoleId`, `RoleName`) VALUES (700, 'Admin');
+INSERT IGNORE INTO `CustomAuthenticationChildRoles` (`CustomAuthenticationChildRoleId`, `CustomAuthenticationRoleId`, `RoleName`) VALUES
+  (700, 700, 'RemoteTechnicianWriteAccess');
+
+INSERT IGNORE INTO `CustomAuthenticationUsers`
+  (`CustomAuthenticationUserId`, `UserId`, `PartnerId`, `Firstname`, `Lastname`, `ActiveDirectoryUser`, `TwoFactorEnabled`,
+   `TwoFactorUpdateRequired`, `PrimaryAdmin`)
+VALUES
+  (700, '7a0d1b2c-3e4f-4a5b-8c6d-000000000701', 1, 'Dana', 'Admin', 0, 0, 0, 1);
+
+INSERT IGNORE INTO `CustomAuthenticationUserRoles` (`CustomAuthenticationUserRoleId`, `UserId`, `CustomAuthenticationRoleId`) VALUES
+  (700, '7a0d1b2c-3e4f-4a5b-8c6d-000000000701', 700);
+INSERT IGNORE INTO `CustomAuthenticationUserChildRoles` (`CustomAuthenticationUserChildRoleId`, `UserId`, `CustomAuthenticationChildRoleId`) VALUES
+  (700, '7a0d1b2c-3e4f-4a5b-8c6d-000000000701', 700);
+
+-- The QuadaRix API version deployed at dc1 (Utilities.GetPartnerAPISupportInfo reads it at sign-in).
+UPDATE `dradario_DataCenters` SET `DeployedQuadaRixAPIVersion` = '1.0.0.0' WHERE `DataCenterId` = 1 AND `DeployedQuadaRixAPIVersion` IS NULL;

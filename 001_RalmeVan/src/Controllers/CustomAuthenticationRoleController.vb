@@ -103,7 +103,7 @@ Namespace Controllers
                 ' Every existing user is granted the new role. With no users, no rows are added
                 ' and the second save writes nothing.
                 Dim users = (From t In ctx.CustomAuthenticationUsers Select t).ToList()
-                For Each user In users
+                For Each user As CustomAuthenticationUser In users
                     Dim customAuthenticationUserRole = New CustomAuthenticationUserRole
                     customAuthenticationUserRole.CustomAuthenticationRoleId =
                         customAuthenticationRole.CustomAuthenticationRoleId

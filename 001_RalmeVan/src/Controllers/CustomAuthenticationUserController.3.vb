@@ -89,7 +89,7 @@ Namespace Controllers
                 CAUserDetails.token.Token = TokenId.AuthToken
                 CAUserDetails.token.TokenExpiresOn = CDate(TokenId.ExpiresOn)
 
-                Dim _dbcontext As New Models.IdentityDbContext
+                Dim _dbcontext As New IdentityDbContext
                 Dim _manager As UserManager(Of Microsoft.AspNet.Identity.EntityFramework.IdentityUser) = New UserManager(Of Microsoft.AspNet.Identity.EntityFramework.IdentityUser)(New Microsoft.AspNet.Identity.EntityFramework.UserStore(Of Microsoft.AspNet.Identity.EntityFramework.IdentityUser)(_dbcontext))
                 Dim UseIdentityUser As Microsoft.AspNet.Identity.EntityFramework.IdentityUser = _manager.FindById(CustomAuthenticationUser.UserId)
 
