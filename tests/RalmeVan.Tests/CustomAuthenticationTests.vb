@@ -68,6 +68,8 @@ Public Class CustomAuthenticationTests
         Dim client = SignInUser("demo.user", "checked-by-QuadaRix")
         Assert.Equal(HttpStatusCode.OK, client.StatusCode)
         Assert.Equal("rvcl", JObject.Parse(Api.Text(client))("ClientDetails")("CompanyCode").ToString())
+        Assert.Equal(HttpStatusCode.OK, Api.Send("PUT", Route & "/demo.user", "{""Username"":""demo.user"",""Firstname"":""Demo"",""Lastname"":""User""}", adm).StatusCode)
+        Assert.Equal("RalmeVan Demo Client", JArray.Parse(Api.Text(Api.Send("GET", Route, headers:=adm))).Single(Function(u) u("Username").ToString() = "demo.user")("ClientCompanyName").ToString())
         Assert.Equal(HttpStatusCode.OK, Api.Send("DELETE", Route & "/demo.user", headers:=adm).StatusCode)
     End Sub
 

@@ -245,6 +245,8 @@ Partial Public Class CustomAuthenticationUserController
 
                 bradeZaContext.SaveChanges()
 
+                ' Without roles in the request the user's roles stay as they are, as for login users above.
+                If userdetails.roles IsNot Nothing Then
                 bradeZaContext.CustomAuthenticationUserRoles.RemoveRange(From f In bradeZaContext.CustomAuthenticationUserRoles Where f.UserId = userid)
                 bradeZaContext.CustomAuthenticationUserChildRoles.RemoveRange(From f In bradeZaContext.CustomAuthenticationUserChildRoles Where f.UserId = userid)
                 bradeZaContext.SaveChanges()
@@ -268,6 +270,7 @@ Partial Public Class CustomAuthenticationUserController
                     End If
 
                 Next
+                End If
                 bradeZaContext.SaveChanges()
             End Using
         End If

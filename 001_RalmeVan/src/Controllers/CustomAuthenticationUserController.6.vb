@@ -140,7 +140,7 @@ Namespace Controllers
                         caUser.PartnerCode = reseller.ResellerCode
                         caUser.PartnerCompanyName = reseller.CompanyName
 
-                        caUser.ClientCompanyCode = clientUser.CompanyName
+                        caUser.ClientCompanyName = clientUser.CompanyName
                         caUser.ClientCompanyCode = clientUser.ClientCode
 
                         ' Directory users are never reported as primary admin.
