@@ -7,7 +7,10 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 dir=.certs
-trusted=/usr/local/share/ca-certificates/ralmevan-stubs-ca.crt
+# The CA's name and trusted file carry a tag of this folder, so that several checkouts on one
+# machine each trust their own CA.
+tag=$(pwd | md5sum | cut -c1-8)
+trusted=/usr/local/share/ca-certificates/ralmevan-stubs-ca-$tag.crt
 
 hosts="localhost login.microsoftonline.com management.azure.com graph.windows.net graph.microsoft.com
   rdbroker.wvd.microsoft.com marketplaceapi.microsoft.com api.twilio.com
@@ -23,8 +26,8 @@ if [ -f $dir/server.pfx ] && [ "$(cat $dir/san 2>/dev/null)" = "$san" ] && cmp -
   exit 0
 fi
 mkdir -p $dir
-if [ ! -f $dir/ca.key ]; then
-  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=RalmeVan stand-ins CA" \
+if [ ! -f $dir/ca.key ] || ! openssl x509 -in $dir/ca.crt -noout -subject | grep -q "$tag"; then
+  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=RalmeVan stand-ins CA $tag" \
     -addext "basicConstraints=critical,CA:TRUE" -addext "keyUsage=critical,keyCertSign,cRLSign" \
     -keyout $dir/ca.key -out $dir/ca.crt 2>/dev/null
 fi
