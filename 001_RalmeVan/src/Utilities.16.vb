@@ -20,7 +20,7 @@ Partial Public Class Utilities
                 ' This uses the same filter as GetCache, so the count equals the number of entries
                 ' GetCache returns.
                 Dim QueryResult = (From t In DB.CompanyCodes.AsNoTracking
-                                   Where (t.ProvisioningCollectionId = ProvisioningCollectionId) And (t.DeactiveDate = Nothing) And (t.State = RalmeVan.Utilities.State.Active)).ToList()
+                                   Where (t.ProvisioningCollectionId = ProvisioningCollectionId) And (t.DeactiveDate = Nothing) And (t.State = Helpers.States.State.InCompanyCache)).ToList()
                 Return QueryResult.Count
             End Using
         End Function
@@ -33,8 +33,8 @@ Partial Public Class Utilities
             Dim CacheList As New List(Of ProvisioningCollections.Cache)
             Using DB As New RalmeVanDbContext
                 Dim QueryResult = (From t In DB.CompanyCodes.AsNoTracking
-                                   Where (t.ProvisioningCollectionId = ProvisioningCollectionId) And (t.DeactiveDate = Nothing) And (t.State = RalmeVan.Utilities.State.Active)).ToList()
-                For Each Entity In QueryResult
+                                   Where (t.ProvisioningCollectionId = ProvisioningCollectionId) And (t.DeactiveDate = Nothing) And (t.State = Helpers.States.State.InCompanyCache)).ToList()
+                For Each Entity As CompanyCode In QueryResult
                     Dim Cache As New ProvisioningCollections.Cache
                     Cache.CacheServers = New List(Of ProvisioningCollections.CacheServer)
                     Cache.CompanyCode = Entity.CompanyCode1
@@ -58,8 +58,8 @@ Partial Public Class Utilities
                 ' This filter differs from GetCache because it requires Active = False and does
                 ' not check DeactiveDate, so these codes need not match GetCacheCount.
                 Dim QueryResult = (From t In DB.CompanyCodes
-                                   Where (t.Active = False) And (t.ProvisioningCollectionId = ProvisioningCollectionId) And (t.State = RalmeVan.Utilities.State.Active)).ToList()
-                For Each Entity In QueryResult
+                                   Where (t.Active = False) And (t.ProvisioningCollectionId = ProvisioningCollectionId) And (t.State = Helpers.States.State.InCompanyCache)).ToList()
+                For Each Entity As CompanyCode In QueryResult
                     CodeList.Add(Entity.CompanyCode1)
                 Next
             End Using
@@ -74,7 +74,7 @@ Partial Public Class Utilities
                                    Join ta In DB.dradario_Applications.AsNoTracking On t.ApplicationId Equals ta.id
                                    Where t.ProvisioningCollectionId = ProvisioningCollectionId
                                    ).ToList
-                For Each Entity In QueryResult
+                For Each Entity As Object In QueryResult
                     Dim Apps As New Applications.CollectionApplication
                     Apps.ApplicationID = Entity.t.ApplicationId
                     Apps.ApplicationVersion = Entity.t.ApplicationVersion

@@ -91,3 +91,111 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
 
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (1, '6f1b2d4e-8a3c-4b5d-9e7f-0a1b2c3d4e5f', '981407bf55c08d4cf58e601c0b9eb50d', 1, 0, UTC_TIMESTAMP(), 'seed');
+
+-- issue 9: users, groups, ASAP scripts and provisioning collections.
+--   dc2 (DataCenterId 900) is an AADDS data centre: AzureAD_TenantID is dc1's tenant, whose directory the
+--   graph.microsoft.com stand-in keeps (stubs/OutsideServices/settings.json "graphDirectory"); its default
+--   site has dc1's Graph app. Clients of partner rvm: rv9cw (Cloud Workspace, dc1), rv9ns (No Services, dc1,
+--   for standard users), rvad (Cloud Workspace, dc2, user amy@rvad.onmicrosoft.com).
+--   Provisioning collection 900 on dc1 (one TSData server, one cached company code rv9cache),
+--   ASAP script 900 and activity 900 of partner rvm on dc1.
+INSERT IGNORE INTO `dradario_DataCenters`
+  (`DataCenterId`, `DataCenterCode`, `QuadaRixWebServiceAddress`, `Location`, `Domain`, `ServerConnectionDomain`,
+   `SecureGatewayAddress`, `h5PortalGatewayAddress`, `RemoteAppWebAddress`, `MobileDriveAddress`, `FTPServerAddress`,
+   `ResourceAllocationType`, `HyperVisor`, `MultiSite`, `DisableProvisioning`, `Status`, `Environment`,
+   `HeartBeatTimeUTC`, `HeartBeatIntervalMin`, `WVDEnabled`, `PAMClientAuthRequired`, `AzureAD_TenantID`,
+   `AzureAD_ClientID`, `AzureAD_SecretKeyEncrypted`)
+VALUES
+  (900, 'dc2', 'https://127.0.0.1:8443/QuadaRix.asmx', 'Local', 'rvad.onmicrosoft.com', 'rvad.onmicrosoft.com',
+   '127.0.0.1', '127.0.0.1', '127.0.0.1', '127.0.0.1', '127.0.0.1', 'Fixed', 'AzureRM', 0, 0, 'Online', 'Development',
+   UTC_TIMESTAMP(), 5, 0, 0, '7d3c5a1e-2b4f-4e6a-9c8d-0f1e2d3c4b5a',
+   '2a6f0c1d-5e3b-4a7c-8d9e-1b2c3d4e5f60', '0QtCuPbzJB22Q3i4S4gx/ZHy2Sw110uO1cxoyO5p9kQn9hia5sOeWMpVYaNNYkKXM0G/NOAZqiA=');
+
+INSERT IGNORE INTO `DataCenterSites`
+  (`DataCenterSiteId`, `DataCenterId`, `Name`, `HypervisorType`, `SecureGatewayAddress`, `h5PortalGatewayAddress`,
+   `RemoteAppWebAddress`, `Location`, `IsDefault`, `Enabled`, `IsDeleted`, `Status`, `LastWriteDateTimeUtc`,
+   `TenantId`, `ClientId`, `HypervisorPasswordEncrypted`)
+VALUES
+  (900, 900, 'Site1', 'AzureRM', '127.0.0.1', '127.0.0.1', '127.0.0.1', 'Local', 1, 1, 0, 'Online', UTC_TIMESTAMP(),
+   '7d3c5a1e-2b4f-4e6a-9c8d-0f1e2d3c4b5a', '2a6f0c1d-5e3b-4a7c-8d9e-1b2c3d4e5f60',
+   '0QtCuPbzJB22Q3i4S4gx/ZHy2Sw110uO1cxoyO5p9kQn9hia5sOeWMpVYaNNYkKXM0G/NOAZqiA=');
+
+INSERT IGNORE INTO `cwbradeza_ResellerConfiguredDataCenter` (`ResellerConfiguredDataCenterId`, `ResellerID`, `DataCenterCode`) VALUES
+  (900, 1, 'dc2');
+
+INSERT IGNORE INTO `CompanyCode`
+  (`CompanyCodeId`, `CompanyCode`, `CompanyName`, `Active`, `ResellerCode`, `CreatedDate`, `DataCenter`, `ClientType`, `State`,
+   `ProvisioningCollectionId`)
+VALUES
+  (900, 'rv9cw', 'Issue9 Workspace Client', 1, 'rvm', UTC_TIMESTAMP(), 'dc1', 1, 200, NULL),
+  (901, 'rv9ns', 'Issue9 Standard Client', 1, 'rvm', UTC_TIMESTAMP(), 'dc1', 4, 200, NULL),
+  (902, 'rvad', 'Issue9 AADDS Client', 1, 'rvm', UTC_TIMESTAMP(), 'dc2', 1, 200, NULL),
+  (903, 'rv9cache', 'Issue9 Cached Company', 0, 'rvm', UTC_TIMESTAMP(), 'dc1', 1, 1, 900);
+
+INSERT IGNORE INTO `dradario_ResellerClients`
+  (`ID`, `ResellerID`, `CompanyName`, `ClientCode`, `Address1`, `City`, `State`, `Zip`, `Country`, `Phone`,
+   `ClientLoginIdentifier`, `Deleted`, `CreatedBy`, `CreatedDateTime`, `TimeZone`, `AccountCreated`, `PendingDelete`,
+   `PendingUpdate`, `DataCenter`, `NewClientType`, `MFAEnabled`)
+VALUES
+  (900, 1, 'Issue9 Workspace Client', 'rv9cw', '9 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0109',
+   '@rv9cw.local', 0, 'seed', UTC_TIMESTAMP(), 'UTC', 1, 0, 0, 'dc1', 1, 0),
+  (901, 1, 'Issue9 Standard Client', 'rv9ns', '9 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0109',
+   '@rv9ns.local', 0, 'seed', UTC_TIMESTAMP(), 'UTC', 1, 0, 0, 'dc1', 4, 0),
+  (902, 1, 'Issue9 AADDS Client', 'rvad', '9 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0109',
+   '@rvad.onmicrosoft.com', 0, 'seed', UTC_TIMESTAMP(), 'UTC', 1, 0, 0, 'dc2', 1, 0);
+
+INSERT IGNORE INTO `dradario_ClientUsers`
+  (`ID`, `ClientID`, `FirstName`, `LastName`, `UserName`, `Deleted`, `CreatedBy`, `CreatedDateTime`, `AccountCreated`,
+   `PendingDelete`, `PendingUpdate`, `Email`, `State`, `CloudDrive`, `CWPowerUser`, `LocalDriveAccessEnabled`, `WakeOnDemand`)
+VALUES
+  (900, 902, 'Amy', 'Aad', 'amy@rvad.onmicrosoft.com', 0, 'seed', UTC_TIMESTAMP(), 1, 0, 0, 'amy@example.com', 200, 0, 0, 1, 0);
+
+INSERT IGNORE INTO `dradario_ServerRoles` (`ServerRoleID`, `ServerRoleName`, `Description`) VALUES
+  (900, 'TSData', 'Terminal and data server');
+
+INSERT IGNORE INTO `ProvisioningCollections`
+  (`ProvisioningCollectionId`, `Name`, `Description`, `DataCenter`, `DefaultDataShareDrive`, `MinimumCacheLevel`, `Status`,
+   `OperatingSystem`, `Version`, `CreatedDateTime`, `PartnerId`, `ProvisioningCollectionTypeId`)
+VALUES
+  (900, 'Issue9 Collection', 'Seeded collection', 'dc1', 'D', 1, 'Available', 'Windows Server 2019', 1, UTC_TIMESTAMP(), 1, 1);
+
+INSERT IGNORE INTO `ProvisioningCollectionServers`
+  (`ProvisioningCollectionServerId`, `ProvisioningCollectionId`, `HyperVisorTemplateName`, `StorageType`, `ServerRoleId`,
+   `ServerName`, `Qty`)
+VALUES
+  (900, 900, 'Win2019', 'Standard', 900, 'pc9srv1', 1);
+
+INSERT IGNORE INTO `ASAPEventSchedulingOptions` (`ASAPEventSchedulingOptionId`, `Name`) VALUES (900, 'Scheduled');
+INSERT IGNORE INTO `ASAPServerExecutionOptions` (`ASAPServerExecutionOptionId`, `Name`) VALUES (900, 'AllServers'), (901, 'ServiceBoard');
+
+INSERT IGNORE INTO `ASAPRepositoryScripts`
+  (`ASAPRepositoryScriptId`, `PartnerId`, `Name`, `Script`, `Arguments`, `ExecuteWith`, `CreatedDateTime`, `CreatedBy`,
+   `ScriptFileName`, `DocumentationURL`)
+VALUES
+  (900, 1, 'Issue9 Disk Cleanup', 'Remove-Item C:\\Temp\\* -Recurse', '-Force', 'PowerShell', UTC_TIMESTAMP(), 'seed',
+   'cleanup.ps1', 'https://example.com/cleanup');
+
+INSERT IGNORE INTO `ASAPActivities`
+  (`ASAPActivityId`, `PartnerId`, `ASAPRepositoryScriptId`, `ASAPServerExecutionOptionId`, `ASAPEventSchedulingOptionId`,
+   `Enabled`, `CreatedDateTime`, `CreatedBy`, `ScheduleType`, `ScheduleRecurringType`, `ScheduleRecurringOccursAt`,
+   `DataCenter`, `Description`, `Name`)
+VALUES
+  (900, 1, 900, 900, 900, 1, UTC_TIMESTAMP(), 'seed', 'Recurring', 'Daily', '02:00:00', 'dc1', 'Nightly cleanup',
+   'Issue9 Nightly Cleanup');
+
+-- issue 9: a distributor API user i9distributor / RalmeVan-Api-2024! (APIKey 9d15d1b7e8f04c2a9b3e6f7a8c9d0e19,
+-- distributor 900) and the distributor's metadata item i9dist/k/color, for MetaDataDictionary/Distributor.
+INSERT IGNORE INTO `AspNetUsers`
+  (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
+   `LockoutEndDateUtc`, `LockoutEnabled`, `AccessFailedCount`, `UserName`)
+VALUES
+  ('9e0d0c0b-0a09-4908-9706-000000000900', NULL, 0,
+   'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',
+   '9e0d0c0b-0a09-4908-9706-000000000901', 0, 0, NULL, 1, 0, 'i9distributor');
+INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
+  SELECT '9e0d0c0b-0a09-4908-9706-000000000900', `Id` FROM `AspNetRoles` WHERE `Name` IN ('PartnerAPIUser', 'Distributor');
+INSERT IGNORE INTO `Distributors` (`DistributorId`, `Name`) VALUES (900, 'Issue9 Distributor');
+INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`, `DistributorId`) VALUES
+  (900, '9e0d0c0b-0a09-4908-9706-000000000900', '9d15d1b7e8f04c2a9b3e6f7a8c9d0e19', 1, 0, UTC_TIMESTAMP(), 'seed', 900);
+INSERT IGNORE INTO `MetaDataDictionaries` (`MetaDataDictionaryId`, `AttributeValue`, `Context`, `Key`, `PartnerId`, `AttributeName`, `DistributorId`) VALUES
+  (900, 'green', 'i9dist', 'k', NULL, 'color', 900);

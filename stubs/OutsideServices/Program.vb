@@ -27,6 +27,7 @@ Module Program
         Settings = JObject.Parse(File.ReadAllText(If(args.Length > 2, args(2), "stubs/OutsideServices/settings.json")))
         Dim twilio As New ApiTwilio()
         Handlers("login.microsoftonline.com") = New LoginMicrosoftOnline()
+        Handlers("graph.microsoft.com") = New GraphMicrosoft()
         Handlers("api.twilio.com") = twilio
         Handlers("_messages") = twilio
         SmtpMail.Start(2525, "stubs/.mail")

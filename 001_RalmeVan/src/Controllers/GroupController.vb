@@ -38,7 +38,7 @@ Namespace Controllers
             ' one value was sent, so a request must carry one Token header.
             Dim partnerId As Integer = tSvc.GetPartnerId(Me.Request.Headers.GetValues("Token").Single)
 
-            If Not Client.isValidPartnerCompany(partnerId, CompanyCode, False) Then
+            If Not Validators.Client.isValidPartnerCompany(partnerId, CompanyCode, False) Then
                 ' Any company this partner may not access gets 404, as the documented responses
                 ' state.
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested company code is not valid."))
@@ -97,7 +97,7 @@ Namespace Controllers
             Dim partnerId As Integer = tSvc.GetPartnerId(Me.Request.Headers.GetValues("Token").Single)
             Dim code As String = tSvc.GetPartnerCode(Me.Request.Headers.GetValues("Token").Single)
 
-            If Not Client.isValidPartnerCompany(partnerId, CompanyCode, False) Then
+            If Not Validators.Client.isValidPartnerCompany(partnerId, CompanyCode, False) Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested company code is not valid."))
             End If
 
@@ -184,7 +184,7 @@ Namespace Controllers
             Dim partnerId As Integer = tSvc.GetPartnerId(Me.Request.Headers.GetValues("Token").Single)
             Dim code As String = tSvc.GetPartnerCode(Me.Request.Headers.GetValues("Token").Single)
 
-            If Not Client.isValidPartnerCompany(partnerId, CompanyCode, False) Then
+            If Not Validators.Client.isValidPartnerCompany(partnerId, CompanyCode, False) Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested company code is not valid."))
             End If
 
@@ -254,7 +254,7 @@ Namespace Controllers
 
             ' Access is checked per data center, not per company. Any data center this partner may
             ' not use gets 404.
-            If Not Partner.isValidPartnerDataCenter(partnerId, DataCenter) Then
+            If Not Validators.Partner.isValidPartnerDataCenter(partnerId, DataCenter) Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The supplied data center is not valid."))
             End If
 
@@ -280,7 +280,7 @@ Namespace Controllers
             Dim partnerId As Integer = tSvc.GetPartnerId(Me.Request.Headers.GetValues("Token").Single)
             Dim code As String = tSvc.GetPartnerCode(Me.Request.Headers.GetValues("Token").Single)
 
-            If Not Client.isValidPartnerCompany(partnerId, CompanyCode, False) Then
+            If Not Validators.Client.isValidPartnerCompany(partnerId, CompanyCode, False) Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested company code is not valid."))
             End If
 

@@ -214,7 +214,8 @@ Public Class ProvisioningCollectionController
             If GetCredentialsReturnValue.CommandSuccessful Then
                 ' Single throws unless the data center code matches exactly one row, ignoring
                 ' case.
-                Dim dc = (From t In ctx.dradario_DataCenters Where t.DataCenterCode.Equals(pcs.Single.DataCenter, StringComparison.InvariantCultureIgnoreCase)).Single
+                Dim dcCode As String = pcs.Single.DataCenter
+                Dim dc = (From t In ctx.dradario_DataCenters Where t.DataCenterCode.Equals(dcCode, StringComparison.InvariantCultureIgnoreCase)).Single
                 Dim Credential As New Servers.Credentials
                 Credential.Domain = dc.Domain
                 Credential.h5Gateway = dc.h5PortalGatewayAddress

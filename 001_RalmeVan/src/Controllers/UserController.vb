@@ -12,6 +12,7 @@ Imports RalmeVan.WebApi.ActionFilters
 Imports RalmeVan.ActivityHistories
 Imports RalmeVan.Helpers
 Imports RalmeVan.QuadaRix
+Imports RalmeVan.Utilities
 
 Namespace Controllers
     <AuthorizationRequired>
@@ -264,8 +265,8 @@ Namespace Controllers
                     uxVar.t.State = 103
 
                     If Username.Equals(User.UserName, StringComparison.InvariantCultureIgnoreCase) = False Then
-                        Dim ActivityHistory As New ActivityHistoryRecord
-                        ActivityHistory.ActivityType = ActivityHistoryRecord.ActivityTypes.UpdateUserName
+                        Dim ActivityHistory As New ActivityHistories.ActivityHistoryRecord
+                        ActivityHistory.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.UpdateUserName
                         ActivityHistory.PartnerID = PartnerID
                         ActivityHistory.ClientID = uxVar.t2.ID
                         ActivityHistory.UserID = uxVar.t.ID
@@ -580,7 +581,7 @@ Namespace Controllers
 
                     Dim userId As Integer = uxVar.t.ID
 
-                    Dim ActivityHistory As New ActivityHistoryRecord
+                    Dim ActivityHistory As New ActivityHistories.ActivityHistoryRecord
                     ActivityHistory.PartnerID = PartnerID
                     ActivityHistory.ClientID = uxVar.t2.ID
                     ActivityHistory.UserID = uxVar.t.ID
@@ -614,14 +615,14 @@ Namespace Controllers
                         uxVar.t.UpgradedToPowerUserDateTime = Date.UtcNow
                         uxVar.t.CWPowerUser = 1
                         uxVar.t.CWPowerUserInitialServerAppsInstalled = 0
-                        ActivityHistory.ActivityType = ActivityHistoryRecord.ActivityTypes.UpgradeUserToPowerUser
+                        ActivityHistory.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.UpgradeUserToPowerUser
                         ActivityHistories.WriteActivityHistory(ActivityHistory)
                     ElseIf uxVar.t.CWPowerUser = 1 AndAlso User.PowerUser = False Then
                         uxVar.t.DowngradedFromPowerUserBy = User.UpdatedBy
                         uxVar.t.DowngradedFromPowerUserDateTime = Date.UtcNow
                         uxVar.t.PowerUserTemplate = ""
                         uxVar.t.CWPowerUser = 0
-                        ActivityHistory.ActivityType = ActivityHistoryRecord.ActivityTypes.DowngradeUserToStandardUser
+                        ActivityHistory.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.DowngradeUserToStandardUser
                         ActivityHistories.WriteActivityHistory(ActivityHistory)
 
                         'Reset the dedicated server install flag on the user's applications
@@ -634,12 +635,12 @@ Namespace Controllers
                     If uxVar.t.CloudDrive = 0 AndAlso User.MobileDrive = True Then
                         uxVar.t.AddMobileDriveDateTime = Date.UtcNow
                         uxVar.t.CloudDrive = 1
-                        ActivityHistory.ActivityType = ActivityHistoryRecord.ActivityTypes.AddMobileDrive
+                        ActivityHistory.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.AddMobileDrive
                         ActivityHistories.WriteActivityHistory(ActivityHistory)
                     ElseIf uxVar.t.CloudDrive = 1 AndAlso User.MobileDrive = False Then
                         uxVar.t.RemovedMobileDriveDateTime = Date.UtcNow
                         uxVar.t.CloudDrive = 0
-                        ActivityHistory.ActivityType = ActivityHistoryRecord.ActivityTypes.RemoveMobileDrive
+                        ActivityHistory.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.RemoveMobileDrive
                         ActivityHistories.WriteActivityHistory(ActivityHistory)
                     End If
 
@@ -650,8 +651,8 @@ Namespace Controllers
                     uxVar.t.LastName = User.LastName.Trim
 
                     If Username.Equals(User.UserName, StringComparison.InvariantCultureIgnoreCase) = False Then
-                        ActivityHistory = New ActivityHistoryRecord
-                        ActivityHistory.ActivityType = ActivityHistoryRecord.ActivityTypes.UpdateUserName
+                        ActivityHistory = New ActivityHistories.ActivityHistoryRecord
+                        ActivityHistory.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.UpdateUserName
                         ActivityHistory.PartnerID = PartnerID
                         ActivityHistory.ClientID = uxVar.t2.ID
                         ActivityHistory.UserID = uxVar.t.ID
@@ -802,7 +803,7 @@ Namespace Controllers
                         ss.UserAccountConnectedTime = p.UserAccountConnectedTime
                         ss.UserName = p.UserName
                         ss.UserOnline = p.UserOnline
-                        ss.SessionId = CType(p.ConnectedToServer, Integer)
+                        ss.SessionId = If(IsNumeric(p.ConnectedToServer), CInt(p.ConnectedToServer), 0)
                         ReturnSessionStatus.Add(ss)
                     Next
                     Return ReturnSessionStatus
@@ -1055,7 +1056,7 @@ Namespace Controllers
 
                         Dim AADUserSuffix = Utilities.GetClientLoginIdentifier(CompanyCode)
 
-                        For Each user In aadUsers
+                        For Each user As RalmeVan.Models.CWAzureRM.GraphUser In aadUsers
                             'Ignore non CW users and service accounts
                             Dim ignoredUsernames() As String = {"CloudWorkspaceCASVC", "CloudWorkspaceSVC", "cw-iit", "GWUser", "CloudWorkspace"}
                             If ignoredUsernames.Contains(user.displayName) Then Continue For
@@ -1093,7 +1094,7 @@ Namespace Controllers
                             If Not String.IsNullOrWhiteSpace(token2) Then
                                 Dim adUsers As BasicUser() = cwClient.GetUsersFromCRAGroup(token2, craGroupName)
                                 If adUsers IsNot Nothing Then
-                                    For Each user In adUsers
+                                    For Each user As BasicUser In adUsers
                                         If cloudWorkspaceUsers.Find(Function(f) f.UserName.Equals(user.UserName, StringComparison.InvariantCultureIgnoreCase)) Is Nothing Then
                                             'Add user to list
                                             Dim cwUser As New CloudWorkspaceUser
@@ -1185,7 +1186,7 @@ Namespace Controllers
                     Dim cloudWorkspaceUserPage As IEnumerable = Nothing
                     Try
                         cloudWorkspaceUserPage = SortSearchPage.Process(cloudWorkspaceUsers, SortSearchPageParameters.SortBy, SortSearchPageParameters.SortOrder, SortSearchPageParameters.SearchQuery, SortSearchPageParameters.SearchTerm, SortSearchPageParameters.SearchFields, SortSearchPageParameters.PageSize, SortSearchPageParameters.PageNo)
-                        For Each user In cloudWorkspaceUserPage
+                        For Each user As CloudWorkspaceUser In cloudWorkspaceUserPage
                             ListOfUsernames.Add(user.UserName)
                         Next
                     Catch ex As Exception
@@ -1198,7 +1199,7 @@ Namespace Controllers
 
                     If accountStatus IsNot Nothing Then
                         If accountStatus.UserList IsNot Nothing Then
-                            For Each user In cloudWorkspaceUserPage
+                            For Each user As CloudWorkspaceUser In cloudWorkspaceUserPage
                                 If user.Deleted = False Then
                                     Dim csu = accountStatus.UserList.FirstOrDefault(Function(f) f.UserName.Equals(user.UserName.ToString(), StringComparison.InvariantCultureIgnoreCase))
                                     If csu IsNot Nothing Then

@@ -629,6 +629,55 @@ Public Class User
 
 #Region "User Delete and Update Methods"
 
+    Public Enum GeneralDeleteReturnValues
+        OK
+        UserNotFound
+        UnhandledError
+        DeleteFailure
+        DirectoryUserNotFound
+    End Enum
+
+    ''' <summary>
+    ''' Marks the user Pending Delete (state 104) for the data centre to carry out, after taking it out
+    ''' of the company's WVD application groups when RemoveFromWVD; with DeleteFromDirectory in an
+    ''' AADDS data centre QuadaRix also removes it from Azure AD (DirectoryUserNotFound when it can't).
+    ''' </summary>
+    Public Async Function DeleteCWUser(PartnerId As Integer, DataCenterCode As String, CompanyCode As String, UserName As String, RemovedBy As String, DelayedDelete As Boolean, DeleteFromDirectory As Boolean, RemoveFromWVD As Boolean) As Task(Of GeneralDeleteReturnValues)
+        Try
+            Using db As New RalmeVan.Data.RalmeVanDbContext
+                Dim _user = (From t In db.dradario_ClientUsers Join t2 In db.dradario_ResellerClients On t.ClientID Equals t2.ID
+                             Where t.UserName.Equals(UserName, StringComparison.InvariantCultureIgnoreCase) And t2.ClientCode.Equals(CompanyCode, StringComparison.InvariantCultureIgnoreCase) And t.Deleted = 0
+                             Select t).FirstOrDefault
+                If _user Is Nothing Then Return GeneralDeleteReturnValues.UserNotFound
+                If RemoveFromWVD Then Await DisableUser(CompanyCode, _user.UserName)
+                _user.PendingDelete = 1
+                _user.State = 104
+                _user.DelayedDelete = DelayedDelete
+                _user.DeletedBy = RemovedBy
+                _user.ModifiedBy = RemovedBy
+                _user.ModifiedDateTime = Date.UtcNow
+                Try
+                    db.SaveChanges()
+                Catch ex As Exception
+                    GlobalExceptionLogger.LogManual(ex)
+                    Return GeneralDeleteReturnValues.DeleteFailure
+                End Try
+                ActivityHistories.WriteActivityHistory(New ActivityHistories.ActivityHistoryRecord With {.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.DeleteUser,
+                    .PartnerID = PartnerId, .ClientID = _user.ClientID, .UserID = _user.ID, .RequestedBy = RemovedBy})
+            End Using
+            If DeleteFromDirectory AndAlso DataCenter.GetDirectoryType(DataCenterCode) = DataCenter.DirectoryType.AADDS Then
+                Dim CWMS = QuadaRixWS.CWManager(CompanyCode)
+                Dim removed = CWMS.DeleteAzureADUser(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode, UserName, RemovedBy)
+                CWMS.Close()
+                If Not removed Then Return GeneralDeleteReturnValues.DirectoryUserNotFound
+            End If
+            Return GeneralDeleteReturnValues.OK
+        Catch ex As Exception
+            GlobalExceptionLogger.LogManual(ex)
+            Return GeneralDeleteReturnValues.UnhandledError
+        End Try
+    End Function
+
     Public Async Function DisableUser(CompanyCode As String, UserName As String) As Task
 
         Using db As New RalmeVan.Data.RalmeVanDbContext
