@@ -448,7 +448,7 @@ Namespace Controllers
             temp.resourceAllocationType = ComputeValues.resourceAllocationType
             temp.ResourcePoolName = ResourcePoolName
             temp.series = ComputeValues.series
-            temp.StorageType = temp.StorageType
+            temp.StorageType = ComputeValues.storageType
 
             Dim cwmanager As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCodeOrApplicationServiceCode)
             ' The service's ComputeResult is returned as is, with no mapping to an API model.
@@ -517,6 +517,8 @@ Namespace Controllers
                     Return Request.CreateResponse(HttpStatusCode.BadRequest, "Failed to scale application service capacity.")
                 End If
             End If
+            cwmanager.Close()
+            Return Request.CreateResponse(HttpStatusCode.OK, LiveScalingSettings)
         End Function
 
         <Route("{CompanyCodeOrApplicationServiceCode}/{ResourcePoolName}")>
