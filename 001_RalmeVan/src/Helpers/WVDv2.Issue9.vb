@@ -13,17 +13,6 @@ Namespace Helpers
     ''' </summary>
     Partial Public Class WVDv2
 
-        Public Async Function getHostPools(managementAccessToken As String, companyCode As String, site As site, hostPoolName As String) As Task(Of List(Of hostpool))
-            Dim result As New List(Of hostpool)
-            For Each s In If(site Is Nothing, getWVDSupportedSites(companyCode), New List(Of site) From {site})
-                Dim pools = JsonConvert.DeserializeObject(Of rmHostPools)(Await ArmRequest(managementAccessToken, "GET", $"{azureRMAPI}/subscriptions/{s.subscriptionId}/resourceGroups/{s.resourceGroup}/providers/Microsoft.DesktopVirtualization/hostPools?api-version={wvdRMAPIVersion}"))
-                For Each p In pools.value.Where(Function(f) String.IsNullOrWhiteSpace(hostPoolName) OrElse f.name.Equals(hostPoolName, StringComparison.InvariantCultureIgnoreCase))
-                    result.Add(New hostpool With {.name = p.name, .site = s})
-                Next
-            Next
-            Return If(result.Count = 0 AndAlso Not String.IsNullOrWhiteSpace(hostPoolName), Nothing, result)
-        End Function
-
         Public Async Function getApplicationGroups(managementAccessToken As String, graphWindowsAccessToken As String, companyCode As String, site As site, hostPoolName As String, applicationGroupName As String) As Task(Of List(Of applicationGroup))
             Dim result As New List(Of applicationGroup)
             For Each s In If(site Is Nothing, getWVDSupportedSites(companyCode), New List(Of site) From {site})
