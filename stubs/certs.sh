@@ -7,7 +7,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 dir=.certs
-trusted=/usr/local/share/ca-certificates/ralmevan-stubs-ca.crt
+trusted=/usr/local/share/ca-certificates/ralmevan-stubs-ca-$(basename "$(cd .. && pwd)").crt
 
 hosts="localhost login.microsoftonline.com management.azure.com graph.windows.net graph.microsoft.com
   rdbroker.wvd.microsoft.com marketplaceapi.microsoft.com api.twilio.com
@@ -24,7 +24,7 @@ if [ -f $dir/server.pfx ] && [ "$(cat $dir/san 2>/dev/null)" = "$san" ] && cmp -
 fi
 mkdir -p $dir
 if [ ! -f $dir/ca.key ]; then
-  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=RalmeVan stand-ins CA" \
+  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=RalmeVan stand-ins CA $(basename "$(cd .. && pwd)")" \
     -addext "basicConstraints=critical,CA:TRUE" -addext "keyUsage=critical,keyCertSign,cRLSign" \
     -keyout $dir/ca.key -out $dir/ca.crt 2>/dev/null
 fi

@@ -21,3 +21,11 @@ if ! (exec 3<>/dev/tcp/127.0.0.1/8888) 2>/dev/null; then
     >> stubs/OutsideServices/bin/outside-services.log 2>&1 < /dev/null &
   for _ in $(seq 60); do (exec 3<>/dev/tcp/127.0.0.1/8888) 2>/dev/null && break; sleep 1; done
 fi
+
+# The SQL Server stand-in (stubs/SqlServer) on 127.0.0.1:14330 (Web.config's bradeZaSQL): runs the
+# given T-SQL on the MariaDB database.
+if ! (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null; then
+  nohup mono stubs/SqlServer/bin/Debug/net48/SqlServer.exe 14330 \
+    >> stubs/SqlServer/bin/sqlserver.log 2>&1 < /dev/null &
+  for _ in $(seq 60); do (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null && break; sleep 1; done
+fi

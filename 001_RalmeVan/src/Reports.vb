@@ -32,6 +32,24 @@ Public Class Reports
         Public Property Client As RalmeVan.Clients.CloudWorkspaceClient
         Public Property Applications As List(Of RalmeVan.Clients.ClientApplication)
         Public Property Users As List(Of RalmeVan.Users.CloudWorkspaceUser)
+        Public Property CompanyId As Integer
+        Public Property CompanyCode As String
+        Public Property CompanyName As String
+        Public Property CompanyIsDeleted As Boolean
+        Public Property PartnerCharacters As PartnerCharacters
+        Public Property nextline As String
+        Public Property nexttab As String
+        Public Property EndUserCount As Integer
+        Public Property MaximumUserCount As Integer
+        Public Property MinimumUserCount As Integer
+    End Class
+
+    ''' <summary>
+    ''' The partner that a company belongs to.
+    ''' </summary>
+    Public Class PartnerCharacters
+        Public Property PartnerCode As String
+        Public Property PartnerName As String
     End Class
 
     Public Class SPLA

@@ -91,3 +91,75 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
 
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (1, '6f1b2d4e-8a3c-4b5d-9e7f-0a1b2c3d4e5f', '981407bf55c08d4cf58e601c0b9eb50d', 1, 0, UTC_TIMESTAMP(), 'seed');
+
+-- issue 11
+-- Report and activity-history rows over 1-3 March 2024: a client `rvsc` of the sub-partner rvs, an
+-- application service `rvas` of rvm with one application, entity counts (none on 2 March), activity
+-- of each kind the ActivityHistory reports read, admin sign-ins, and an admin role with a child role.
+INSERT IGNORE INTO `CompanyCode`
+  (`CompanyCodeId`, `CompanyCode`, `CompanyName`, `Active`, `ResellerCode`, `CreatedDate`, `DataCenter`, `ClientType`, `State`)
+VALUES
+  (1100, 'rvsc', 'RalmeVan Sub Client', 1, 'rvs', '2024-03-01', 'dc1', 1, 100);
+
+INSERT IGNORE INTO `dradario_ResellerClients`
+  (`ID`, `ResellerID`, `CompanyName`, `ClientCode`, `ClientLoginIdentifier`, `Deleted`, `CreatedBy`, `CreatedDateTime`,
+   `TimeZone`, `AccountCreated`, `PendingDelete`, `PendingUpdate`, `DataCenter`, `NewClientType`, `MFAEnabled`)
+VALUES
+  (1100, 2, 'RalmeVan Sub Client', 'rvsc', 'rvsc', 0, 'seed', '2024-03-01', 'UTC', 1, 0, 0, 'dc1', 1, 0);
+
+INSERT IGNORE INTO `ApplicationServices`
+  (`ApplicationServiceId`, `ApplicationServiceCode`, `partnerId`, `Name`, `DataCenter`, `Created`, `PendingUpdate`,
+   `PendingDelete`, `CreatedBy`, `CreatedDateTime`, `DeletedBy`, `Deleted`)
+VALUES
+  (1100, 'rvas', 1, 'RalmeVan App Service', 'dc1', 1, 0, 0, 'seed', '2024-03-01', 'seed', 0);
+
+INSERT IGNORE INTO `dradario_Applications` (`id`, `Application`, `CreatedBy`, `CreatedDateTime`, `Deleted`) VALUES
+  (1100, 'Seed Office', 'seed', '2024-03-01', 0);
+
+INSERT IGNORE INTO `ApplicationServiceApplications`
+  (`ApplicationServiceApplicationId`, `ApplicationServiceId`, `ApplicationID`, `ApplicationVersion`, `AddedBy`, `AddedDateTime`)
+VALUES
+  (1100, 1100, 1100, '2024', 'seed', '2024-03-01');
+
+INSERT IGNORE INTO `EntityCounts`
+  (`EntityCountId`, `ClientId`, `ApplicationServiceId`, `ActiveUsers`, `StandardUsers`, `PowerUsers`, `MobileDriveUsers`,
+   `AddedUsers`, `DeletedChurnUsers`, `DeletedNonChurnUsers`, `TSDServers`, `PowerUserServers`, `DataServers`,
+   `TotalServers`, `TotalStorage`, `TotalStorageUsed`, `TotalAdditionalCPU`, `TotalAdditionalRam`, `TotalBaseCPU`,
+   `TotalBaseRam`, `TotalCPU`, `TotalRam`, `TotalFreeCPU`, `TotalFreeRAM`, `TotalPendingCPU`, `TotalPendingRAM`,
+   `ReportDate`, `MFAUsers`, `UniqueActiveUsersInLast24Hours`, `MaxConcurrentUsers`, `UniqueActiveUsersThisMonth`)
+VALUES
+  (1100, 1, 0, 5, 4, 1, 0, 1, 0, 0, 1, 0, 1, 2, 100, 40, 0, 0, 4, 8, 4, 8.50, 0, 0, 0, 0, '2024-03-01', 0, 3, 2, 5),
+  (1101, 1100, 0, 3, 3, 0, 0, 0, 0, 0, 1, 0, 0, 1, 50, 10, 0, 0, 2, 4, 2, 4.25, 0, 0, 0, 0, '2024-03-01', 0, NULL, NULL, NULL),
+  (1102, 0, 1100, 9, 0, 0, 0, 0, 0, 0, 2, 0, 1, 3, 200, 80, 0, 0, 8, 16, 8, 16.00, 0, 0, 0, 0, '2024-03-01', 0, 0, 0, 0),
+  (1103, 1, 0, 9, 8, 1, 0, 4, 0, 0, 1, 0, 1, 2, 100, 45, 0, 0, 4, 8, 4, 8.50, 0, 0, 0, 0, '2024-03-03', 0, 6, 4, 9);
+
+INSERT IGNORE INTO `ActivityHistories`
+  (`ActivityHistoryID`, `ActivityType`, `PartnerID`, `ClientID`, `ServerName`, `RAM`, `CPU`, `PreviousRAM`, `PreviousCPU`,
+   `MachineType`, `Source`, `RequestedBy`, `DriveLetter`, `DriveSpaceAvailableGB`, `DriveSpaceTotalGB`,
+   `ApplicationServiceId`, `ApplicationServiceMember`, `ApplicationServiceMemberCompanyCode`,
+   `ApplicationServiceApplicationId`, `SecurityGroupName`, `SecurityGroupMember`, `ActivityHistoryDateTimeUTC`)
+VALUES
+  (1100, 'CreateServer', 1, 1, 'RVCLTS1', 8, 4, NULL, NULL, 'D4s', 'API', 'seed', NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, '2024-03-01 09:00:00'),
+  (1101, 'CreateServerRequest', 2, 1100, 'RVSCTS1', 4, 2, NULL, NULL, 'D2s', 'API', 'seed', NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, '2024-03-02 09:00:00'),
+  (1102, 'ServerActivated', 1, 1, 'RVCLTS1', 8, 4, NULL, NULL, 'D4s', 'API', 'seed', NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, '2024-03-01 10:00:00'),
+  (1103, 'DeleteServer', 1, 1, 'RVCLTS0', NULL, NULL, NULL, NULL, NULL, 'API', 'seed', NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, '2024-03-02 11:00:00'),
+  (1104, 'UpdateResource', 1, 1, 'RVCLTS1', 16, 8, 8, 4, 'D8s', 'API', 'seed', NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, '2024-03-02 12:00:00'),
+  (1105, 'StorageChange', 1, 1, 'RVCLTS1', NULL, NULL, NULL, NULL, NULL, 'API', 'seed', 'D', 60, 100, NULL, NULL, NULL, NULL, NULL, NULL, '2024-03-03 08:00:00'),
+  (1106, 'CreateApplicationService', 1, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, 1100, NULL, NULL, NULL, NULL, NULL, '2024-03-01 08:00:00'),
+  (1107, 'DeleteApplicationService', 1, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, 1100, NULL, NULL, NULL, NULL, NULL, '2024-03-03 18:00:00'),
+  (1108, 'AddApplicationServiceMember', 1, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, 1100, 'demo.user', 'rvcl', NULL, NULL, NULL, '2024-03-01 09:30:00'),
+  (1109, 'DeleteApplicationServiceMember', 1, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, 1100, 'demo.user', 'rvcl', NULL, NULL, NULL, '2024-03-02 09:30:00'),
+  (1110, 'AddApplicationServiceApplicationMember', 1, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, 1100, 'demo.user', 'rvcl', 1100, NULL, NULL, '2024-03-01 09:45:00'),
+  (1111, 'DeleteApplicationServiceApplicationMember', 1, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, 1100, 'demo.user', 'rvcl', 1100, NULL, NULL, '2024-03-02 09:45:00'),
+  (1112, 'AddSecurityGroupMember', 1, 1, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, 'rvcl-finance', 'demo.user', '2024-03-01 13:00:00'),
+  (1113, 'RemoveSecurityGroupMember', 1, 1, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, 'rvcl-finance', 'demo.user', '2024-03-03 13:00:00');
+
+INSERT IGNORE INTO `CustomAuthenticationLogs`
+  (`CustomAuthenticationLogId`, `IPAddress`, `UserAgentString`, `Action`, `LogDate`, `Username`, `TwoFactorRequestId`, `PartnerId`)
+VALUES
+  (1100, '192.0.2.10', 'seed-agent', 3, '2024-03-01 07:00:00', 'admin.rvm', NULL, 1),
+  (1101, '192.0.2.11', 'seed-agent', 3, '2024-03-02 07:00:00', 'admin.rvs', NULL, 2);
+
+INSERT IGNORE INTO `CustomAuthenticationRoles` (`CustomAuthenticationRoleId`, `RoleName`) VALUES (1100, 'Reports');
+INSERT IGNORE INTO `CustomAuthenticationChildRoles` (`CustomAuthenticationChildRoleId`, `CustomAuthenticationRoleId`, `RoleName`) VALUES
+  (1100, 1100, 'View Reports');

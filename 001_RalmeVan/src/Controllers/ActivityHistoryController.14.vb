@@ -7,6 +7,8 @@ Imports RalmeVan.Data
 Imports RalmeVan.WebApi.ActionFilters
 
 Namespace Controllers
+    <RoutePrefix("ActivityHistory")>
+    <AuthorizationRequired>
     Partial Public Class ActivityHistoryController
         Inherits ApiController
 

@@ -461,7 +461,7 @@ Namespace Controllers
                 Dim usersList = (From t In db.CustomAuthenticationUsers.AsNoTracking
                      Where t.PartnerId = AdminMasterPartnerId).ToList
 
-                For Each user In usersList
+                For Each user As Data.CustomAuthenticationUser In usersList
                     Dim tempResult As New UserAccessRoles
 
                     ' There are two kinds of user. Non-directory users are found in AspNetUsers by
@@ -617,8 +617,9 @@ Namespace Controllers
                         End If
 
                         ' The 30-day window is measured from the server's local clock, not UTC.
+                        Dim Since = Date.Now.AddDays(-30)
                         TempResultList = (From t In db1.EntityCounts.AsNoTracking
-                                          Where t.ClientId = mc.CompanyId AndAlso t.ReportDate >= Date.Now.AddDays(-30)
+                                          Where t.ClientId = mc.CompanyId AndAlso t.ReportDate >= Since
                                           Order By t.ActiveUsers Descending
                                           Select t.ActiveUsers)
                         If TempResultList.Count = 0 Then
@@ -628,7 +629,7 @@ Namespace Controllers
                         End If
 
                         TempResultList = (From t In db1.EntityCounts.AsNoTracking
-                                          Where t.ClientId = mc.CompanyId AndAlso t.ReportDate >= Date.Now.AddDays(-30)
+                                          Where t.ClientId = mc.CompanyId AndAlso t.ReportDate >= Since
                                           Order By t.ActiveUsers
                                           Select t.ActiveUsers)
                         If TempResultList.Count = 0 Then

@@ -12,7 +12,7 @@ Public Class CIMBilling
 <Diagnostics.DebuggerStepThrough()>
     Public Async Function getAccessTokenAsync() As Task(Of String)
         Dim token As String = ""
-        Dim cimAuth = New CIMAuth With {.Username = Configuration.ConfigurationManager.AppSettings("CIMAPIUsername"), .APIKey = Configuration.ConfigurationManager.AppSettings("CIMAPIKey")}
+        Dim cimAuth = New CIMAuth With {.Username = System.Configuration.ConfigurationManager.AppSettings("CIMAPIUsername"), .APIKey = System.Configuration.ConfigurationManager.AppSettings("CIMAPIKey")}
         Dim exp As Exception
         Try
             Dim authUri As Object = New Uri(String.Format("{0}/Authenticate?UserName={1}&APIKey={2}", APIUrls.CIMBillingAPI(), cimAuth.Username, cimAuth.APIKey))
