@@ -60,9 +60,8 @@ Public Class ErrorLogTests
         Dim token = SignIn.Token()
         ' An API user row whose sign-in account is gone makes GET /APIUser fail on it.
         Dim orphan As New Data.APIUser With {.UserId = Guid.NewGuid().ToString(), .APIKey = "orphan", .PartnerID = 1}
-        Dim before As Integer
+        Dim since = Date.UtcNow.AddSeconds(-1)
         Using db = Database.Context()
-            before = db.APILogs.Count()
             db.APIUsers.Add(orphan)
             db.SaveChanges()
         End Using
@@ -75,7 +74,7 @@ Public Class ErrorLogTests
             Using db = Database.Context()
                 db.APIUsers.Remove(db.APIUsers.Single(Function(t) t.APIUsersID = orphan.APIUsersID))
                 db.SaveChanges()
-                Assert.Equal(before + 1, db.APILogs.Count())
+                Assert.Equal(1, db.APILogs.Count(Function(t) t.APILogDateTime >= since And t.StackTrace.Contains("GETAPIUser")))
             End Using
         End Try
     End Sub

@@ -19,6 +19,15 @@ Namespace Helpers
 
         ''' <summary>The site's host pools (only the named one when a name is given); Nothing when the named pool does not exist.</summary>
         Public Async Function getHostPools(managementAccessToken As String, companyCode As String, site As site, Optional hostPoolName As String = "") As Task(Of List(Of hostpool))
+            If site Is Nothing Then
+                ' Without a site, every WVD site of the company is searched.
+                Dim all As New List(Of hostpool)
+                For Each s In getWVDSupportedSites(companyCode)
+                    Dim found = Await getHostPools(managementAccessToken, companyCode, s, hostPoolName)
+                    If found IsNot Nothing Then all.AddRange(found)
+                Next
+                Return all
+            End If
             Dim url = $"{azureRMAPI}/subscriptions/{site.subscriptionId}/resourceGroups/{site.resourceGroup}/providers/Microsoft.DesktopVirtualization/hostPools"
             Dim pools As List(Of rmHostPool)
             Try
