@@ -91,3 +91,82 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
 
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (1, '6f1b2d4e-8a3c-4b5d-9e7f-0a1b2c3d4e5f', '981407bf55c08d4cf58e601c0b9eb50d', 1, 0, UTC_TIMESTAMP(), 'seed');
+
+-- issue 10
+-- API users (password RalmeVan-Api-2024!, the hash above): rvadmin10 (Admin; custom role
+-- AdminRemoteTechnician with child WriteAccess), rvdistributor10 (Distributor of distributor 1000,
+-- which may make sub-partners), rvpam10 (PartnerAPIUser of rvm with the custom role
+-- GlobalPAMRequestor); pam.admin@example.com, a management user of rvm holding BradeZaPAMRequestor,
+-- is told of pending PAM requests. Pricing locations and prices, and one telemetry row of demo.user.
+INSERT IGNORE INTO `AspNetUsers`
+  (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
+   `LockoutEndDateUtc`, `LockoutEnabled`, `AccessFailedCount`, `UserName`)
+VALUES
+  ('10000000-0000-4000-8000-000000001001', 'rvadmin10@example.com', 0, 'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',
+   '10000000-0000-4000-8000-00000000a001', 0, 0, NULL, 1, 0, 'rvadmin10'),
+  ('10000000-0000-4000-8000-000000001002', 'rvdistributor10@example.com', 0, 'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',
+   '10000000-0000-4000-8000-00000000a002', 0, 0, NULL, 1, 0, 'rvdistributor10'),
+  ('10000000-0000-4000-8000-000000001003', 'rvpam10@example.com', 0, 'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',
+   '10000000-0000-4000-8000-00000000a003', 0, 0, NULL, 1, 0, 'rvpam10'),
+  ('10000000-0000-4000-8000-000000001004', 'pam.admin@example.com', 0, 'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',
+   '10000000-0000-4000-8000-00000000a004', 0, 0, NULL, 1, 0, 'pam.admin@example.com');
+
+INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
+  SELECT '10000000-0000-4000-8000-000000001001', `Id` FROM `AspNetRoles` WHERE `Name` = 'Admin'
+  UNION SELECT '10000000-0000-4000-8000-000000001002', `Id` FROM `AspNetRoles` WHERE `Name` = 'Distributor'
+  UNION SELECT '10000000-0000-4000-8000-000000001003', `Id` FROM `AspNetRoles` WHERE `Name` = 'PartnerAPIUser'
+  UNION SELECT '10000000-0000-4000-8000-000000001004', `Id` FROM `AspNetRoles` WHERE `Name` = 'CustomAuthenticationUser';
+
+INSERT IGNORE INTO `Distributors` (`DistributorId`, `Name`, `Country`, `SubPartnersEnabled`, `RequireOrderCode`) VALUES
+  (1000, 'RalmeVan Distributor', 'US', 1, 0);
+
+INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`, `DistributorId`) VALUES
+  (1000, '10000000-0000-4000-8000-000000001001', '981407bf55c08d4cf58e601c0b9eb50d', NULL, 0, UTC_TIMESTAMP(), 'seed', NULL),
+  (1001, '10000000-0000-4000-8000-000000001002', '981407bf55c08d4cf58e601c0b9eb50d', NULL, 0, UTC_TIMESTAMP(), 'seed', 1000),
+  (1002, '10000000-0000-4000-8000-000000001003', '981407bf55c08d4cf58e601c0b9eb50d', 1, 0, UTC_TIMESTAMP(), 'seed', NULL);
+
+INSERT IGNORE INTO `CustomAuthenticationRoles` (`CustomAuthenticationRoleId`, `RoleName`) VALUES
+  (1000, 'GlobalPAMRequestor'), (1001, 'BradeZaPAMRequestor'), (1002, 'AdminRemoteTechnician');
+INSERT IGNORE INTO `CustomAuthenticationChildRoles` (`CustomAuthenticationChildRoleId`, `CustomAuthenticationRoleId`, `RoleName`) VALUES
+  (1000, 1002, 'WriteAccess');
+INSERT IGNORE INTO `CustomAuthenticationUsers` (`CustomAuthenticationUserId`, `UserId`, `PartnerId`, `Firstname`, `Lastname`, `ActiveDirectoryUser`, `PrimaryAdmin`) VALUES
+  (1000, '10000000-0000-4000-8000-000000001004', 1, 'Pam', 'Admin', 0, 0);
+INSERT IGNORE INTO `CustomAuthenticationUserRoles` (`CustomAuthenticationUserRoleId`, `UserId`, `CustomAuthenticationRoleId`) VALUES
+  (1000, '10000000-0000-4000-8000-000000001003', 1000), (1001, '10000000-0000-4000-8000-000000001004', 1001),
+  (1002, '10000000-0000-4000-8000-000000001001', 1002);
+INSERT IGNORE INTO `CustomAuthenticationUserChildRoles` (`CustomAuthenticationUserChildRoleId`, `UserId`, `CustomAuthenticationChildRoleId`) VALUES
+  (1000, '10000000-0000-4000-8000-000000001001', 1000);
+
+INSERT IGNORE INTO `DataCenterLocations` (`DataCenterLocationsId`, `HypervisorType`, `Location`, `ShowInPricingCalculator`, `SupportsAzureNetAppFiles`,
+  `SupportsAzureAD`, `SupportsNVv4Size`, `SupportsNVSize`, `LocationFromPricing`, `LocationDisplay`, `SupportsAzureReservedInstances`) VALUES
+  (1000, 'Azure', 'eastus', 1, 1, 1, 0, 1, 'eastus', 'Virginia', 1),
+  (1001, 'GCE', 'us-east1', 1, 0, 0, 0, 0, 'us-east1', 'Carolina', NULL);
+INSERT IGNORE INTO `PricingData_Price` (`PricingID`, `Location`, `Category`, `Name`, `Rate`, `Unit`, `CPUs`, `RamGB`, `HypervisorType`) VALUES
+  (1000, 'eastus', 'Compute', 'D2s v3', 0.096, 'Hour', 2, 8, 'Azure'),
+  (1001, NULL, 'Licensing', 'RDS CAL', 6.25, 'Month', NULL, NULL, 'Azure'),
+  (1002, 'us-east1', 'Compute', 'n1-standard-2', 0.095, 'Hour', 2, 7, 'GCE');
+
+INSERT IGNORE INTO `CWClientTelemetries` (`CWClientTelemetryId`, `UserId`, `TelemetryDate`, `IPAddress`, `OperatingSystemArchitecture`, `OperatingSystem`,
+  `OperatingSystemVersion`, `OperatingSystemBuild`, `TotalRAM`, `CPUClockSpeed`, `CPUManufacturer`, `CPUCoreCount`, `CPUName`, `Timezone`,
+  `CWClientVersion`, `CWClientOperatingTime`, `Country`, `Region`, `City`, `PostalCode`, `Latitude`, `Longitude`, `ClientId`) VALUES
+  (1000, 1, '2019-03-10 12:00:00', '192.0.2.10', 'x64', 'Windows 10', '10.0', '19045', 16384, 2900, 'Intel', 4, 'Core i5', 'UTC',
+   '5.4.1', 3600, 'US', 'IL', 'Springfield', '62701', 39.781700, -89.650100, 1);
+
+-- A data centre of rvm for the PAM and technician tests (dc1 is shared by many tests).
+INSERT IGNORE INTO `dradario_DataCenters`
+  (`DataCenterId`, `DataCenterCode`, `QuadaRixWebServiceAddress`, `Location`, `Domain`, `ServerConnectionDomain`,
+   `SecureGatewayAddress`, `h5PortalGatewayAddress`, `RemoteAppWebAddress`, `MobileDriveAddress`, `FTPServerAddress`,
+   `ResourceAllocationType`, `HyperVisor`, `MultiSite`, `DisableProvisioning`, `Status`, `Environment`,
+   `HeartBeatTimeUTC`, `HeartBeatIntervalMin`, `WVDEnabled`, `PAMClientAuthRequired`)
+VALUES
+  (1000, 'dc10', 'https://127.0.0.1:8443/QuadaRix.asmx', 'Local', 'dc10.local', 'dc10.local',
+   '127.0.0.1', '127.0.0.1', '127.0.0.1', '127.0.0.1', '127.0.0.1',
+   'Fixed', 'AzureRM', 0, 0, 'Online', 'Development', UTC_TIMESTAMP(), 5, 0, 0);
+UPDATE `dradario_DataCenters` SET `DeployedQuadaRixAPIVersion` = '5.4.0.0' WHERE `DataCenterId` = 1000;
+INSERT IGNORE INTO `DataCenterSites`
+  (`DataCenterSiteId`, `DataCenterId`, `Name`, `HypervisorType`, `SecureGatewayAddress`, `h5PortalGatewayAddress`,
+   `RemoteAppWebAddress`, `Location`, `IsDefault`, `Enabled`, `IsDeleted`, `Status`, `LastWriteDateTimeUtc`)
+VALUES
+  (1000, 1000, 'Site1', 'AzureRM', '127.0.0.1', '127.0.0.1', '127.0.0.1', 'Local', 1, 1, 0, 'Online', UTC_TIMESTAMP());
+INSERT IGNORE INTO `cwbradeza_ResellerConfiguredDataCenter` (`ResellerConfiguredDataCenterId`, `ResellerID`, `DataCenterCode`) VALUES
+  (1000, 1, 'dc10');

@@ -33,8 +33,13 @@ Public Class Request
         r.Query = target.Query
         If r.Header("Expect").Equals("100-continue", StringComparison.OrdinalIgnoreCase) Then
             Dim go = Encoding.ASCII.GetBytes("HTTP/1.1 100 Continue" & vbCrLf & vbCrLf)
-            stream.Write(go, 0, go.Length)
-            stream.Flush()
+            ' When the client has already sent (part of) the body, the read buffer is not empty and
+            ' the buffered stream refuses the write; the client needs no 100 Continue then.
+            Try
+                stream.Write(go, 0, go.Length)
+                stream.Flush()
+            Catch ex As NotSupportedException
+            End Try
         End If
         Dim body As New MemoryStream()
         If r.Header("Transfer-Encoding").Equals("chunked", StringComparison.OrdinalIgnoreCase) Then

@@ -29,6 +29,7 @@ Module Program
         Handlers("login.microsoftonline.com") = New LoginMicrosoftOnline()
         Handlers("api.twilio.com") = twilio
         Handlers("_messages") = twilio
+        Handlers("authorizenet") = New AuthorizeNet()
         SmtpMail.Start(2525, "stubs/.mail")
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()

@@ -337,7 +337,7 @@ Namespace Controllers
                       Where t.PartnerId = PartnerId And
                       t.PAMRequestId = RequestId
                       Select t, t.PAMRequestEvents).FirstOrDefault
-                Dim CheckRequest As Boolean = False
+                Dim CheckRequest As Boolean = True
                 If PAMRequest IsNot Nothing Then
                     Select Case requestEventType
                         Case Helpers.PAM.RequestEventTypes.VerifiedEmail
@@ -353,7 +353,6 @@ Namespace Controllers
                         Case Helpers.PAM.RequestEventTypes.AccountCreated, _
                             Helpers.PAM.RequestEventTypes.Activated, _
                             Helpers.PAM.RequestEventTypes.Revoke, _
-                            Helpers.PAM.RequestEventTypes.VerifiedEmail, _
                             Helpers.PAM.RequestEventTypes.Approved, _
                             Helpers.PAM.RequestEventTypes.Denied, _
                             Helpers.PAM.RequestEventTypes.Cancelled
@@ -371,11 +370,11 @@ Namespace Controllers
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "RequestorEmail is required."))
                 End If
 
-                If Not EventInfo.RequestorEmail.Equals(PAMRequest.t.RequestorEmail, StringComparison.OrdinalIgnoreCase) AndAlso requestEventType = Helpers.PAM.RequestEventTypes.VerifiedEmail Then
+                If requestEventType = Helpers.PAM.RequestEventTypes.VerifiedEmail AndAlso Not EventInfo.RequestorEmail.Equals(PAMRequest.t.RequestorEmail, StringComparison.OrdinalIgnoreCase) Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "RequestorEmail does not match the email on file."))
                 End If
 
-                If Not Helpers.PAM.GenerateSHA512String(EventInfo.RequestorEmail).Equals(PAMRequest.t.RequestorEmail) Then
+                If requestEventType = Helpers.PAM.RequestEventTypes.VerifiedEmail AndAlso Not Helpers.PAM.GenerateSHA512String(EventInfo.RequestorEmail).Equals(Helpers.PAM.GenerateSHA512String(PAMRequest.t.RequestorEmail)) Then
 
                     If requestEventType = Helpers.PAM.RequestEventTypes.VerifiedEmail Then
                         Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "RequestHash not valid for request."))
@@ -385,11 +384,11 @@ Namespace Controllers
                 'create notifications about the pending PAM request
                 'peak requestor role
                 Dim RequestorRoleId As Integer
-                Dim DR As RoleDAL = db.RolesDAL.AsNoTracking.Where(Function(f) f.roleName = "BradeZaPAMRequestor").SingleOrDefault
+                Dim DR As CustomAuthenticationRole = db.CustomAuthenticationRoles.AsNoTracking.Where(Function(f) f.RoleName = "BradeZaPAMRequestor").SingleOrDefault
                 If DR Is Nothing Then
                     Throw New WebApi.ApplicationError("An unexpected error has occurred. An action is required to resolve the issue. If the problem persists please contact your administrator.", True)
                 Else
-                    RequestorRoleId = DR.roleId
+                    RequestorRoleId = DR.CustomAuthenticationRoleId
                 End If
 
                 Dim PAMRequestEventDR = New PAMRequestEvent
@@ -417,7 +416,7 @@ Namespace Controllers
                         'RequestorEmail has been verified notify PAM admin of the new PAM request
                         Try
                             Dim ToList As New List(Of String)
-                            For Each NA In People.Notifications.GetNotificationsByEventTypeIdAndRoleId(MasterPartner, 3, RequestorRoleId)
+                            For Each NA In People.Notifications.GetNotificationsByEventTypeIdAndRoleId(PartnerId, 3, RequestorRoleId)
                                 If NA.Emails IsNot Nothing Then
                                     For Each e In NA.Emails
                                         If Not (ToList.Contains(e.Trim, StringComparer.OrdinalIgnoreCase)) Then
@@ -503,7 +502,7 @@ Namespace Controllers
                 End Select
                 Select Case requestEventType
                     Case Helpers.PAM.RequestEventTypes.Approved
-                        If PAMRequest.t.PAMRequestEvents.OrderBy(Function(f) f.PAMRequestEventId).Last.EventTypeId = Helpers.PAM.RequestEventTypes.Pending Then
+                        If PAMRequest.PAMRequestEvents.OrderBy(Function(f) f.PAMRequestEventId).Last.EventTypeId = Helpers.PAM.RequestEventTypes.Pending Then
                             PAMRequestEventDR.EventTypeId = Helpers.PAM.RequestEventTypes.AccountCreated
                             'create the user account
                             Dim u As IdentityUser
@@ -517,13 +516,13 @@ Namespace Controllers
                             Dim i = 0
                             Dim DuplicateEmail As Boolean
                             Do
-                                Select Case db.Connection.State
+                                Select Case db.Database.Connection.State
                                     Case ConnectionState.Closed, ConnectionState.Broken
-                                        db.Connection.Open()
+                                        db.Database.Connection.Open()
                                 End Select
                                 DuplicateEmail = False
                                 If u IsNot Nothing Then
-                                    If db.Users.Where(Function(f) f.Email = u.Email).Any Then
+                                    If db.AspNetUsers.Where(Function(f) f.Email = u.Email).Any Then
                                         DuplicateEmail = True
                                         'assume the domain name and check to see if it exists.  If so auto increment the user name until it does not exist.
                                         Select Case PAMRequest.t.RequestTypeId
@@ -566,8 +565,8 @@ Namespace Controllers
                                                     End Try
                                                 Case "AADDS"
                                                     Try
-                                                        Dim AAD = New AzureAuthenticate()
-                                                        Dim token = AAD.getAccessToken(AzureAuthenticate.AzureScope.Graph, DC.DataCenterCode)
+                                                        Dim AAD = New Helpers.AzureAuthenticate()
+                                                        Dim token = AAD.getAccessToken(Helpers.AzureAuthenticate.AzureScope.Graph, DC.DataCenterCode)
 
                                                         Dim AzureRM = New AzureRM()
 
@@ -621,12 +620,13 @@ Namespace Controllers
 
                             PAMRequestEventDR.Username = u.UserName
                         Else
-                            Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "The state of the PAM request is not valid. Current state is: " & PAMRequest.t.PAMRequestEvents.OrderBy(Function(f) f.PAMRequestEventId).Last.EventTypeId.ToString))
+                            Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "The state of the PAM request is not valid. Current state is: " & PAMRequest.PAMRequestEvents.OrderBy(Function(f) f.PAMRequestEventId).Last.EventTypeId.ToString))
                         End If
                 End Select
-                db.PAMRequestEvents.Add(PAMRequestEventDR)
+                If PAMRequestEventDR.EventTypeId = Helpers.PAM.RequestEventTypes.AccountCreated Then db.PAMRequestEvents.Add(PAMRequestEventDR)
                 db.SaveChanges()
             End Using
+            Return Request.CreateResponse(HttpStatusCode.OK)
         End Function
         <WebApi.ActionFilters.AuthorizationRequiredCustomAuth>
         <WebApi.ActionFilters.AdminRoleAccess>
@@ -718,8 +718,8 @@ Namespace Controllers
                                 End Try
                             Case "AADDS"
                                 Try
-                                    Dim AAD = New AzureAuthenticate()
-                                    Dim token = AAD.getAccessToken(AzureAuthenticate.AzureScope.Graph, DC.DataCenterCode)
+                                    Dim AAD = New Helpers.AzureAuthenticate()
+                                    Dim token = AAD.getAccessToken(Helpers.AzureAuthenticate.AzureScope.Graph, DC.DataCenterCode)
 
                                     Dim AzureRM = New AzureRM()
 
@@ -761,7 +761,7 @@ Namespace Controllers
                 activatedEvent.EventTypeId = Helpers.PAM.RequestEventTypes.Activated
                 activatedEvent.Username = username
                 Dim durationDays = PAMRequest.t.DurationDays
-                Dim activationDateTime = PAMRequest.t.PAMRequestEvents.OrderBy(Function(f) f.PAMRequestEventId).Where(Function(f) f.EventTypeId = Helpers.PAM.RequestEventTypes.Approved).OrderBy(Function(f) f.PAMRequestEventId).Last.EventDateTime
+                Dim activationDateTime = PAMRequest.PAMRequestEvents.OrderBy(Function(f) f.PAMRequestEventId).Where(Function(f) f.EventTypeId = Helpers.PAM.RequestEventTypes.Approved).OrderBy(Function(f) f.PAMRequestEventId).Last.EventDateTime
                 Dim expirationDate = activationDateTime.AddDays(durationDays)
                 Dim remainingTime As TimeSpan = expirationDate.Subtract(DateTime.UtcNow)
                 activatedEvent.EventNotes = "User account " & username & " expires on UTC " & CStr(activationDateTime.AddDays(durationDays)) & " in " & CStr(remainingTime.Days) & " days, " & CStr(remainingTime.Hours) & " hours, " & CStr(remainingTime.Minutes) & " minutes"
@@ -773,6 +773,24 @@ Namespace Controllers
 
                 Return Request.CreateResponse(HttpStatusCode.OK, username)
             End Using
+        End Function
+
+        ''' <summary>
+        ''' The (unsaved) CWMS administrator for an approved request: Name, then the attempt number
+        ''' when given, at the partner's code; the user name is also its e-mail.
+        ''' </summary>
+        Private Function CWMSAdmin(Name As String, LockoutEnabled As Boolean, PartnerId As Integer?, Optional Attempt As Integer = -1) As IdentityUser
+            Dim userName = Name & If(Attempt >= 0, Attempt.ToString, "") & "@" & Utilities.GetPartnerCode(PartnerId.Value).ToLower
+            Return New IdentityUser With {.UserName = userName, .Email = userName, .LockoutEnabled = LockoutEnabled}
+        End Function
+
+        ''' <summary>
+        ''' The (unsaved) data center technician for an approved deployment request; the caller adds
+        ''' the data center's domain to the user name.
+        ''' </summary>
+        Private Function DCAdmin(Name As String, Optional Attempt As Integer = -1) As IdentityUser
+            Dim userName = Name & If(Attempt >= 0, Attempt.ToString, "")
+            Return New IdentityUser With {.UserName = userName, .Email = userName & "@pam.tech", .LockoutEnabled = True}
         End Function
     End Class
 

@@ -25,7 +25,7 @@ Namespace Controllers
 
             ' The data center is validated before any database work, so an unknown one yields 404
             ' instead of an empty list.
-            If Not isValidPartnerDataCenter(PartnerId, DataCenter) Then
+            If Not Validators.Partner.isValidPartnerDataCenter(PartnerId, DataCenter) Then
                 Throw New Web.Http.HttpResponseException(Request.CreateErrorResponse(Net.HttpStatusCode.NotFound, "The supplied data center is not valid."))
             End If
 

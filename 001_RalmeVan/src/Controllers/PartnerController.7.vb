@@ -202,6 +202,7 @@ Namespace Controllers
                     Dim newUser As New IdentityUser
                     Dim IdentityContext As New IdentityDbContext
                     Dim UserManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdentityContext))
+                    UserManager.UserValidator = New UserValidator(Of IdentityUser)(UserManager) With {.AllowOnlyAlphanumericUserNames = False, .RequireUniqueEmail = True}
                     newUser.UserName = newPartner.CWMSUsername
                     newUser.LockoutEnabled = True
                     ' The username is also stored as the email.

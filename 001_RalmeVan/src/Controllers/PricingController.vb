@@ -29,7 +29,7 @@ Namespace Controllers
                 ' not all of them.
                 Dim res = _context.DataCenterLocations.AsNoTracking.Where(Function(t) t.ShowInPricingCalculator = ShowInPricingCalculator And t.HypervisorType.Equals("Azure", StringComparison.InvariantCultureIgnoreCase)).ToList
                 Dim Result As New List(Of Models.Pricing.location)
-                For Each loc In res
+                For Each loc As Data.DataCenterLocation In res
                     Dim item As New Models.Pricing.location
                     item.properties = New Models.Pricing.locationProperties
                     item.name = loc.LocationDisplay
@@ -69,7 +69,7 @@ Namespace Controllers
             Using _context As New Data.ReportsContext
                 Dim res = _context.DataCenterLocations.AsNoTracking.Where(Function(t) t.ShowInPricingCalculator = ShowInPricingCalculator And t.HypervisorType.Equals("GCE", StringComparison.InvariantCultureIgnoreCase)).ToList
                 Dim Result As New List(Of Models.Pricing.location)
-                For Each loc In res
+                For Each loc As Data.DataCenterLocation In res
                     Dim item As New Models.Pricing.location
                     item.properties = New Models.Pricing.locationProperties
                     item.name = loc.LocationDisplay

@@ -90,10 +90,10 @@ Namespace Controllers
                 Return response
             End If
 
-            Dim DataCenter As DirectoryType = DataCenterCode.GetDirectoryTypeFromDataCenterCode
+            Dim DataCenter As DirectoryType = Helpers.DataCenter.GetDirectoryType(DataCenterCode)
 
             'Disable lync
-            If DataCenter = DirectoryType.LocalActiveDirectory Then
+            If DataCenter = DirectoryType.ActiveDirectory Then
                 ' Every branch in this block returns, so the cloud steps below run only for
                 ' directory types other than LocalActiveDirectory.
                 Dim tTechnician = Await UsersHelper.GetRemoteTechnicianRecord(Username)
@@ -116,7 +116,7 @@ Namespace Controllers
 
             Dim AzureAuth As AzureAuthenticate
             Try
-                AzureAuth = New AzureAuthenticate(Utilities.GetDirectoryTypeDomainName(DataCenter.ToString), AzureAuthenticate.AuthApplication.Azure)
+                AzureAuth = New AzureAuthenticate(Utilities.GetDirectoryTypeDomainName(DataCenterCode), AzureAuthenticate.AuthApplication.Azure)
             Catch ex As Exception
                 Return Request.CreateErrorResponse(HttpStatusCode.BadRequest, ex.Message)
             End Try
@@ -125,7 +125,7 @@ Namespace Controllers
             ' first; either failure returns its exception message as a 400.
             Dim AzureGraph As AzureRM
             Try
-                AzureGraph = New AzureRM(Utilities.GetDirectoryTypeDomainName(DataCenter.ToString), AzureAuthenticate.AuthApplication.AzureRM, AzureAuth:=AzureAuth)
+                AzureGraph = New AzureRM(Utilities.GetDirectoryTypeDomainName(DataCenterCode), AzureAuthenticate.AuthApplication.AzureRM, AzureAuth:=AzureAuth)
             Catch ex As Exception
                 Return Request.CreateErrorResponse(HttpStatusCode.BadRequest, ex.Message)
             End Try
@@ -140,26 +140,26 @@ Namespace Controllers
 
             ' The client code from the cloud user record selects which manager service and auth
             ' token are used.
-            Dim ImportSoapClient = QuadaRixWS.CWManager(jUser.ClientCode)
+            Dim ImportSoapClient = QuadaRixWS.CWManager(jUser.CompanyName)
             Dim FirstInitialLastName As String
             ' A failed name lookup is swallowed, so it never stops the disable.
             Try
-                FirstInitialLastName = Await ImportSoapClient.GetADUserFirstNameInitialLastName(QuadaRixWS.GetAuthToken(jUser.ClientCode), Username)
+                FirstInitialLastName = Await ImportSoapClient.GetADUserFirstNameInitialLastName(QuadaRixWS.GetAuthToken(jUser.CompanyName), Username)
             Catch ex As Exception
 
             End Try
 
-            Dim tClient = DatabaseHelper.GetClient(jUser.ClientCode)
+            Dim tClient = DatabaseHelper.GetClient(jUser.CompanyName)
             ' Queued only for existing C3 clients that are not C3-disabled; an unknown client code
             ' skips this step.
             If tClient IsNot Nothing AndAlso tClient.C3Client AndAlso tClient.C3Disabled = False Then
-                cwWorkflows.DisableC3CloudUserAccountQueue(jUser.UserPrincipalName, jUser.ClientCode, Request.GetLogId, APIUsername:=Utilities.GetAPIUsername(Request))
+                cwWorkflows.DisableC3CloudUserAccountQueue(jUser.UserPrincipalName, jUser.CompanyName, Request.GetLogId, APIUsername:=Utilities.GetAPIUsername(Request))
             End If
 
             Dim result = Await AzureGraph.DisableUserCloud(Username)
             ' The audit row is written for both success and failure, before the response is
             ' chosen.
-            Await DatabaseHelper.InsertAPIRequestAudit(RalmeVan.Data.AuditType.DisableCloudUserAccount, Request.GetAPIUser.GroupKeyType, False, result.Success, jUser.UserPrincipalName, Utilities.GetAPIUsername(Request), Request.GetLogId, Nothing, jUser.ClientCode, HttpContext.Current.Request.UserHostAddress, Nothing, Nothing)
+            Await DatabaseHelper.InsertAPIRequestAudit(RalmeVan.Data.AuditType.DisableCloudUserAccount, Request.GetAPIUser.GroupKeyType, False, result.Success, jUser.UserPrincipalName, Utilities.GetAPIUsername(Request), Request.GetLogId, Nothing, jUser.CompanyName, HttpContext.Current.Request.UserHostAddress, Nothing, Nothing)
 
             If result.Success Then
                 Return Request.CreateResponse(Net.HttpStatusCode.OK, "Success")

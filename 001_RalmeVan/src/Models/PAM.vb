@@ -52,6 +52,9 @@ Public Class PAM
         <Required>
         Public Property EventByIP As String
         Public Property ApprovalURL As String
+        Public Property RequestorEmail As String
+        Public Property EventNotes As String
+        Public Property AccountPassword As String
     End Class
     Public Class RequestEvent
         Inherits RequestEventInfo

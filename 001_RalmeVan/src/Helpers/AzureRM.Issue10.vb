@@ -1,0 +1,99 @@
+Imports System.IO
+Imports System.Net
+Imports Newtonsoft.Json
+Imports RalmeVan.Models
+
+Namespace Helpers
+''' <summary>
+''' Issue 10's piece: the Microsoft Graph user and group calls that PAMController (with a Graph
+''' access token) and UtilitiesController (with a data center's domain) make.
+''' </summary>
+Partial Public Class AzureRM
+
+    Private Const graphV1 As String = "https://graph.microsoft.com/v1.0/"
+    Private boundToken As String
+
+    Public Sub New()
+    End Sub
+
+    ''' <summary>
+    ''' Bound to the tenant of the data center with this domain, through AzureAuth's token.
+    ''' </summary>
+    Public Sub New(Domain As String, Application As AzureAuthenticate.AuthApplication, Optional AzureAuth As AzureAuthenticate = Nothing)
+        If AzureAuth Is Nothing Then AzureAuth = New AzureAuthenticate(Domain, Application)
+        boundToken = AzureAuth.AccessToken
+    End Sub
+
+    Private Async Function Graph(Method As String, Path As String, Token As String, Optional Body As Object = Nothing) As Task(Of String)
+        Dim request As HttpWebRequest = WebRequest.Create(graphV1 & Path)
+        request.Method = Method
+        request.ContentType = "application/json"
+        request.Headers.Add("Authorization", "Bearer " & Token)
+        If Body IsNot Nothing Then
+            Using writer As New StreamWriter(Await request.GetRequestStreamAsync())
+                writer.Write(JsonConvert.SerializeObject(Body))
+            End Using
+        End If
+        Using response = Await request.GetResponseAsync(), reader As New StreamReader(response.GetResponseStream())
+            Return reader.ReadToEnd()
+        End Using
+    End Function
+
+    Public Async Function GetGroup(Token As String, DisplayName As String) As Task(Of CWAzureRM.Groups)
+        Return JsonConvert.DeserializeObject(Of CWAzureRM.Groups)(Await Graph("GET", "groups?$filter=displayName+eq+'" & Uri.EscapeDataString(DisplayName) & "'", Token))
+    End Function
+
+    ''' <summary>
+    ''' Nothing when the directory has no such user.
+    ''' </summary>
+    Public Async Function GetUser(Token As String, UserPrincipalName As String) As Task(Of CWAzureRM.GraphUser)
+        Try
+            Return JsonConvert.DeserializeObject(Of CWAzureRM.GraphUser)(Await Graph("GET", "users/" & Uri.EscapeDataString(UserPrincipalName), Token))
+        Catch ex As WebException When TryCast(ex.Response, HttpWebResponse) IsNot Nothing AndAlso CType(ex.Response, HttpWebResponse).StatusCode = HttpStatusCode.NotFound
+            Return Nothing
+        End Try
+    End Function
+
+    Public Async Function GetUser(UserPrincipalName As String, IncludeDisabled As Boolean, Optional APIRequestResponseLogID As Integer = 0) As Task(Of CWAzureRM.GraphUser)
+        Dim user = Await GetUser(boundToken, UserPrincipalName)
+        If user Is Nothing OrElse Not (IncludeDisabled Or user.accountEnabled) Then Throw New Exception("The user " & UserPrincipalName & " was not found.")
+        Return user
+    End Function
+
+    ''' <summary>
+    ''' Makes an enabled user and returns its object id.
+    ''' </summary>
+    Public Async Function CreateUser(Token As String, MailNickname As String, UserPrincipalName As String, Password As String) As Task(Of String)
+        Dim body = New With {.accountEnabled = True, .displayName = MailNickname, .mailNickname = MailNickname, .userPrincipalName = UserPrincipalName,
+                             .passwordProfile = New With {.forceChangePasswordNextSignIn = False, .password = Password}}
+        Return JsonConvert.DeserializeObject(Of CWAzureRM.GraphUser)(Await Graph("POST", "users", Token, body)).id
+    End Function
+
+    ''' <summary>
+    ''' Sets a new password and enables the account.
+    ''' </summary>
+    Public Async Function UpdateUser(Token As String, UserPrincipalName As String, Password As String, Optional ForceChangePassword As Boolean = False) As Task
+        Await Graph("PATCH", "users/" & Uri.EscapeDataString(UserPrincipalName), Token,
+                    New With {.accountEnabled = True, .passwordProfile = New With {.forceChangePasswordNextSignIn = ForceChangePassword, .password = Password}})
+    End Function
+
+    Public Async Function AddMemberToGroup(Token As String, GroupId As String, MemberId As String) As Task
+        Await Graph("POST", "groups/" & GroupId & "/members/$ref", Token, New Dictionary(Of String, String) From {{"@odata.id", graphV1 & "directoryObjects/" & MemberId}})
+    End Function
+
+    Public Class DisableUserResult
+        Public Property Success As Boolean
+    End Class
+
+    Public Async Function DisableUserCloud(UserPrincipalName As String) As Task(Of DisableUserResult)
+        Try
+            Await Graph("PATCH", "users/" & Uri.EscapeDataString(UserPrincipalName), boundToken, New With {.accountEnabled = False})
+            Return New DisableUserResult With {.Success = True}
+        Catch ex As Exception
+            GlobalExceptionLogger.LogManual(ex)
+            Return New DisableUserResult With {.Success = False}
+        End Try
+    End Function
+
+End Class
+End Namespace
