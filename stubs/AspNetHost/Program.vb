@@ -93,13 +93,14 @@ Public Class WorkerRequest
     Public ReadOnly Done As New ManualResetEvent(False)
     Public ReadOnly Result As New HostResponse()
     Public ReadOnly Output As New MemoryStream()
-    Private ReadOnly _method, _path, _query, _remote As String
+    Private ReadOnly _method, _path, _rawPath, _query, _remote As String
     Private ReadOnly _headers As New List(Of KeyValuePair(Of String, String))
     Private ReadOnly _body As Byte()
 
     Public Sub New(method As String, path As String, query As String, headers As String(), body As Byte(), remote As String)
-        MyBase.New(path.TrimStart("/"c), query, TextWriter.Null)
-        _method = method : _path = path : _query = query : _body = body : _remote = remote
+        MyBase.New(Uri.UnescapeDataString(path).TrimStart("/"c), query, TextWriter.Null)
+        ' The path reaches ASP.NET decoded; the raw URL keeps it as it was sent.
+        _method = method : _path = Uri.UnescapeDataString(path) : _rawPath = path : _query = query : _body = body : _remote = remote
         For Each h In headers
             _headers.Add(New KeyValuePair(Of String, String)(h.Substring(0, h.IndexOf(":"c)), h.Substring(h.IndexOf(":"c) + 1)))
         Next
@@ -114,7 +115,7 @@ Public Class WorkerRequest
     End Function
 
     Public Overrides Function GetRawUrl() As String
-        Return If(_query = "", _path, _path & "?" & _query)
+        Return If(_query = "", _rawPath, _rawPath & "?" & _query)
     End Function
 
     Public Overrides Function GetQueryString() As String

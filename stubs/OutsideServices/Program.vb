@@ -31,6 +31,7 @@ Module Program
         Handlers("api.twilio.com") = twilio
         Handlers("_messages") = twilio
         Handlers("billing-api.example") = New CimBilling()
+        Handlers("authorizenet") = New AuthorizeNet()
         SmtpMail.Start(2525, "stubs/.mail")
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()
