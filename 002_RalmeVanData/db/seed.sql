@@ -226,12 +226,6 @@ VALUES
 
 -- issue 9: a distributor API user i9distributor / RalmeVan-Api-2024! (APIKey 9d15d1b7e8f04c2a9b3e6f7a8c9d0e19,
 -- distributor 900) and the distributor's metadata item i9dist/k/color, for MetaDataDictionary/Distributor.
--- issue 10
--- API users (password RalmeVan-Api-2024!, the hash above): rvadmin10 (Admin; custom role
--- AdminRemoteTechnician with child WriteAccess), rvdistributor10 (Distributor of distributor 1000,
--- which may make sub-partners), rvpam10 (PartnerAPIUser of rvm with the custom role
--- GlobalPAMRequestor); pam.admin@example.com, a management user of rvm holding BradeZaPAMRequestor,
--- is told of pending PAM requests. Pricing locations and prices, and one telemetry row of demo.user.
 INSERT IGNORE INTO `AspNetUsers`
   (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
    `LockoutEndDateUtc`, `LockoutEnabled`, `AccessFailedCount`, `UserName`)
@@ -317,6 +311,17 @@ VALUES
 INSERT IGNORE INTO `CustomAuthenticationRoles` (`CustomAuthenticationRoleId`, `RoleName`) VALUES (1100, 'Reports');
 INSERT IGNORE INTO `CustomAuthenticationChildRoles` (`CustomAuthenticationChildRoleId`, `CustomAuthenticationRoleId`, `RoleName`) VALUES
   (1100, 1100, 'View Reports');
+
+-- issue 10
+-- API users (password RalmeVan-Api-2024!, the hash above): rvadmin10 (Admin; custom role
+-- AdminRemoteTechnician with child WriteAccess), rvdistributor10 (Distributor of distributor 1000,
+-- which may make sub-partners), rvpam10 (PartnerAPIUser of rvm with the custom role
+-- GlobalPAMRequestor); pam.admin@example.com, a management user of rvm holding BradeZaPAMRequestor,
+-- is told of pending PAM requests. Pricing locations and prices, and one telemetry row of demo.user.
+INSERT IGNORE INTO `AspNetUsers`
+  (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
+   `LockoutEndDateUtc`, `LockoutEnabled`, `AccessFailedCount`, `UserName`)
+VALUES
   ('10000000-0000-4000-8000-000000001001', 'rvadmin10@example.com', 0, 'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',
    '10000000-0000-4000-8000-00000000a001', 0, 0, NULL, 1, 0, 'rvadmin10'),
   ('10000000-0000-4000-8000-000000001002', 'rvdistributor10@example.com', 0, 'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',

@@ -39,47 +39,12 @@ Partial Public Class AzureRM
         End Using
     End Function
 
-    Public Async Function GetGroup(Token As String, DisplayName As String) As Task(Of CWAzureRM.Groups)
-        Return JsonConvert.DeserializeObject(Of CWAzureRM.Groups)(Await Graph("GET", "groups?$filter=displayName+eq+'" & Uri.EscapeDataString(DisplayName) & "'", Token))
-    End Function
-
-    ''' <summary>
-    ''' Nothing when the directory has no such user.
-    ''' </summary>
-    Public Async Function GetUser(Token As String, UserPrincipalName As String) As Task(Of CWAzureRM.GraphUser)
-        Try
-            Return JsonConvert.DeserializeObject(Of CWAzureRM.GraphUser)(Await Graph("GET", "users/" & Uri.EscapeDataString(UserPrincipalName), Token))
-        Catch ex As WebException When TryCast(ex.Response, HttpWebResponse) IsNot Nothing AndAlso CType(ex.Response, HttpWebResponse).StatusCode = HttpStatusCode.NotFound
-            Return Nothing
-        End Try
-    End Function
-
     Public Async Function GetUser(UserPrincipalName As String, IncludeDisabled As Boolean, Optional APIRequestResponseLogID As Integer = 0) As Task(Of CWAzureRM.GraphUser)
         Dim user = Await GetUser(boundToken, UserPrincipalName)
         If user Is Nothing OrElse Not (IncludeDisabled Or user.accountEnabled) Then Throw New Exception("The user " & UserPrincipalName & " was not found.")
         Return user
     End Function
 
-    ''' <summary>
-    ''' Makes an enabled user and returns its object id.
-    ''' </summary>
-    Public Async Function CreateUser(Token As String, MailNickname As String, UserPrincipalName As String, Password As String) As Task(Of String)
-        Dim body = New With {.accountEnabled = True, .displayName = MailNickname, .mailNickname = MailNickname, .userPrincipalName = UserPrincipalName,
-                             .passwordProfile = New With {.forceChangePasswordNextSignIn = False, .password = Password}}
-        Return JsonConvert.DeserializeObject(Of CWAzureRM.GraphUser)(Await Graph("POST", "users", Token, body)).id
-    End Function
-
-    ''' <summary>
-    ''' Sets a new password and enables the account.
-    ''' </summary>
-    Public Async Function UpdateUser(Token As String, UserPrincipalName As String, Password As String, Optional ForceChangePassword As Boolean = False) As Task
-        Await Graph("PATCH", "users/" & Uri.EscapeDataString(UserPrincipalName), Token,
-                    New With {.accountEnabled = True, .passwordProfile = New With {.forceChangePasswordNextSignIn = ForceChangePassword, .password = Password}})
-    End Function
-
-    Public Async Function AddMemberToGroup(Token As String, GroupId As String, MemberId As String) As Task
-        Await Graph("POST", "groups/" & GroupId & "/members/$ref", Token, New Dictionary(Of String, String) From {{"@odata.id", graphV1 & "directoryObjects/" & MemberId}})
-    End Function
 
     Public Class DisableUserResult
         Public Property Success As Boolean
