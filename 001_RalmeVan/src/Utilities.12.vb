@@ -108,7 +108,7 @@ Partial Public Class Utilities
             ' This inserts action ids 1 to 8 except 7, which gives seven Pending rows.
             For status = 1 To 8
                 If Not status = 7 Then
-                    Dim newApplicationServiceProvisioningStatus As New ApplicationServiceProvisioningStatus
+                    Dim newApplicationServiceProvisioningStatus As New Data.ApplicationServiceProvisioningStatus
                     newApplicationServiceProvisioningStatus.ApplicationServiceId = ApplicationServiceId
                     newApplicationServiceProvisioningStatus.ProvisioningStatusActionId = status
                     newApplicationServiceProvisioningStatus.Status = "Pending"

@@ -118,6 +118,41 @@ Partial Public Class Utilities
     End Sub
 
     ''' <summary>
+    ''' Records one usage snapshot of the client's users plus one row per installed client
+    ''' application. Any failure is logged and not rethrown.
+    ''' </summary>
+    Public Shared Sub CreateClientEntityCountRecord(clientId As Integer, companyCode As String, dataCenter As String)
+        Try
+            Using db As New RalmeVanDbContext
+                Dim users = db.dradario_ClientUsers.AsNoTracking.Where(Function(t) t.ClientID = clientId And t.Deleted = 0).ToList
+                Dim entcount As New Data.EntityCount With {.ClientId = clientId, .ActiveUsers = users.Count,
+                    .PowerUsers = users.Where(Function(u) u.CWPowerUser = 1).Count, .MobileDriveUsers = users.Where(Function(u) u.CloudDrive = 1).Count,
+                    .ReportDate = Date.UtcNow.ToShortDateString}
+                entcount.StandardUsers = entcount.ActiveUsers - entcount.PowerUsers
+                db.EntityCounts.Add(entcount)
+                db.SaveChanges()
+                For Each app In db.dradario_ClientApplicationVersions.AsNoTracking.Where(Function(t) t.ClientID = clientId And t.ApplicationUnInstalled = 0).ToList
+                    db.EntityCountsApplications.Add(New EntityCountsApplication With {.EntityCountId = entcount.EntityCountId, .ApplicationId = app.ApplicationID,
+                        .AssociatedApplicationId = app.AssociatedClientAppID.GetValueOrDefault, .ClientApplicationId = app.id, .TotalUsers = GetSubscriptionCount(app.id, clientId)})
+                Next
+                db.SaveChanges()
+            End Using
+        Catch ex As Exception
+            GlobalExceptionLogger.LogManual(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The data center's deployed QuadaRix API version (current: the released one); Nothing when
+    ''' the data center is unknown.
+    ''' </summary>
+    Private Shared Function GetQuadaRixAPIVersionForDataCenter(db As RalmeVanDbContext, dataCenter As String, current As Boolean) As String
+        Dim dc = db.dradario_DataCenters.AsNoTracking.FirstOrDefault(Function(t) t.DataCenterCode = dataCenter)
+        If dc Is Nothing Then Return Nothing
+        Return If(current, dc.CurrentQuadaRixAPIVersion, dc.DeployedQuadaRixAPIVersion)
+    End Function
+
+    ''' <summary>
     ''' Counts the client's non-deleted users who have this client application on their desktop.
     ''' </summary>
     Private Shared Function GetSubscriptionCount(ClientApplicationId As Integer, clientId As Integer) As Integer
@@ -129,7 +164,7 @@ Partial Public Class Utilities
                      Where t.ClientApplicationID = ClientApplicationId _
                         AndAlso tUser.Deleted = 0 _
                         AndAlso tUser.ClientID = clientId _
-                        AndAlso t.IsOnDesktop = 1.ToNullable()).Count
+                        AndAlso t.IsOnDesktop = 1).Count
 
             Return x
         End Using
@@ -148,9 +183,9 @@ Partial Public Class Utilities
             ' one client.
             If resellerClients.Count Then
                 If resellerClients.Single.AccountCreated.ToBoolean = 0 Then Return True
-                If resellerClients.Single.PendingUpdate.ToBoolean = 1 Then Return True
-                If resellerClients.Single.PendingDelete.ToBoolean = 1 Then Return True
-                If resellerClients.Single.NewClientType.ToBoolean = 1 Then Return True
+                If resellerClients.Single.PendingUpdate.ToBoolean Then Return True
+                If resellerClients.Single.PendingDelete.ToBoolean Then Return True
+                If resellerClients.Single.NewClientType.ToBoolean Then Return True
             Else
                 ' Single throws when the code matches neither a client nor exactly one
                 ' service.
@@ -173,3 +208,16 @@ Partial Public Class Utilities
     End Class
 
 End Class
+
+''' <summary>
+''' Conversions for the nullable integer flags of the database rows.
+''' </summary>
+Public Module NullableFlagExtensions
+    ''' <summary>
+    ''' Nothing and 0 give False, any other value True.
+    ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
+    Public Function ToBoolean(value As Integer?) As Boolean
+        Return value.GetValueOrDefault <> 0
+    End Function
+End Module

@@ -161,8 +161,8 @@ Partial Public Class Utilities
                         Next
                     End If
 
-                    Dim ActivityHistoryRecordAddUser As New ActivityHistoryRecord
-                    ActivityHistoryRecordAddUser.ActivityType = ActivityHistoryRecord.ActivityTypes.CreateUser
+                    Dim ActivityHistoryRecordAddUser As New ActivityHistories.ActivityHistoryRecord
+                    ActivityHistoryRecordAddUser.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.CreateUser
                     ActivityHistoryRecordAddUser.PartnerID = PartnerId
                     ActivityHistoryRecordAddUser.ClientID = ClientId
                     ActivityHistoryRecordAddUser.UserID = newUser.ID

@@ -109,6 +109,10 @@ Public Class RalmeVanDbContext
     Public Overridable Property ZuoraSubscriptions() As DbSet(Of ZuoraSubscription)
     Public Overridable Property dradario_Reseller() As DbSet(Of dradario_Reseller)
     Public Overridable Property DatacentersAPIKEYs() As DbSet(Of DatacentersAPIKEY)
+    Public Overridable Property dradario_Departments() As DbSet(Of dradario_Departments)
+    Public Overridable Property dradario_ResellerOffers() As DbSet(Of dradario_ResellerOffers)
+    Public Overridable Property dradario_ResellerStateTaxes() As DbSet(Of dradario_ResellerStateTaxes)
+    Public Overridable Property dradario_ResellerCityTaxes() As DbSet(Of dradario_ResellerCityTaxes)
     ''' <summary>
     ''' Wraps the ListClients function import. The name passed to ExecuteFunction and each parameter
     ''' name must match the import in the model, or execution fails at run time.

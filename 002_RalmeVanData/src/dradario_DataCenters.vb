@@ -57,6 +57,7 @@ Public Class dradario_DataCenters
     ''' </summary>
     Public Property QuadaRixStatus As Nullable(Of Integer)
     Public Property CwAutomationServiceStatus As Nullable(Of Integer)
+    Public Property ClassRef As String
     ''' <summary>
     ''' Overridable lets Entity Framework substitute a lazy-loading proxy. The initializer gives a
     ''' new entity an empty, non-null set, so schedules can be added without a null check.

@@ -99,6 +99,14 @@ Partial Public Class dradario_ResellerClients
     Public Property NetAppFiles As Nullable(Of Boolean)
     Public Property CloudInsightsTenantId As String
     Public Property CustomEmailFromAddress As String
+    Public Property ResellerStateTaxID As Nullable(Of Integer)
+    Public Property TaxImposed As Nullable(Of Boolean)
+    Public Property CanHavePackages As Nullable(Of Boolean)
+    Public Property EmailSupportRedirect As String
+    Public Property SubscriptionDiscountRate As Nullable(Of Decimal)
+    Public Property FeatureLevel As Nullable(Of Integer)
+    Public Property RestrictCompanyToIPAddresses As Nullable(Of Boolean)
+    Public Property ApplicationAudit As Nullable(Of Boolean)
 
     ''' <summary>
     ''' Overridable lets Entity Framework override this navigation property in a proxy for lazy

@@ -67,6 +67,37 @@ Public Class CloudWorkspaceClientDetail
     Public Property DataServerPath As String
     Public Property DataServer As String
 
+    Public Property ClientID As Integer
+    Public Property Active As Boolean?
+    Public Property CreatedDate As DateTime?
+    Public Property Address As List(Of ClientSite)
+    Public Property CanHavePackages As Boolean?
+    Public Property CWMWebServer As String
+    Public Property CWMGSVPNServer As String
+    Public Property EmailSupportRedirect As String
+    Public Property GroupsClass As String
+    Public Property ResellerTaxImposed As String
+    Public Property ResellerTaxImposedID As Integer?
+    Public Property ResellerTaxImposedAndCities As String
+    Public Property SubscriptionDiscountRate As Decimal
+    Public Property FeatureLevel As Integer?
+    Public Property RestrictCompanyToIPAddresses As Boolean?
+    Public Property ApplicationAudit As Boolean?
+    Public Property IncludeSubscribedAppServices As Boolean
+
+End Class
+
+''' <summary>
+''' One of the client's sites: the i-th entries of its comma-separated city and state lists.
+''' </summary>
+Public Class ClientSite
+    Public Property Address As String
+    Public Property City As String
+    Public Property State As String
+    Public Property Zip As String
+    Public Property Country As String
+    Public Property Phone As String
+    Public Property TaxImposed As Boolean?
 End Class
 
 End Namespace

@@ -330,7 +330,7 @@ Namespace Controllers
                                 Continue For
                             End If
 
-                            Dim subPartnerID = GetPartnerId(scode)
+                            Dim subPartnerID = Utilities.GetPartnerId(scode)
                             Dim appid = app.id
 
                             Dim hide As New Data.SubPartnerAssignedApplication
@@ -435,7 +435,7 @@ Namespace Controllers
                                 Continue For
                             End If
 
-                            Dim subPartnerID = GetPartnerId(scode)
+                            Dim subPartnerID = Utilities.GetPartnerId(scode)
 
                             Dim hide As New Data.SubPartnerAssignedApplication
                             hide.ApplicationID = ApplicationId

@@ -1,5 +1,10 @@
 Imports RalmeVan.ApplicationServices
 Imports RalmeVan.Validators
+Imports RalmeVan.Validators.ApplicationService
+Imports RalmeVan.Validators.Client
+Imports RalmeVan.Validators.Partner
+Imports RalmeVan.ActivityHistories
+Imports RalmeVan.Utilities
 Imports RalmeVan.Data
 Imports RalmeVan.WebApi.ActionFilters
 Imports System.Net
@@ -481,8 +486,8 @@ Namespace Controllers
 				Next
 
 				'Create the activity history for the new application service creation.
-				Dim tNewAppActivity As New ActivityHistoryRecord
-				tNewAppActivity.ActivityType = ActivityHistoryRecord.ActivityTypes.CreateApplicationService
+				Dim tNewAppActivity As New ActivityHistories.ActivityHistoryRecord
+				tNewAppActivity.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.CreateApplicationService
 				tNewAppActivity.PartnerID = partnerId
 				tNewAppActivity.ApplicationServiceId = tAppService.ApplicationServiceId
 				WriteActivityHistory(tNewAppActivity)

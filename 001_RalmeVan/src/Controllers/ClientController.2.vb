@@ -3,7 +3,9 @@ Imports RalmeVan.authServices
 Imports RalmeVan.Data
 Imports RalmeVan.Helpers.Client
 Imports RalmeVan.Helpers.ClientTypes
-Imports RalmeVan.Validators
+Imports RalmeVan.Validators.Client
+Imports RalmeVan.Validators.User
+Imports RalmeVan.Utilities
 Imports System.Net
 Imports System.Web.Http
 Imports System.Web.Http.Description
@@ -38,7 +40,7 @@ Namespace Controllers
             ' CloudWorkspace clients are refused because they are updated through their own PUT
             ' route.
             Dim companyClientType = GetClientType(CompanyCode)
-            If companyClientType = ClientType.CloudWorkspace Then
+            If companyClientType = ClientTypes.ClientType.CloudWorkspace Then
                 Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("Please use CloudWorkspace PUT for updating this client."))
             End If
 
@@ -254,7 +256,7 @@ Namespace Controllers
 
                     Dim mfaClients As New List(Of MFAUser)
 
-                    For Each user In mfaUsers
+                    For Each user As dradario_ClientUsers In mfaUsers
                         mfaClients.Add(New MFAUser With {.Enabled = Client.MFAEnabled, .Username = user.UserName})
                     Next
 

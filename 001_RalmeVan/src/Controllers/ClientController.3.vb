@@ -220,7 +220,7 @@ Namespace Controllers
 
                         ' Validate Groups
                         For Each oASGroup In oAppService.Groups
-                            If NewCloudWorkspaceClient.Groups.Find(Function(x) x.GroupName = oASGroup.Name) Is Nothing = True Then
+                            If NewCloudWorkspaceClient.Groups.Find(Function(x) x.Name = oASGroup.GroupName) Is Nothing = True Then
                                 Return Request.CreateResponse(System.Net.HttpStatusCode.BadRequest, New HttpError("The requested application service group is not valid."))
                             End If
                         Next

@@ -7,6 +7,7 @@ Imports RalmeVan.ActiveDirectoryAPI
 Imports RalmeVan.Clients
 Imports RalmeVan.Data
 Imports RalmeVan.Helpers
+Imports RalmeVan.Helpers.Client
 Imports System.Net.Http
 Imports RalmeVan.WebApi
 Imports System.Security.Principal

@@ -172,7 +172,7 @@ Partial Public Class ClientController
                     Dim ApplicationUsers = (From t In context.dradario_ClientUserApplications
                                             Where t.ClientApplicationID = ClientApplicationId And t.BradeZavisionFailed = 1)
 
-                    For Each user In ApplicationUsers
+                    For Each user As dradario_ClientUserApplications In ApplicationUsers
                         user.BradeZavisionFailed = 0
                     Next
 

@@ -48,8 +48,9 @@ Partial Public Class ClientController
         Using db As New RalmeVanDbContext
             'get accounts 'belonging' to this partner
             Dim Query = From c In db.dradario_ResellerClients
-                        Where c.ResellerID = partnerid And c.ClientType <= ClientType.CloudWorkspace
-                        Select c.CompanyCode
+                        Join cc In db.CompanyCodes On c.ClientCode Equals cc.CompanyCode1
+                        Where c.ResellerID = partnerid And cc.ClientType <= CInt(ClientTypes.ClientType.CloudWorkspace)
+                        Select c.ClientCode
 
             ' ToList runs the query fully before the awaited per-company calls, which then run one
             ' at a time.

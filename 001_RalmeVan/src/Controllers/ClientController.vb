@@ -123,17 +123,16 @@ Namespace Controllers
                         End If
 
                         ' Every application service user must also appear in the client's user
-                        ' list, matched by LoginIdentifier.
+                        ' list, matched by UserName.
                         For Each userServiceMember In appService.Users
-                            If Client.Users.Find(Function(cl) cl.LoginIdentifier = userServiceMember.LoginIdentifier) Is Nothing Then
+                            If Client.Users.Find(Function(cl) cl.UserName = userServiceMember.UserName) Is Nothing Then
                                 Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("The requested application service user is not valid."))
                             End If
                         Next
 
                         For Each applicationGroup In appService.Groups
-                            ' A group matches only when both its Name and its SecurityGroup flag
-                            ' agree with a group in the client's list.
-                            If Client.Groups.Find(Function(grp) grp.Name = applicationGroup.Name And grp.SecurityGroup = applicationGroup.SecurityGroup) Is Nothing Then
+                            ' A group matches when its name agrees with a group in the client's list.
+                            If Client.Groups.Find(Function(grp) grp.Name = applicationGroup.GroupName) Is Nothing Then
                                 Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("The requested application service group is not valid."))
                             End If
                         Next
@@ -225,7 +224,7 @@ Namespace Controllers
                     ' MFA must be set on each user before PostUsers runs, because that call
                     ' receives the modified list.
                     If Client.MFAEnabled Then
-                        For Each user In Client.Users
+                        For Each user As newUser In Client.Users
                             user.MFAEnabled = True
                         Next
                     End If

@@ -398,4 +398,23 @@ Public Class ApplicationService
     End Function
 
 End Class
+''' <summary>
+''' Provisioning states of an application service, as stored in its company code row (the values
+''' of States.State).
+''' </summary>
+Public Class Enums
+    Public Enum ProvisioningStatus
+        FailedDelete = -2
+        FailedAdd = -1
+        ProcessingAdd = 0
+        PendingAdd = 100
+        PendingUpdate = 103
+        PendingDelete = 104
+        ProcessingUpdate = 105
+        FailedUpdate = 106
+        ProcessingDelete = 107
+        Available = 200
+        Deleted = 300
+    End Enum
+End Class
 End Namespace

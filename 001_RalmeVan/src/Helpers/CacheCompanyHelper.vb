@@ -87,6 +87,15 @@ ByVal length As Integer) As Byte()
         ' Convert the encrypted stream to a printable string.
         Return Convert.ToBase64String(ms.ToArray)
     End Function
+    ''' <summary>
+    ''' A stored client attribute in plain text: decrypted when it was stored encrypted, else as
+    ''' stored.
+    ''' </summary>
+    Public Shared Function ReturnAttributeFromList(ByVal attribute As String) As String
+        Using helper As New encryptionHelper
+            Return helper.DecryptData(attribute)
+        End Using
+    End Function
     Public Function DecryptData(ByVal encryptedtext As String) As String
         Try
             ' Convert the encrypted text string to a byte array. 

@@ -1,4 +1,5 @@
 Imports Dapper
+Imports System.Data.Entity
 Imports System.ServiceModel
 Imports System.Web.Http
 Imports RalmeVan.QuadaRix
@@ -137,6 +138,75 @@ Public Class Client
 
         Return subscribedAppServices
 
+    End Function
+
+    ''' <summary>
+    ''' The client with this company code, from its reseller client, company code, partner, client
+    ''' type and data center rows. With includeSubscribedAppServices the codes of the application
+    ''' services it subscribes to are listed too. Single throws when the code matches no client.
+    ''' </summary>
+    Public Shared Function GetClient(CompanyCode As String, includeSubscribedAppServices As Boolean) As Clients.Client
+        Return FillClient(New Clients.Client, CompanyCode, includeSubscribedAppServices)
+    End Function
+
+    ''' <summary>
+    ''' GetClient plus the Cloud Workspace settings and the data center's addresses.
+    ''' </summary>
+    Public Shared Function GetCloudWorkspaceClient(CompanyCode As String, includeSubscribedAppServices As Boolean) As CloudWorkspaceClient
+        Return FillClient(New CloudWorkspaceClient, CompanyCode, includeSubscribedAppServices)
+    End Function
+
+    Private Shared Function FillClient(Of T As Clients.Client)(c As T, CompanyCode As String, includeSubscribedAppServices As Boolean) As T
+        Using db As New RalmeVanDbContext
+            Dim q = (From tClient In db.dradario_ResellerClients.AsNoTracking
+                     Join tCompany In db.CompanyCodes.AsNoTracking On tCompany.CompanyCode1 Equals tClient.ClientCode
+                     Join tPartner In db.dradario_Reseller.AsNoTracking On tClient.ResellerID Equals tPartner.ID
+                     Where tClient.ClientCode = CompanyCode Select tClient, tCompany, tPartner).Single
+            Dim r = q.tClient
+            Dim dc = db.dradario_DataCenters.AsNoTracking.FirstOrDefault(Function(d) d.DataCenterCode = r.DataCenter)
+            Dim clientTypeId As Integer = q.tCompany.ClientType.GetValueOrDefault
+            Dim status = GetClientStatus(CType(q.tCompany.State.GetValueOrDefault, States.State), r.PendingDelete.GetValueOrDefault = 1)
+            c.CompanyCode = r.ClientCode.ToLower : c.CompanyName = r.CompanyName : c.Address1 = r.Address1 : c.Address2 = r.Address2
+            c.City = r.City : c.State = r.State : c.Zip = r.Zip : c.Country = r.Country : c.Phone = r.Phone : c.Website = r.Website
+            c.LoginIdentifier = r.ClientLoginIdentifier : c.CreatedBy = r.CreatedBy : c.PrimaryAccountManager = r.PrimaryAccountManager
+            c.DataCenter = r.DataCenter : c.PartnerInternalCustomerNumber = r.PartnerInternalCustomerNumber
+            c.UserDataStorage = r.UserDataStorage.GetValueOrDefault : c.forcePasswordComplexity = r.ForcePasswordComplexity.GetValueOrDefault = 1
+            c.MFAEnabled = r.MFAEnabled.GetValueOrDefault : c.MaxUserQuota = r.MaxUserQuota
+            c.Status = status.Key : c.StatusDetail = status.Value : c.StateId = q.tCompany.State
+            c.PendingUpdate = r.PendingUpdate.GetValueOrDefault = 1 : c.PendingDelete = r.PendingDelete.GetValueOrDefault = 1 : c.Deleted = r.Deleted.GetValueOrDefault = 1
+            c.CreatedDateTime = r.CreatedDateTime.GetValueOrDefault : c.UpdatedBy = r.ModifiedBy : c.UpdatedDateTime = r.ModifiedDateTime
+            c.DeletedBy = r.DeletedBy : c.DeletedDateTime = r.DeletedDateTime
+            c.ClientType = db.ClientTypes.AsNoTracking.Where(Function(ct) ct.ClientTypeId = clientTypeId).Select(Function(ct) ct.ClientTypeDescription).FirstOrDefault
+            c.TotalUsers = db.dradario_ClientUsers.Count(Function(u) u.ClientID = r.ID And u.Deleted = 0)
+            c.PartnerCode = q.tPartner.ResellerCode : c.PartnerName = q.tPartner.CompanyName
+            c.HasApplicationServices = AppServiceEnabled(r.ClientCode)
+            If includeSubscribedAppServices Then c.ApplicationServices = GetSubscribedAppServices(r.ClientCode)
+            c.Demo = r.Demo.GetValueOrDefault : c.CloudInsightsTenantId = r.CloudInsightsTenantId
+            If dc IsNot Nothing Then
+                c.ResourceAllocationType = dc.ResourceAllocationType : c.Hypervisor = dc.HyperVisor : c.DataCenterDescription = dc.Location
+                c.DeploymentOnline = DataCenter.isDataCenterOnline(dc.DataCenterCode)
+                c.DirectoryType = DataCenter.GetDirectoryType(dc.DataCenterCode).ToString
+            End If
+            Dim cw = TryCast(c, CloudWorkspaceClient)
+            If cw IsNot Nothing Then
+                cw.DisablePrintingAccess = r.DisablePrintingAccess.GetValueOrDefault = 1 : cw.EnableTaskManager = r.EnableTaskManager.GetValueOrDefault = 1
+                cw.RemoteAppAccessEnabled = r.RemoteAppAccessEnabled.GetValueOrDefault : cw.AppLockerEnabled = r.AppLockerEnabled.GetValueOrDefault
+                cw.MigrationModeEndsUTC = r.MigrationModeEnd : cw.FileAuditLogging = r.FileAuditLogging.GetValueOrDefault
+                cw.AzureFileServices = r.AzureFileServices.GetValueOrDefault : cw.NetAppFiles = r.NetAppFiles.GetValueOrDefault
+                cw.NetAppFilesStorageSize = r.NetAppFilesStorageSize : cw.NetAppFilesStorageType = r.NetAppFilesStorageType
+                cw.FTPUsername = r.ClientCode.ToLower
+                Using enc As New encryptionHelper
+                    cw.FTPPassword = enc.DecryptData(r.ftpPassword)
+                End Using
+                If dc IsNot Nothing Then
+                    cw.FTPServer = dc.FTPServerAddress : cw.RDPGatewayAddress = dc.SecureGatewayAddress
+                    cw.ServerConnectionAddress = dc.ServerConnectionDomain
+                    cw.h5PortalAddress = If(String.IsNullOrWhiteSpace(q.tPartner.CustomH5portal), dc.DefaultH5PortalAddress, q.tPartner.CustomH5portal)
+                    cw.RemoteAppURL = dc.RemoteAppWebAddress & "/" & r.ClientCode.ToLower
+                End If
+            End If
+            Return c
+        End Using
     End Function
 
     Public Shared Function GetClientType(companyCode As String) As ClientTypes.ClientType
@@ -295,7 +365,7 @@ Public Class Client
 
             Dim clientId = (From t In bradeZaDbContext.dradario_ResellerClients
                              Where t.ClientCode.Equals(CompanyCode, StringComparison.CurrentCultureIgnoreCase)
-                             Select t.ID).AsNoTracking.Single
+                             Select t.ID).Single
 
             Return clientId
 
@@ -490,10 +560,10 @@ Public Class Client
             Join tCompany In bradeZaDbContext.CompanyCodes
             On tCompany.CompanyCode1 Equals t.ClientCode
             Join tClientType In bradeZaDbContext.ClientTypes
-            On tClientType.ClientType Equals tCompany.ClientType
-            Join tReseller In bradeZaDbContext.dradario_Resellers
+            On tClientType.ClientTypeId Equals CInt(tCompany.ClientType)
+            Join tReseller In bradeZaDbContext.dradario_Reseller
             On t.ResellerID Equals tReseller.ID
-            Where t.ClientCode.Equals(CompanyCode, StringComparison.InvariantCultureIgnoreCase) And tClientType.ClientType = 1
+            Where t.ClientCode.Equals(CompanyCode, StringComparison.InvariantCultureIgnoreCase) And tClientType.ClientTypeId = 1
             Select t, tCompany, tClientType, tReseller).AsNoTracking.Single
 
             Dim client As dradario_ResellerClients = q.t
@@ -503,14 +573,14 @@ Public Class Client
 
             Dim department As dradario_Departments = (From t In bradeZaDbContext.dradario_Departments
                                                     Where t.ResellerID = client.ResellerID
-                                                    Select t).AsNoTracking.Single()
+                                                    Select t).AsNoTracking.SingleOrDefault()
 
-            Dim _dataCenters As DataCenter = (From t In bradeZaDbContext.DataCenters
-                                                    Where t.Datacenter = clientCompanyCode.DataCenter
+            Dim _dataCenters As dradario_DataCenters = (From t In bradeZaDbContext.dradario_DataCenters
+                                                    Where t.DataCenterCode = clientCompanyCode.DataCenter
                                                     Select t).AsNoTracking.Single()
 
             classRef = _dataCenters.ClassRef
-            serverProvider = _dataCenters.IaasProvider
+            serverProvider = _dataCenters.HyperVisor
 
             Dim mspServer As String = Nothing
             Dim mspServerGatewayServer As String = Nothing
@@ -519,10 +589,10 @@ Public Class Client
                                                   Where t.ResellerID = reseller.ID
                                                   Select t).AsNoTracking.SingleOrDefault
 
-            ' Web and gateway server are chosen together. When the reseller has no web server set,
-            ' both default hosts are used, even if a gateway server is set. When it has one, the
-            ' gateway value is taken as stored, including Nothing.
-            If resellerOffers.CWMWebServer Is Nothing Then
+            ' Web and gateway server are chosen together. When the reseller has no offers row or no
+            ' web server set, both default hosts are used, even if a gateway server is set. When it
+            ' has one, the gateway value is taken as stored, including Nothing.
+            If resellerOffers Is Nothing OrElse resellerOffers.CWMWebServer Is Nothing Then
 
                 mspServer = "web.example"
                 mspServerGatewayServer = "vpn.example"
@@ -536,19 +606,19 @@ Public Class Client
 
             Dim resellerStatetax = (From t In bradeZaDbContext.dradario_ResellerStateTaxes
                                         Where t.ID = client.ResellerStateTaxID
-                                        Select t.Description).AsNoTracking.Single
+                                        Select t.Description).AsNoTracking.SingleOrDefault
 
             Dim resellerCityTaxes As List(Of String) = (From t In bradeZaDbContext.dradario_ResellerCityTaxes
                                                             Where t.ResellerStateProvinceTaxID = client.ResellerStateTaxID
                                                             Select t.City).AsNoTracking.ToList
 
-            ' Single requires the state tax to have exactly one city row joined to it; with none
-            ' or several it throws.
+            ' A client without a state tax gets Nothing here; several city rows joined to its state
+            ' tax make SingleOrDefault throw.
             Dim resellerStateCityCombinedTax As String = (From t In bradeZaDbContext.dradario_ResellerStateTaxes
                                                          Join tCityTaxes In bradeZaDbContext.dradario_ResellerCityTaxes
                                                         On tCityTaxes.ResellerStateProvinceTaxID Equals t.ID
                                                         Where t.ID = client.ResellerStateTaxID
-                                                        Select t.Description & " - " & tCityTaxes.City).AsNoTracking.Single
+                                                        Select t.Description & " - " & tCityTaxes.City).AsNoTracking.SingleOrDefault
 
             Dim clientSitesDTOs As New List(Of ClientSite)
 
@@ -597,29 +667,32 @@ Public Class Client
             Dim clientDetailClientDTO As CloudWorkspaceClientDetail = New CloudWorkspaceClientDetail With {.Active = clientCompanyCode.Active,
                                                                                                            .Address = clientSitesDTOs,
                                                                                                            .CanHavePackages = client.CanHavePackages,
-                                                                                                           .CloudWorkspaceResellerName = reseller.ResellerName,
+                                                                                                           .PartnerName = reseller.CompanyName,
                                                                                                            .CompanyCode = CompanyCode,
                                                                                                            .CreatedDate = clientCompanyCode.CreatedDate,
                                                                                                            .ClientID = client.ID,
-                                                                                                           .ClientName = client.CompanyName,
+                                                                                                           .CompanyName = client.CompanyName,
                                                                                                            .CWMWebServer = mspServer,
                                                                                                            .CWMGSVPNServer = mspServerGatewayServer,
                                                                                                            .DataCenter = clientCompanyCode.DataCenter,
                                                                                                            .EmailSupportRedirect = encryptionHelper.ReturnAttributeFromList(client.EmailSupportRedirect),
                                                                                                            .GroupsClass = classRef,
-                                                                                                           .MultiFactorAuthentication = client.MultiFactorAuthentication,
-                                                                                                           .RegistrationDate = client.registrationDate,
-                                                                                                           .ServerProvider = serverProvider,
+                                                                                                           .MFAEnabled = client.MFAEnabled.GetValueOrDefault,
+                                                                                                           .CreatedDateTime = client.CreatedDateTime.GetValueOrDefault,
+                                                                                                           .Hypervisor = serverProvider,
                                                                                                            .ResellerTaxImposed = resellerStatetax & " - " & String.Join(", ", resellerCityTaxes),
                                                                                                            .ResellerTaxImposedID = client.ResellerStateTaxID,
                                                                                                            .ResellerTaxImposedAndCities = resellerStateCityCombinedTax,
                                                                                                            .SubscriptionDiscountRate = If(client.SubscriptionDiscountRate, 0),
                                                                                                            .FeatureLevel = client.FeatureLevel,
-                                                                                                           .ClientType = clientType.ClientType,
+                                                                                                           .ClientType = clientType.ClientTypeDescription,
                                                                                                            .RestrictCompanyToIPAddresses = client.RestrictCompanyToIPAddresses,
                                                                                                            .ApplicationAudit = client.ApplicationAudit,
                                                                                                            .IncludeSubscribedAppServices = includeSubscribedAppServices}
 
+            ' The client's own settings, as GET CloudWorkspace/{CompanyCode} gives them, complete the
+            ' detail.
+            FillClient(clientDetailClientDTO, CompanyCode, includeSubscribedAppServices)
             Return clientDetailClientDTO
 
         End Using

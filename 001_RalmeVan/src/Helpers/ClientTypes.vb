@@ -2,15 +2,20 @@ Imports System.ComponentModel
 Namespace Helpers
 Public Class ClientTypes
     ''' <summary>
-    ''' Codes skip 2 and 5; casting those integers gives no named member.
+    ''' Reseller (2) and DomainManagement (5) are older stored types that GetClientType reports as
+    ''' CloudWorkspace and NoServices.
     ''' </summary>
     Public Enum ClientType
         <Description("Cloud Workspace")>
         CloudWorkspace = 1
+        <Description("Reseller")>
+        Reseller = 2
         <Description("App Service Provider")>
         ApplicationServiceProvider = 3
         <Description("No Services")>
         NoServices = 4
+        <Description("Domain Management")>
+        DomainManagement = 5
         <Description("Infrastructure")>
         Infrastructure = 6
     End Enum
