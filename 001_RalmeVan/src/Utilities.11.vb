@@ -28,6 +28,10 @@ Partial Public Class Utilities
         If Applications IsNot Nothing Then
             ' The client id is resolved once and used for every application in the list.
             Dim clientId = GetClientId(CompanyCode)
+            ' A new client's request names its users without the login identifier that their stored
+            ' user names end with (as PostCWUsers and PostCWGroups add it); an existing client's
+            ' names are the stored ones.
+            Dim loginIdentifier As String = If(NewClient, GetClientLoginIdentifier(CompanyCode), "")
 
             Using db As New RalmeVanDbContext()
                 For Each oApp In Applications
@@ -139,7 +143,7 @@ Partial Public Class Utilities
                         ' Unlisted users keep their existing flags.
                         If Found Then
                             If oApp.Users IsNot Nothing Then
-                                Dim foundUser = oApp.Users.Find(Function(x) x.Equals(oUser.UserName, StringComparison.InvariantCultureIgnoreCase))
+                                Dim foundUser = oApp.Users.Find(Function(x) (x & loginIdentifier).Equals(oUser.UserName, StringComparison.InvariantCultureIgnoreCase))
                                 If foundUser IsNot Nothing Then
                                     oUserApp.Single.AddedOrRemoved = 1
                                     oUserApp.Single.IsOnDesktop = 1
@@ -158,7 +162,7 @@ Partial Public Class Utilities
                             dradario_userapp_temp.ClientID = clientId
                             dradario_userapp_temp.InstalledOnDedicatedUserServer = 0
                             If oApp.Users IsNot Nothing Then
-                                Dim foundUser = oApp.Users.Find(Function(x) x.Equals(oUser.UserName, StringComparison.InvariantCultureIgnoreCase))
+                                Dim foundUser = oApp.Users.Find(Function(x) (x & loginIdentifier).Equals(oUser.UserName, StringComparison.InvariantCultureIgnoreCase))
                                 If foundUser IsNot Nothing Then
                                     dradario_userapp_temp.AddedOrRemoved = 1
                                     dradario_userapp_temp.IsOnDesktop = 1
@@ -211,7 +215,7 @@ Partial Public Class Utilities
                                         Dim UserApps = (From tUserApp In db.dradario_ClientUserApplications
                                                         Join tUser In db.dradario_ClientUsers
                                                             On tUserApp.UserID Equals tUser.ID
-                                                        Where (tUser.UserName.Equals(oMember.Name, StringComparison.InvariantCultureIgnoreCase) And tUser.Deleted = 0 And tUserApp.ClientApplicationID = ID)).Single
+                                                        Where (tUser.UserName.Equals(oMember.Name & loginIdentifier, StringComparison.InvariantCultureIgnoreCase) And tUser.Deleted = 0 And tUserApp.ClientApplicationID = ID)).Single
 
                                         ' Only IsOnDesktop is set for group members.
                                         ' AddedOrRemoved and Updated keep whatever the user

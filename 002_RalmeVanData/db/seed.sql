@@ -91,3 +91,63 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
 
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (1, '6f1b2d4e-8a3c-4b5d-9e7f-0a1b2c3d4e5f', '981407bf55c08d4cf58e601c0b9eb50d', 1, 0, UTC_TIMESTAMP(), 'seed');
+
+-- issue 8: data centre dc8 (QuadaRix API 5.4 at the stand-in) with a shared, available provisioning
+-- collection (800) for new Cloud Workspace clients and application services (the tests add the cached
+-- companies, State 1, that these take); catalogue applications 800 and 801; API user apiadmin8 (roles PartnerAPIUser and Admin,
+-- password as apiuser's, API key 8a8d7b2c0e1f4a5b9c3d6e7f8a9b0c18) of master partner rv8 (ID 800, custom
+-- application catalogue: ShowDefaultAppList 0) with sub-partner rv8s (ID 801); dc8 is configured for rvm and rv8.
+INSERT IGNORE INTO `dradario_DataCenters`
+  (`DataCenterId`, `DataCenterCode`, `QuadaRixWebServiceAddress`, `Location`, `Domain`, `ServerConnectionDomain`,
+   `SecureGatewayAddress`, `h5PortalGatewayAddress`, `RemoteAppWebAddress`, `FTPServerAddress`, `ResourceAllocationType`,
+   `HyperVisor`, `DisableProvisioning`, `Status`, `HeartBeatTimeUTC`, `HeartBeatIntervalMin`, `WVDEnabled`,
+   `PAMClientAuthRequired`, `DeployedQuadaRixAPIVersion`)
+VALUES
+  (800, 'dc8', 'https://127.0.0.1:8443/QuadaRix.asmx', 'Local 8', 'dc8.local', 'dc8.local', '127.0.0.1', '127.0.0.1',
+   '127.0.0.1', '127.0.0.1', 'Fixed', 'AzureRM', 0, 'Online', UTC_TIMESTAMP(), 5, 0, 0, '5.4.0.0');
+
+INSERT IGNORE INTO `dradario_Reseller`
+  (`ID`, `CompanyName`, `ResellerCode`, `Address1`, `City`, `State`, `Zip`, `Country`, `Phone`, `Deleted`, `CreatedBy`,
+   `CreatedDateTime`, `PlatformOnly`, `MasterPartner`, `SoftwareOnly`, `DemoPartner`, `ShowDefaultAppList`)
+VALUES
+  (800, 'RalmeVan Partner 8', 'rv8', '8 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0800', 0, 'seed',
+   UTC_TIMESTAMP(), 0, 0, 0, 0, 0),
+  (801, 'RalmeVan Sub Partner 8', 'rv8s', '8 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0801', 0, 'seed',
+   UTC_TIMESTAMP(), 0, 800, 0, 0, 0);
+
+INSERT IGNORE INTO `cwbradeza_ResellerConfiguredDataCenter` (`ResellerConfiguredDataCenterId`, `ResellerID`, `DataCenterCode`) VALUES
+  (800, 1, 'dc8'), (801, 800, 'dc8');
+
+INSERT IGNORE INTO `ProvisioningCollections`
+  (`ProvisioningCollectionId`, `Name`, `DataCenter`, `MinimumCacheLevel`, `Status`, `OperatingSystem`, `Version`, `PartnerId`,
+   `ProvisioningCollectionTypeId`, `CreatedDateTime`)
+VALUES
+  (800, 'Shared 8', 'dc8', 1, 'Available', 'Windows Server 2019', 1, 1, 1, UTC_TIMESTAMP());
+
+INSERT IGNORE INTO `dradario_Applications`
+  (`id`, `Application`, `CreatedBy`, `Subscription`, `Supported`, `SubscriptionOnly`, `VersionInfoNotRequired`,
+   `MultipleVersionsAllowed`, `HideFromPartners`, `AppMustBeAssociated`, `LicenseRequired`, `NoUserDesktopIcon`, `Deleted`,
+   `ResellerID`, `VisibleToAllSubPartners`)
+VALUES
+  (800, 'Issue8 Editor', 'seed', 0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+  (801, 'Issue8 Viewer', 'seed', 0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1);
+
+INSERT IGNORE INTO `AspNetUsers`
+  (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
+   `LockoutEndDateUtc`, `LockoutEnabled`, `AccessFailedCount`, `UserName`)
+VALUES
+  ('6f1b2d4e-8a3c-4b5d-9e7f-0a1b2c3d0800', NULL, 0,
+   'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',
+   '3c2f6a10-5b7e-4d8a-9f01-234567890800', 0, 0, NULL, 1, 0, 'apiadmin8');
+
+INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
+  SELECT '6f1b2d4e-8a3c-4b5d-9e7f-0a1b2c3d0800', `Id` FROM `AspNetRoles` WHERE `Name` IN ('PartnerAPIUser', 'Admin');
+
+INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
+  (800, '6f1b2d4e-8a3c-4b5d-9e7f-0a1b2c3d0800', '8a8d7b2c0e1f4a5b9c3d6e7f8a9b0c18', 800, 0, UTC_TIMESTAMP(), 'seed');
+
+-- issue 8: the provisioning steps that new clients and application services list as Pending
+-- (Utilities.InsertDefaultProvisioningStatuses; clients without services skip 1 and 2).
+INSERT IGNORE INTO `ProvisioningStatusActions` (`ProvisioningStatusActionId`, `Action`) VALUES
+  (1, 'Create Servers'), (2, 'Install Applications'), (3, 'Create Directory'), (4, 'Create Users'),
+  (5, 'Create Groups'), (6, 'Configure Access'), (7, 'Configure Remote Apps'), (8, 'Send Notifications');

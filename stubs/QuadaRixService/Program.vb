@@ -4,7 +4,8 @@
 ' reply built by reflection over the contract's own message types: booleans named *Success* or
 ' *Result true (so CommandSuccessful is true), the strings the request sent echoed back where the
 ' reply has a member of the same name (other strings: the member's name and 1, or 08:00 for a *Time),
-' lists with one item, a token for CWAuthenticateUser.
+' lists with one item, a token for CWAuthenticateUser, and for GetCompanyCode a new code that it
+' registers in the CompanyCode table.
 ' It is not a WCF ServiceHost: Mono cannot host a contract whose Async twins share an Action.
 ' Like a data centre's agent it stamps HeartBeatTimeUTC of the data centres whose
 ' QuadaRixWebServiceAddress points at it, every minute.
@@ -181,11 +182,25 @@ Module Program
         Next
     End Sub
 
+    ' A new company code, registered in the CompanyCode table as the management service does before
+    ' it hands the code out.
+    Function NewCompanyCode() As String
+        Dim code = "q" & Guid.NewGuid().ToString("N").Substring(0, 7)
+        Using cn As New MySqlConnection("server=127.0.0.1;port=3306;database=ralmevan;uid=ralmevan;pwd=ralmevan"),
+              cmd As New MySqlCommand("INSERT INTO CompanyCode (CompanyCode, Active, CreatedDate) VALUES (@code, 0, UTC_TIMESTAMP())", cn)
+            cmd.Parameters.AddWithValue("@code", code)
+            cn.Open()
+            cmd.ExecuteNonQuery()
+        End Using
+        Return code
+    End Function
+
     ' A plausible value of type t for a member named name.
     Function Make(t As Type, name As String, sent As Dictionary(Of String, String), depth As Integer) As Object
         If Nullable.GetUnderlyingType(t) IsNot Nothing Then t = Nullable.GetUnderlyingType(t)
         If t Is GetType(String) Then
             If name.EndsWith("AuthenticateUserResult") Then Return Guid.NewGuid().ToString("N")
+            If name = "GetCompanyCodeResult" Then Return NewCompanyCode()
             If sent.ContainsKey(name) Then Return sent(name)
             If name.ToLower().Contains("error") Then Return Nothing
             If name.EndsWith("Time") Then Return "08:00"

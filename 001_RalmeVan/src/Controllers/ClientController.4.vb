@@ -219,7 +219,7 @@ Namespace Controllers
                 Throw New HttpResponseException(Request.CreateErrorResponse(Net.HttpStatusCode.NotFound, "Applications is only supported for clients with Cloud Workspace services."))
             End If
 
-            Return Helpers.Client.GetApplications(CompanyCode, ClientApplicationId).FirstOrDefault
+            Return Helpers.Client.GetApplications(CompanyCode, ClientApplicationId)?.FirstOrDefault
         End Function
 
         <System.Web.Http.Route("CloudWorkspace/Application/{CompanyCode}")>

@@ -73,7 +73,7 @@ Public Class ApplicationService
                 appServiceApplication.AddedDateTime = tApplicationServiceApplication.AddedDateTime
                 appServiceApplication.ApplicationId = tApplicationServiceApplication.ApplicationID
                 appServiceApplication.Version = tApplicationServiceApplication.ApplicationVersion
-                appServiceApplication.AssociatedApplicationServiceApplicationId = tApplicationServiceApplication.AssociatedApplicationServiceApplicationId
+                appServiceApplication.AssociatedApplicationServiceApplicationId = tApplicationServiceApplication.AssociatedApplicationServiceApplicationId.GetValueOrDefault
                 appServiceApplication.IconOrFolderPath = tApplicationServiceApplication.IconOrFolderPath
                 appServiceApplication.InstallationStatus = tApplicationServiceApplication.InstallationStatus
                 appServiceApplication.InstalledBy = tApplicationServiceApplication.InstalledBy
@@ -85,7 +85,7 @@ Public Class ApplicationService
                                    Where t.id = applicationId).Single
                 ' The catalogue stores this flag as a number, and only the value 1 means multiple
                 ' versions are allowed.
-                appServiceApplication.MultipleVersionsAllowed = IIf(application.MultipleVersionsAllowed = 1, True, False)
+                appServiceApplication.MultipleVersionsAllowed = IIf(application.MultipleVersionsAllowed.GetValueOrDefault = 1, True, False)
                 appServiceApplication.Name = application.Application
                 appServiceApplication.Subscribed = tApplicationServiceApplication.Subscribed
                 appServiceApplication.UnInstalled = tApplicationServiceApplication.UnInstalled
@@ -342,7 +342,7 @@ Public Class ApplicationService
             appServiceApplication.AddedDateTime = tApplicationServiceApplication.AddedDateTime
             appServiceApplication.ApplicationId = tApplicationServiceApplication.ApplicationID
             appServiceApplication.Version = tApplicationServiceApplication.ApplicationVersion
-            appServiceApplication.AssociatedApplicationServiceApplicationId = tApplicationServiceApplication.AssociatedApplicationServiceApplicationId
+            appServiceApplication.AssociatedApplicationServiceApplicationId = tApplicationServiceApplication.AssociatedApplicationServiceApplicationId.GetValueOrDefault
             appServiceApplication.IconOrFolderPath = tApplicationServiceApplication.IconOrFolderPath
             appServiceApplication.InstallationStatus = tApplicationServiceApplication.InstallationStatus
             appServiceApplication.InstalledBy = tApplicationServiceApplication.InstalledBy
@@ -351,7 +351,7 @@ Public Class ApplicationService
             ' Single throws if the catalogue row for this ApplicationID is missing or duplicated.
             Dim application = (From t In db.dradario_Applications.AsNoTracking
                                Where t.id = applicationId).Single
-            appServiceApplication.MultipleVersionsAllowed = IIf(application.MultipleVersionsAllowed = 1, True, False)
+            appServiceApplication.MultipleVersionsAllowed = IIf(application.MultipleVersionsAllowed.GetValueOrDefault = 1, True, False)
             appServiceApplication.Name = application.Application
             appServiceApplication.Subscribed = tApplicationServiceApplication.Subscribed
             appServiceApplication.UnInstalled = tApplicationServiceApplication.UnInstalled
