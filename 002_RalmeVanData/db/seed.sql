@@ -91,3 +91,17 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
 
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (1, '6f1b2d4e-8a3c-4b5d-9e7f-0a1b2c3d4e5f', '981407bf55c08d4cf58e601c0b9eb50d', 1, 0, UTC_TIMESTAMP(), 'seed');
+
+-- issue 13: an API user of partner rvm with the Admin role (same password as apiuser), for the
+-- Admin-only routes (Marketplace, WVD's global administrators).
+INSERT IGNORE INTO `AspNetUsers`
+  (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
+   `LockoutEndDateUtc`, `LockoutEnabled`, `AccessFailedCount`, `UserName`)
+VALUES
+  ('6f1b2d4e-8a3c-4b5d-9e7f-000000001300', NULL, 0,
+   'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',
+   '3c2f6a10-5b7e-4d8a-9f01-000000001300', 0, 0, NULL, 1, 0, 'adminuser');
+INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
+  SELECT '6f1b2d4e-8a3c-4b5d-9e7f-000000001300', `Id` FROM `AspNetRoles` WHERE `Name` = 'Admin';
+INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
+  (1300, '6f1b2d4e-8a3c-4b5d-9e7f-000000001300', 'a13e0c5b7d9f4e21b3c6d8e0f2a4b613', 1, 0, UTC_TIMESTAMP(), 'seed');

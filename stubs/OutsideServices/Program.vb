@@ -29,6 +29,7 @@ Module Program
         Handlers("login.microsoftonline.com") = New LoginMicrosoftOnline()
         Handlers("api.twilio.com") = twilio
         Handlers("_messages") = twilio
+        Handlers("_marketplace") = New MarketplaceApi() : Handlers("marketplaceapi.microsoft.com") = Handlers("_marketplace")
         SmtpMail.Start(2525, "stubs/.mail")
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()
