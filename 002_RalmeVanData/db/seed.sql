@@ -105,3 +105,7 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
   SELECT '6f1b2d4e-8a3c-4b5d-9e7f-000000001300', `Id` FROM `AspNetRoles` WHERE `Name` = 'Admin';
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (1300, '6f1b2d4e-8a3c-4b5d-9e7f-000000001300', 'a13e0c5b7d9f4e21b3c6d8e0f2a4b613', 1, 0, UTC_TIMESTAMP(), 'seed');
+-- issue 13: dc1's default site gets the Azure subscription and resource group that the virtual
+-- desktops (WVDv2) live in, at the Resource Manager stand-in.
+UPDATE `DataCenterSites` SET `SubscriptionId` = '5a1b2c3d-0013-4e5f-8a9b-0c1d2e3f4a13', `ResourceGroup` = 'rg-dc1'
+  WHERE `DataCenterSiteId` = 1 AND `SubscriptionId` IS NULL;

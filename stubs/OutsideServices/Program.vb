@@ -30,6 +30,7 @@ Module Program
         Handlers("api.twilio.com") = twilio
         Handlers("_messages") = twilio
         Handlers("_marketplace") = New MarketplaceApi() : Handlers("marketplaceapi.microsoft.com") = Handlers("_marketplace")
+        Chained.Add(Handlers, "management.azure.com", New ArmDesktopVirtualization())
         SmtpMail.Start(2525, "stubs/.mail")
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()

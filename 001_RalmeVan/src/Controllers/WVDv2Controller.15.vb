@@ -23,7 +23,7 @@ Namespace Controllers
             'Fetch the data from the data source
             Dim wvdHelper As New Helpers.WVDv2
             ' Only sites that support WVD are searched, and names match case-insensitively.
-            Dim site As site = wvdHelper.getWVDSupportedSites(companyCode).Find(Function(f) f.siteName.Equals(siteName, StringComparison.InvariantCultureIgnoreCase))
+            Dim site As site = wvdHelper.getWVDSupportedSites(companyCode).Find(Function(f) f.name.Equals(siteName, StringComparison.InvariantCultureIgnoreCase))
 
             ' Check if site exists or not
             If site Is Nothing Then

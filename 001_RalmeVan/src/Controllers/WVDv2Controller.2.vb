@@ -11,6 +11,8 @@ Imports RalmeVan.WebApi.ActionFilters
 Imports System.Web.Http.Description
 Imports RalmeVan.Models.WVDv2
 Imports RalmeVan.Helpers.WVDv2
+Imports AzureAuthenticate = RalmeVan.Helpers.AzureAuthenticate
+Imports RalmeVan.Utilities
 
 Namespace Controllers
 

@@ -201,7 +201,7 @@ Namespace Helpers
         ''' </summary>
         Public Async Function GetWVDInfo(companyCode As String) As Task(Of Models.WVDv2.tenantInfo)
             Dim tenantInfo As New Models.WVDv2.tenantInfo
-            Dim dataCenterCode = RalmeVan.Helpers.Utilities.GetCompanyDataCenter(companyCode)
+            Dim dataCenterCode = RalmeVan.Utilities.GetCompanyDataCenter(companyCode)
             Dim wvdEnabled As Boolean
 
             Using db = New RalmeVanDbContext

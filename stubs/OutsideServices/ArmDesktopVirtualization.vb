@@ -1,0 +1,105 @@
+' Stands in for Azure Resource Manager, https://management.azure.com, for the paths of the virtual
+' desktops (Helpers/WVDv2*.vb): Microsoft.DesktopVirtualization (workspaces, host pools with their
+' registration tokens, application groups, session hosts, user sessions, ...), the provider's
+' registration, microsoft.insights diagnostic settings and Microsoft.OperationalInsights (Log
+' Analytics workspaces and their query API). A plain store: what is PUT is kept in memory by its
+' resource path, PATCH merges into it, GET returns it (or lists a collection), DELETE removes it with
+' what lies under it. Other paths of the host are left to the other handlers (Chained). Calls need a
+' bearer token from the login.microsoftonline.com stand-in. Tests may call it directly at
+' http://127.0.0.1:8888/management.azure.com/... (e.g. to PUT a session host or a user session).
+Imports Newtonsoft.Json.Linq
+
+Public Class ArmDesktopVirtualization
+    Inherits Handler
+
+    Private Shared ReadOnly Spaces As String() = {"microsoft.desktopvirtualization", "microsoft.operationalinsights", "microsoft.insights"}
+    Private ReadOnly Store As New Concurrent.ConcurrentDictionary(Of String, JObject)
+    Private ReadOnly Registered As New Concurrent.ConcurrentDictionary(Of String, Boolean)
+
+    Public Overrides Function Handle(request As Request) As Response
+        Dim path = request.Path.TrimEnd("/"c)
+        If path.StartsWith("/management.azure.com/") Then path = path.Substring("/management.azure.com".Length)
+        Dim key = path.ToLowerInvariant()
+        Dim at = key.LastIndexOf("/providers/")
+        If at < 0 Then Return Nothing
+        Dim rest = path.Substring(at + 11).Split("/"c)
+        If Not Spaces.Contains(rest(0).ToLowerInvariant()) Then Return Nothing
+        Dim auth = request.Header("Authorization")
+        If Not auth.StartsWith("Bearer ") OrElse Not LoginMicrosoftOnline.Tokens.ContainsKey(auth.Substring(7)) Then
+            Return ArmError(401, "InvalidAuthenticationToken", "The access token is invalid.")
+        End If
+        If rest.Length = 1 OrElse (rest.Length = 2 AndAlso rest(1) = "register") Then ' /subscriptions/{id}/providers/{ns}[/register]
+            If rest.Length = 2 AndAlso request.Method = "POST" Then Registered(key.Substring(0, key.Length - 9)) = True
+            Return Response.Json(200, New JObject From {{"id", path.Replace("/register", "")}, {"namespace", rest(0)},
+                {"registrationState", If(Registered.ContainsKey(key.Replace("/register", "")), "Registered", "NotRegistered")}, {"registrationPolicy", "RegistrationRequired"}})
+        End If
+        If rest.Length >= 3 AndAlso rest(rest.Length - 2) = "api" AndAlso rest.Last() = "query" Then ' Log Analytics query API through Resource Manager
+            Return Response.Json(200, New JObject From {{"tables", New JArray(New JObject From {{"name", "PrimaryResult"},
+                {"columns", New JArray({"TimeGenerated", "UserName", "State", "SessionHostName"}.Select(Function(c) New JObject From {{"name", c}, {"type", If(c = "TimeGenerated", "datetime", "string")}}))},
+                {"rows", New JArray()}})}})
+        End If
+        Dim isItem = rest.Length Mod 2 = 1
+        Dim existing As JObject = Nothing
+        Store.TryGetValue(key, existing)
+        Select Case request.Method
+            Case "GET"
+                If isItem Then Return If(existing Is Nothing, ArmError(404, "ResourceNotFound", $"The Resource '{path}' was not found."), Response.Json(200, existing))
+                Dim children = Store.Where(Function(e) e.Key.StartsWith(key & "/") AndAlso e.Key.Substring(key.Length + 1).IndexOf("/"c) < 0).OrderBy(Function(e) e.Key).Select(Function(e) e.Value)
+                Return Response.Json(200, New JObject From {{"value", New JArray(children)}, {"nextLink", Nothing}})
+            Case "PUT", "PATCH"
+                If Not isItem Then Return Nothing
+                If request.Method = "PATCH" AndAlso existing Is Nothing Then Return ArmError(404, "ResourceNotFound", $"The Resource '{path}' was not found.")
+                Dim body = If(String.IsNullOrWhiteSpace(request.Body), New JObject(), JObject.Parse(request.Body))
+                Dim item = If(request.Method = "PATCH", existing, New JObject())
+                item.Merge(body, New JsonMergeSettings With {.MergeArrayHandling = MergeArrayHandling.Replace})
+                item("id") = path
+                item("name") = If(rest.Length > 3 AndAlso rest(0).ToLowerInvariant() = "microsoft.desktopvirtualization", String.Join("/", rest.Skip(2).Where(Function(s, i) i Mod 2 = 0)), rest.Last())
+                item("type") = String.Join("/", {rest(0)}.Concat(rest.Skip(1).Where(Function(s, i) i Mod 2 = 0)))
+                Dim registration = TryCast(item.SelectToken("properties.registrationInfo"), JObject)
+                If registration IsNot Nothing AndAlso CStr(registration("registrationTokenOperation")) = "Update" Then
+                    registration("token") = "eyJhbGciOiJSUzI1NiJ9." & Convert.ToBase64String(Guid.NewGuid().ToByteArray()).TrimEnd("="c)
+                    If registration("expirationTime") Is Nothing OrElse registration("expirationTime").Type = JTokenType.Null Then registration("expirationTime") = DateTime.UtcNow.AddDays(1)
+                    registration("registrationTokenOperation") = "None"
+                ElseIf registration IsNot Nothing AndAlso CStr(registration("registrationTokenOperation")) = "Delete" Then
+                    item("properties")("registrationInfo") = New JObject From {{"registrationTokenOperation", "None"}}
+                End If
+                Store(key) = item
+                Return Response.Json(If(existing Is Nothing, 201, 200), item)
+            Case "DELETE"
+                For Each k In Store.Keys.Where(Function(s) s = key OrElse s.StartsWith(key & "/")).ToList()
+                    Store.TryRemove(k, Nothing)
+                Next
+                Return New Response With {.Status = If(existing Is Nothing, 204, 200), .Body = ""}
+        End Select
+        Return Nothing
+    End Function
+
+    Private Shared Function ArmError(status As Integer, code As String, message As String) As Response
+        Return Response.Json(status, New JObject From {{"error", New JObject From {{"code", code}, {"message", message}}}})
+    End Function
+End Class
+
+''' <summary>Several handlers for one host: the first that knows the path answers.</summary>
+Public Class Chained
+    Inherits Handler
+
+    Private ReadOnly Parts As Handler()
+
+    Public Sub New(ParamArray parts As Handler())
+        Me.Parts = parts
+    End Sub
+
+    Public Overrides Function Handle(request As Request) As Response
+        For Each part In Parts
+            Dim reply = part.Handle(request)
+            If reply IsNot Nothing Then Return reply
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Registers a handler for a host, after any that the host has already.</summary>
+    Public Shared Sub Add(handlers As Dictionary(Of String, Handler), host As String, handler As Handler)
+        Dim existing As Handler = Nothing
+        handlers(host) = If(handlers.TryGetValue(host, existing), New Chained(existing, handler), handler)
+    End Sub
+End Class
