@@ -1,11 +1,11 @@
 ' Stands in for Azure Resource Manager, https://management.azure.com, for the paths of the virtual
 ' desktops (Helpers/WVDv2*.vb): Microsoft.DesktopVirtualization (workspaces, host pools with their
 ' registration tokens, application groups, session hosts, user sessions, ...), the provider's
-' registration, microsoft.insights diagnostic settings and Microsoft.OperationalInsights (Log
+' registration, role assignments under them, microsoft.insights diagnostic settings and Microsoft.OperationalInsights (Log
 ' Analytics workspaces and their query API). A plain store: what is PUT is kept in memory by its
 ' resource path, PATCH merges into it, GET returns it (or lists a collection), DELETE removes it with
 ' what lies under it. Other paths of the host are left to the other handlers (Chained). Calls need a
-' bearer token from the login.microsoftonline.com stand-in. Tests may call it directly at
+' bearer token from the login.microsoftonline.com stand-in, except when tests call it directly at
 ' http://127.0.0.1:8888/management.azure.com/... (e.g. to PUT a session host or a user session).
 Imports Newtonsoft.Json.Linq
 
@@ -18,14 +18,15 @@ Public Class ArmDesktopVirtualization
 
     Public Overrides Function Handle(request As Request) As Response
         Dim path = request.Path.TrimEnd("/"c)
-        If path.StartsWith("/management.azure.com/") Then path = path.Substring("/management.azure.com".Length)
+        Dim direct = path.StartsWith("/management.azure.com/")
+        If direct Then path = path.Substring("/management.azure.com".Length)
         Dim key = path.ToLowerInvariant()
         Dim at = key.LastIndexOf("/providers/")
         If at < 0 Then Return Nothing
         Dim rest = path.Substring(at + 11).Split("/"c)
-        If Not Spaces.Contains(rest(0).ToLowerInvariant()) Then Return Nothing
+        If Not Spaces.Contains(rest(0).ToLowerInvariant()) AndAlso Not (rest(0).ToLowerInvariant() = "microsoft.authorization" AndAlso key.Contains("/microsoft.desktopvirtualization/")) Then Return Nothing
         Dim auth = request.Header("Authorization")
-        If Not auth.StartsWith("Bearer ") OrElse Not LoginMicrosoftOnline.Tokens.ContainsKey(auth.Substring(7)) Then
+        If Not direct AndAlso (Not auth.StartsWith("Bearer ") OrElse Not LoginMicrosoftOnline.Tokens.ContainsKey(auth.Substring(7))) Then
             Return ArmError(401, "InvalidAuthenticationToken", "The access token is invalid.")
         End If
         If rest.Length = 1 OrElse (rest.Length = 2 AndAlso rest(1) = "register") Then ' /subscriptions/{id}/providers/{ns}[/register]
@@ -45,6 +46,10 @@ Public Class ArmDesktopVirtualization
             Case "GET"
                 If isItem Then Return If(existing Is Nothing, ArmError(404, "ResourceNotFound", $"The Resource '{path}' was not found."), Response.Json(200, existing))
                 Dim children = Store.Where(Function(e) e.Key.StartsWith(key & "/") AndAlso e.Key.Substring(key.Length + 1).IndexOf("/"c) < 0).OrderBy(Function(e) e.Key).Select(Function(e) e.Value)
+                If key.EndsWith("/usersessions") AndAlso rest.Length = 4 Then ' a host pool's user sessions are those of its session hosts
+                    Dim pool = key.Substring(0, key.Length - 13) & "/sessionhosts/"
+                    children = Store.Where(Function(e) e.Key.StartsWith(pool) AndAlso e.Key.Substring(pool.Length).Split("/"c).Length = 3 AndAlso e.Key.Substring(pool.Length).Split("/"c)(1) = "usersessions").OrderBy(Function(e) e.Key).Select(Function(e) e.Value)
+                End If
                 Return Response.Json(200, New JObject From {{"value", New JArray(children)}, {"nextLink", Nothing}})
             Case "PUT", "PATCH"
                 If Not isItem Then Return Nothing
@@ -64,6 +69,10 @@ Public Class ArmDesktopVirtualization
                     item("properties")("registrationInfo") = New JObject From {{"registrationTokenOperation", "None"}}
                 End If
                 Store(key) = item
+                If CStr(item.SelectToken("properties.applicationGroupType")) = "Desktop" AndAlso Not Store.ContainsKey(key & "/desktops/sessiondesktop") Then
+                    Store(key & "/desktops/sessiondesktop") = New JObject From {{"id", path & "/desktops/SessionDesktop"}, {"name", CStr(item("name")) & "/SessionDesktop"},
+                        {"type", "Microsoft.DesktopVirtualization/applicationgroups/desktops"}, {"properties", New JObject From {{"friendlyName", "SessionDesktop"}, {"description", ""}}}}
+                End If
                 Return Response.Json(If(existing Is Nothing, 201, 200), item)
             Case "DELETE"
                 For Each k In Store.Keys.Where(Function(s) s = key OrElse s.StartsWith(key & "/")).ToList()

@@ -31,6 +31,7 @@ Module Program
         Handlers("_messages") = twilio
         Handlers("_marketplace") = New MarketplaceApi() : Handlers("marketplaceapi.microsoft.com") = Handlers("_marketplace")
         Chained.Add(Handlers, "management.azure.com", New ArmDesktopVirtualization())
+        Chained.Add(Handlers, "graph.windows.net", New GraphWvd())
         SmtpMail.Start(2525, "stubs/.mail")
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()

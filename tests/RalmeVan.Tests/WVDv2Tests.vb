@@ -2,10 +2,21 @@ Imports Newtonsoft.Json.Linq
 
 Public Class WVDv2Tests
 
+    Private Const Rg As String = "management.azure.com/subscriptions/5a1b2c3d-0013-4e5f-8a9b-0c1d2e3f4a13/resourceGroups/rg-dc1/providers/Microsoft.DesktopVirtualization/"
+    Private Const Tenant As String = "7d3c5a1e-2b4f-4e6a-9c8d-0f1e2d3c4b5a"
+
     Private Shared Function Name(prefix As String) As String
         Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
     End Function
 
+    ''' <summary>A host pool of rvcl in the Resource Manager stand-in, with its desktop group, one session host and one user session; the pool's route.</summary>
+    Private Shared Function SeedHostPool(hp As String, Optional type As String = "Pooled") As String
+        AdminSignIn.StandIn("PUT", Rg & "hostPools/" & hp, "{""location"":""eastus"",""tags"":{""CompanyCode"":""rvcl""},""properties"":{""friendlyName"":""HP"",""hostPoolType"":""" & type & """,""loadBalancerType"":""BreadthFirst"",""maxSessionLimit"":5}}")
+        AdminSignIn.StandIn("PUT", Rg & $"applicationGroups/{hp}-DAG", $"{{""location"":""eastus"",""properties"":{{""applicationGroupType"":""Desktop"",""hostPoolArmPath"":""/{Rg.Substring(21)}hostPools/{hp}""}}}}")
+        AdminSignIn.StandIn("PUT", Rg & $"hostPools/{hp}/sessionHosts/vm1.rv.local", "{""properties"":{""status"":""Available"",""allowNewSession"":true}}")
+        AdminSignIn.StandIn("PUT", Rg & $"hostPools/{hp}/sessionHosts/vm1.rv.local/userSessions/3", "{""properties"":{""userPrincipalName"":""demo.user@rv.local"",""sessionState"":""Active""}}")
+        Return $"WVDv2/rvcl/sites/Site1/hostpools/{hp}"
+    End Function
     <Fact>
     Public Sub TypeListsCompanyAndSites()
         Dim headers = SignIn.WithToken(SignIn.Token())
@@ -36,6 +47,69 @@ Public Class WVDv2Tests
         Dim table = JObject.Parse(Api.Text(Api.Send("GET", "WVDv2/rvcl/sites/Site1/diagnosticActivities?startDate=2026-01-01&endDate=2026-12-31", headers:=headers)))
         Assert.Equal("TimeGenerated", CStr(table("columns")(0)("name")))
         Assert.Equal(HttpStatusCode.NotFound, Api.Send("GET", "WVDv2/rvcl/sites/NoSite/diagnosticActivities?startDate=2026-01-01&endDate=2026-12-31", headers:=headers).StatusCode)
+    End Sub
+
+    <Fact>
+    Public Sub HostPoolsAreReadChangedManagedGivenATokenAndDeleted()
+        Dim headers = SignIn.WithToken(SignIn.Token())
+        Dim pool = SeedHostPool(Name("hp"))
+        Assert.Equal("HP", CStr(JObject.Parse(Api.Text(Api.Send("GET", pool, headers:=headers)))("properties")("friendlyName")))
+        Assert.Contains(JArray.Parse(Api.Text(Api.Send("GET", "WVDv2/rvcl/hostpools", headers:=headers))), Function(h) pool.EndsWith(CStr(h("name"))))
+        Dim changed = JObject.Parse(Api.Text(Api.Send("PUT", pool, "{""properties"":{""friendlyName"":""HP2"",""loadBalancerType"":""DepthFirst"",""maxSessionLimit"":7}}", headers)))
+        Assert.Equal(7, CInt(changed("properties")("maxSessionLimit")))
+        Assert.Equal(HttpStatusCode.OK, Api.Send("PUT", pool & "/manage", "", headers).StatusCode)
+        Assert.False(String.IsNullOrEmpty(CStr(JObject.Parse(Api.Text(Api.Send("POST", pool & "/registrationtoken", "", headers)))("token"))))
+        Assert.Equal(HttpStatusCode.NoContent, Api.Send("DELETE", pool, headers:=headers).StatusCode)
+        Assert.Equal(HttpStatusCode.NotFound, Api.Send("GET", pool, headers:=headers).StatusCode)
+        Assert.Equal(HttpStatusCode.NotFound, Api.Send("GET", pool & "/usersessions", headers:=headers).StatusCode)
+    End Sub
+
+    <Fact>
+    Public Sub UserSessionsAreListedAndLoggedOffAndMembersComeFromTheDirectory()
+        Dim headers = SignIn.WithToken(SignIn.Token())
+        Dim hp = Name("hp")
+        Dim pool = SeedHostPool(hp, "Personal")
+        Dim sessions = JArray.Parse(Api.Text(Api.Send("GET", pool & "/usersessions", headers:=headers)))
+        Assert.Equal("demo.user@rv.local", CStr(sessions.Single()("userPrincipalName")))
+        Assert.Empty(JArray.Parse(Api.Text(Api.Send("DELETE", pool & "/usersessions", "[""3""]", headers))))
+
+        Dim user = JObject.Parse(AdminSignIn.StandIn("POST", $"graph.windows.net/{Tenant}/users", $"{{""userPrincipalName"":""{hp}@rv.local"",""displayName"":""U""}}"))
+        AdminSignIn.StandIn("PUT", Rg & $"applicationGroups/{hp}-DAG/providers/Microsoft.Authorization/roleAssignments/{Guid.NewGuid()}", $"{{""properties"":{{""roleDefinitionId"":""/providers/Microsoft.Authorization/roleDefinitions/1d18fff3-a72a-46b5-b4a9-0b38a3cd7e63"",""principalId"":""{user("objectId")}""}}}}")
+        Assert.Equal(hp & "@rv.local", CStr(JObject.Parse(Api.Text(Api.Send("GET", pool & "/members", headers:=headers)))("Users").Single()))
+        Dim host = JObject.Parse(Api.Text(Api.Send("PUT", pool & $"/sessionhosts/assigneduser?sessionHostName=vm1.rv.local&assignedUser={hp}@rv.local", "", headers)))
+        Assert.Equal(hp & "@rv.local", CStr(host("properties")("assignedUser")))
+        Assert.Equal(HttpStatusCode.BadRequest, Api.Send("PUT", pool & "/sessionhosts/assigneduser?sessionHostName=vm1.rv.local&assignedUser=other@rv.local", "", headers).StatusCode)
+    End Sub
+
+    <Fact>
+    Public Sub ApplicationGroupsDesktopsAndApplications()
+        Dim headers = SignIn.WithToken(SignIn.Token())
+        Dim hp = Name("hp")
+        Dim pool = SeedHostPool(hp)
+        AdminSignIn.StandIn("PUT", Rg & $"applicationGroups/{hp}-RAG", $"{{""location"":""eastus"",""properties"":{{""applicationGroupType"":""RemoteApp"",""hostPoolArmPath"":""/{Rg.Substring(21)}hostPools/{hp}""}}}}")
+        AdminSignIn.StandIn("PUT", Rg & $"applicationGroups/{hp}-RAG/startMenuItems/calc", "{""properties"":{""friendlyName"":""Calculator"",""filePath"":""calc.exe""}}")
+        Assert.Equal(2, JArray.Parse(Api.Text(Api.Send("GET", pool & "/applicationgroups", headers:=headers))).Count)
+        Assert.Contains(JArray.Parse(Api.Text(Api.Send("GET", "WVDv2/rvcl/applicationgroups", headers:=headers))), Function(g) CStr(g("name")) = hp & "-DAG")
+        Assert.Equal("calc", CStr(JArray.Parse(Api.Text(Api.Send("GET", pool & $"/applicationgroups/{hp}-RAG/startmenuitems", headers:=headers)))(0)("name")).Split("/"c).Last)
+        Dim apps = JArray.Parse(Api.Text(Api.Send("PUT", pool & $"/applicationgroups/{hp}-RAG/applications", "[""calc""]", headers)))
+        Assert.Equal("Calculator", CStr(apps.Single()("properties")("friendlyName")))
+
+        Assert.Equal("SessionDesktop", CStr(JObject.Parse(Api.Text(Api.Send("GET", pool & $"/applicationgroups/{hp}-DAG/sessiondesktop", headers:=headers)))("friendlyName")))
+        Assert.Equal("Desk", CStr(JObject.Parse(Api.Text(Api.Send("PUT", pool & $"/applicationgroups/{hp}-DAG/sessiondesktop", "{""friendlyName"":""Desk""}", headers)))("friendlyName")))
+        Assert.Equal(HttpStatusCode.OK, Api.Send("DELETE", pool & $"/applicationgroups/{hp}-RAG", headers:=headers).StatusCode)
+        Assert.Equal(HttpStatusCode.NotFound, Api.Send("GET", pool & $"/applicationgroups/{hp}-RAG", headers:=headers).StatusCode)
+    End Sub
+
+    <Fact>
+    Public Sub SessionHostsAreListedStoppedFromNewSessionsAndRemoved()
+        Dim headers = SignIn.WithToken(SignIn.Token())
+        Dim pool = SeedHostPool(Name("hp"))
+        Assert.Equal("vm1", CStr(JArray.Parse(Api.Text(Api.Send("GET", pool & "/sessionhosts", headers:=headers))).Single()("properties")("VMName")))
+        Dim hosts = JArray.Parse(Api.Text(Api.Send("PUT", pool & "/sessionhosts/allownewsession?allowNewSession=false", "[""vm1.rv.local""]", headers)))
+        Assert.False(CBool(hosts.Single()("properties")("allowNewSession")))
+        Assert.Equal(HttpStatusCode.OK, Api.Send("PUT", pool & "/sessionhosts/vm1.rv.local/manage", "", headers).StatusCode)
+        Assert.Equal(HttpStatusCode.OK, Api.Send("DELETE", pool & "/sessionhosts/vm1.rv.local?removeFromHostPoolOnly=true", headers:=headers).StatusCode)
+        Assert.Equal(HttpStatusCode.NotFound, Api.Send("GET", pool & "/sessionhosts/vm1.rv.local", headers:=headers).StatusCode)
     End Sub
 
 End Class

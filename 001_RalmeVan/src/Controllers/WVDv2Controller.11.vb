@@ -5,6 +5,8 @@ Imports RalmeVan.authServices
 Imports RalmeVan.Helpers
 Imports RalmeVan.Models.WVDv2
 Imports RalmeVan.Validators
+Imports RalmeVan.Validators.Client
+Imports RalmeVan.Utilities
 Imports RalmeVan.WebApi.ActionFilters
 
 Namespace Controllers

@@ -15,6 +15,8 @@ Imports RalmeVan.Validators
 Imports RalmeVan.QuadaRix
 Imports RalmeVan.ResourceManagment
 Imports RalmeVan.Hypervisors
+Imports ResourcePool = RalmeVan.ResourceManagment.ResourcePool
+Imports LiveScalingSettings = RalmeVan.QuadaRix.LiveScalingSettings
 
 Namespace Controllers
     Partial Public Class WVDv2Controller
@@ -91,7 +93,7 @@ Namespace Controllers
 
             ' The pool is later registered as a resource pool under hostPoolName, so the name must
             ' not match an existing resource pool either. The match ignores case.
-            If resourcePools.Find(Function(f) f.Name.Equals(hostPoolName, StringComparison.InvariantCultureIgnoreCase)) IsNot Nothing Then
+            If resourcePools.Find(Function(f) f.ResourcePoolName.Equals(hostPoolName, StringComparison.InvariantCultureIgnoreCase)) IsNot Nothing Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.Conflict, "The requested host pool name is already in use."))
             End If
 
@@ -116,7 +118,7 @@ Namespace Controllers
             ' case.
             Dim hyperVisorTemplates As List(Of Template) = Hypervisor.GetTemplates(dataCenterID)
             Dim requestedHyperVisorTemplate As Template = hyperVisorTemplates.Find(Function(f)
-                                                                                       Return f.TemplateName.Equals(hostPool.vmTemplate.TemplateName, StringComparison.InvariantCultureIgnoreCase)
+                                                                                       Return f.Name.Equals(hostPool.vmTemplate.TemplateName, StringComparison.InvariantCultureIgnoreCase)
                                                                                    End Function)
 
             If requestedHyperVisorTemplate Is Nothing Then

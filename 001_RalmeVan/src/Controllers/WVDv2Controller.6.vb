@@ -9,6 +9,7 @@ Imports System.Web.Http.Description
 Imports RalmeVan.Helpers
 Imports RalmeVan.Models
 Imports RalmeVan.Models.WVDv2
+Imports AzureAuthenticate = RalmeVan.Helpers.AzureAuthenticate
 Imports RalmeVan.WebApi.ActionFilters
 Imports Newtonsoft.Json
 Imports Swashbuckle

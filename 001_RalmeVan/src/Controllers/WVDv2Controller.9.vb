@@ -38,7 +38,7 @@ Namespace Controllers
 
             ' Site names are matched case-insensitively against the sites supported for this
             ' company.
-            Dim site As site = objWVDv2.getWVDSupportedSites(companyCode).Find(Function(f) f.siteName.Equals(siteName, StringComparison.OrdinalIgnoreCase))
+            Dim site As site = objWVDv2.getWVDSupportedSites(companyCode).Find(Function(f) f.name.Equals(siteName, StringComparison.OrdinalIgnoreCase))
 
             If site Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested site is not found."))
 

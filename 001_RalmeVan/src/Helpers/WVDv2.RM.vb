@@ -102,7 +102,204 @@ Namespace Helpers
         ''' <summary>The company's host pools, formatted; by name when one is given.</summary>
         Public Async Function getHostPools(token As String, companyCode As String, Optional site As site = Nothing, Optional hostPoolName As String = "") As Task(Of List(Of hostpool))
             Dim found = Await companyResources(token, companyCode, site, "hostPools", hostPoolName)
+            If found.Count = 0 AndAlso Not String.IsNullOrEmpty(hostPoolName) Then Return Nothing
             Return Await formatRMHostPoolsAsync(companyCode, token, found.Select(Function(f) f.Value.ToObject(Of rmHostPool)()).ToList(), site)
+        End Function
+
+        Public Async Function postHostPool(token As String, companyCode As String, site As site, hostPoolName As String, hostPool As newHostPool, maxSessionLimit As Integer) As Task(Of hostpool)
+            Dim p = hostPool.properties
+            Dim body As New JObject From {{"location", site.wvdMetadataLocation}, {"tags", New JObject From {{"CompanyCode", companyCode}}},
+                {"properties", JObject.FromObject(New With {p.description, p.friendlyName, p.hostPoolType, p.loadBalancerType, p.personalDesktopAssignmentType, maxSessionLimit, p.validationEnvironment})}}
+            Dim created = Await rmCall(Of rmHostPool)("PUT", token, $"{siteBase(site)}/hostPools/{hostPoolName}", body)
+            If p.diagnosticsEnabled Then Await PutDiagnosticSettings(token, site, created.type, created.name)
+            Return (Await getHostPools(token, companyCode, site, hostPoolName)).First
+        End Function
+
+        Public Async Function deleteHostPool(token As String, companyCode As String, site As site, hostPoolName As String) As Task
+            Await rmCall(Of JObject)("DELETE", token, $"{siteBase(site)}/hostPools/{hostPoolName}?force=true")
+        End Function
+
+        ''' <summary>A new registration token for the host pool (valid a day).</summary>
+        Public Async Function putRegistrationInfo(token As String, site As site, hostPoolName As String) As Task(Of registrationInfo)
+            Dim body As New JObject From {{"properties", New JObject From {{"registrationInfo", JObject.FromObject(New newRegistrationInfo With {.expirationTime = Date.UtcNow.AddDays(1), .registrationTokenOperation = "Update"})}}}}
+            Return (Await rmCall(Of rmHostPool)("PATCH", token, $"{siteBase(site)}/hostPools/{hostPoolName}", body)).properties.registrationInfo
+        End Function
+
+        Public Async Function getUserSessions(token As String, site As site, hostPoolName As String) As Task(Of List(Of userSession))
+            Return formatRMUserSessions(Await rmList(Of rmUserSession)(token, $"{siteBase(site)}/hostPools/{hostPoolName}/userSessions"))
+        End Function
+
+        Public Async Function deleteRMUserSession(token As String, site As site, hostPoolName As String, sessionHostName As String, sessionId As Integer) As Task
+            Await rmCall(Of JObject)("DELETE", token, $"{siteBase(site)}/hostPools/{hostPoolName}/sessionHosts/{sessionHostName}/userSessions/{sessionId}?force=true")
+        End Function
+
+        Public Async Function deleteSessionHost(token As String, companyCode As String, site As site, hostPoolName As String, sessionHostName As String) As Task
+            Await rmCall(Of JObject)("DELETE", token, $"{siteBase(site)}/hostPools/{hostPoolName}/sessionHosts/{sessionHostName}?force=true")
+        End Function
+
+        Public Async Function deregisterSessionHost(token As String, companyCode As String, site As site, hostPool As hostpool, sessionHost As sessionHost) As Task
+            Await deleteSessionHost(token, companyCode, site, hostPool.name, sessionHost.name)
+        End Function
+
+        ''' <summary>The company's application groups (of its host pools), with their members when a Graph token is given; Nothing for a name that is not found.</summary>
+        Public Async Function getApplicationGroups(token As String, graphToken As String, companyCode As String, site As site, hostPoolName As String, Optional applicationGroupName As String = "") As Task(Of List(Of applicationGroup))
+            Dim result As New List(Of applicationGroup)
+            For Each s In If(site Is Nothing, getWVDSupportedSites(companyCode), New List(Of site) From {site})
+                Dim pools = (Await companyResources(token, companyCode, s, "hostPools", hostPoolName)).Select(Function(f) CStr(f.Value("id")).ToLowerInvariant()).ToList()
+                For Each g In Await getRMApplicationGroups(token, s, applicationGroupName)
+                    If Not pools.Contains(If(g.properties.hostPoolArmPath, "").ToLowerInvariant()) Then Continue For
+                    Dim group As New applicationGroup With {.name = g.name, .site = s, .properties = New applicationGroupProperties With {.description = g.properties.description,
+                        .friendlyName = g.properties.friendlyName, .applicationGroupType = g.properties.applicationGroupType,
+                        .hostPool = g.properties.hostPoolArmPath.Split("/"c).Last, .workspace = If(g.properties.workspaceArmPath, "").Split("/"c).Last}}
+                    group.properties.diagnosticsEnabled = (Await GetDiagnosticSettings(token, s, g.type, g.name)).value.Count > 0
+                    If g.properties.applicationGroupType = "RemoteApp" Then group.remoteApplications = Await getRemoteApplications(token, s, g.name)
+                    If graphToken IsNot Nothing Then group.members = Await applicationGroupMembersOf(token, graphToken, s, g.id)
+                    result.Add(group)
+                Next
+            Next
+            Return If(result.Count = 0 AndAlso Not String.IsNullOrEmpty(applicationGroupName), Nothing, result)
+        End Function
+
+        Public Async Function getApplicationGroups(token As String, companyCode As String, site As site, hostPoolName As String) As Task(Of List(Of applicationGroup))
+            Return Await getApplicationGroups(token, Nothing, companyCode, site, hostPoolName, "")
+        End Function
+
+        Public Async Function postApplicationGroup(token As String, site As site, workspaceName As String, hostPoolName As String, applicationGroupName As String, applicationGroup As newApplicationGroup) As Task
+            Dim p = applicationGroup.properties
+            Dim body As New JObject From {{"location", site.wvdMetadataLocation}, {"properties", JObject.FromObject(New With {p.description, p.friendlyName, p.applicationGroupType,
+                .hostPoolArmPath = $"{siteBase(site)}/hostPools/{hostPoolName}", .workspaceArmPath = $"{siteBase(site)}/workspaces/{workspaceName}"})}}
+            Dim created = Await rmCall(Of rmApplicationGroup)("PUT", token, $"{siteBase(site)}/applicationGroups/{applicationGroupName}", body)
+            If p.diagnosticsEnabled Then Await PutDiagnosticSettings(token, site, created.type, created.name)
+        End Function
+
+        Public Async Function patchApplicationGroup(token As String, site As site, hostPoolName As String, applicationGroupName As String, applicationGroup As updateRMApplicationGroup) As Task
+            Dim updated = Await rmCall(Of rmApplicationGroup)("PATCH", token, $"{siteBase(site)}/applicationGroups/{applicationGroupName}", New With {.properties = New With {applicationGroup.properties.description, applicationGroup.properties.friendlyName}})
+            If applicationGroup.properties.diagnosticsEnabled Then
+                Await PutDiagnosticSettings(token, site, updated.type, updated.name)
+            Else
+                Await DeleteDiagnosticSettings(token, site, updated.type, updated.name)
+            End If
+        End Function
+
+        Public Async Function deleteApplicationGroups(token As String, companyCode As String, site As site, hostPoolName As String, applicationGroupName As String) As Task
+            Await rmCall(Of JObject)("DELETE", token, $"{siteBase(site)}/applicationGroups/{applicationGroupName}")
+        End Function
+
+        Public Async Function deleteApplicationGroup(token As String, partnerId As Integer, companyCode As String, site As site, hostPoolName As String, applicationGroupName As String) As Task
+            Await deleteApplicationGroups(token, companyCode, site, hostPoolName, applicationGroupName)
+        End Function
+
+        ''' <summary>Adds the application group to the workspace's references.</summary>
+        Public Async Function putWorkspaceApplicationGroupReference(token As String, site As site, workspaceName As String, applicationGroupName As String) As Task
+            Dim workspace = Await rmCall(Of rmWorkspace)("GET", token, $"{siteBase(site)}/workspaces/{workspaceName}")
+            Dim references = If(workspace.properties.applicationGroupReferences, New List(Of String))
+            Dim reference = $"{siteBase(site)}/applicationGroups/{applicationGroupName}"
+            If Not references.Contains(reference, StringComparer.InvariantCultureIgnoreCase) Then references.Add(reference)
+            Await rmCall(Of JObject)("PATCH", token, $"{siteBase(site)}/workspaces/{workspaceName}", New With {.properties = New With {.applicationGroupReferences = references}})
+        End Function
+
+        Public Async Function getSessionDesktop(token As String, site As site, applicationGroupName As String) As Task(Of sessionDesktop)
+            Return formatSessionDesktop(Await rmCall(Of rmSessionDesktops)("GET", token, $"{siteBase(site)}/applicationGroups/{applicationGroupName}/desktops"))
+        End Function
+
+        Public Async Function patchrmSessionDesktop(token As String, site As site, applicationGroupName As String, desktop As updateRMSessionDesktop) As Task
+            Await rmCall(Of JObject)("PATCH", token, $"{siteBase(site)}/applicationGroups/{applicationGroupName}/desktops/SessionDesktop", desktop)
+        End Function
+
+        Public Async Function getRemoteApplications(token As String, site As site, applicationGroupName As String) As Task(Of List(Of remoteApplication))
+            Return formatRMRemoteApplications(Await rmList(Of rmRemoteApplication)(token, $"{siteBase(site)}/applicationGroups/{applicationGroupName}/applications"))
+        End Function
+
+        Public Async Function getRMStartMenuApplications(token As String, site As site, applicationGroupName As String, nextLink As String) As Task(Of List(Of rmStartMenuApplication))
+            Return Await rmList(Of rmStartMenuApplication)(token, If(String.IsNullOrEmpty(nextLink), $"{siteBase(site)}/applicationGroups/{applicationGroupName}/startMenuItems", nextLink))
+        End Function
+
+        ''' <summary>Makes the RemoteApp group publish exactly the named start-menu applications; the error text, "" when all went well.</summary>
+        Public Async Function updateRMRemoteApplications(token As String, site As site, applicationGroupName As String, remoteApplications As List(Of String)) As Task(Of String)
+            Dim path = $"{siteBase(site)}/applicationGroups/{applicationGroupName}/applications"
+            Dim published = (Await rmList(Of rmRemoteApplication)(token, path)).Select(Function(a) a.name.Split("/"c).Last).ToList()
+            Dim startMenu = Await getRMStartMenuApplications(token, site, applicationGroupName, "")
+            Dim errors As New List(Of String)
+            For Each name In published.Where(Function(n) Not remoteApplications.Contains(n, StringComparer.InvariantCultureIgnoreCase)).ToList()
+                Await rmCall(Of JObject)("DELETE", token, $"{path}/{name}")
+            Next
+            For Each name In remoteApplications.Where(Function(n) Not published.Contains(n, StringComparer.InvariantCultureIgnoreCase))
+                Dim item = startMenu.Find(Function(m) m.name.Split("/"c).Last.Equals(name, StringComparison.InvariantCultureIgnoreCase))
+                If item Is Nothing Then
+                    errors.Add($"The application {name} is not found in the start menu of the session hosts.")
+                    Continue For
+                End If
+                Await rmCall(Of JObject)("PUT", token, $"{path}/{name}", New newRMRemoteApplication With {.properties = New newRMRemoteApplicationProperties With {
+                    .friendlyName = item.properties.friendlyName, .filePath = item.properties.filePath, .commandLineSetting = "DoNotAllow", .commandLineArguments = item.properties.commandLineArguments,
+                    .showInPortal = True, .iconPath = item.properties.iconPath, .iconIndex = item.properties.iconIndex}})
+            Next
+            Return String.Join(" ", errors)
+        End Function
+
+        ' Members: role assignments of "Desktop Virtualization User" on the application group, with names from Azure AD Graph.
+        Private Const desktopVirtualizationUserRole As String = "1d18fff3-a72a-46b5-b4a9-0b38a3cd7e63"
+
+        Private Async Function graphCall(Of T)(method As String, graphToken As String, site As site, path As String, Optional body As Object = Nothing) As Task(Of T)
+            Return Await rmCall(Of T)(method, graphToken, $"{graphWindowsAPI}/{site.tenantId}/{path}{If(path.Contains("?"), "&", "?")}api-version=1.6", body)
+        End Function
+
+        ''' <summary>The Azure AD object of a user (by user principal name) or a group (by display name).</summary>
+        Private Async Function directoryObject(graphToken As String, site As site, name As String) As Task(Of tenantObject)
+            Dim filter = If(name.Contains("@"), $"users?$filter=userPrincipalName eq '{name}'", $"groups?$filter=displayName eq '{name}'")
+            Dim found = Await graphCall(Of tenantObjects)("GET", graphToken, site, filter)
+            If found.value.Count = 0 Then Throw New Exception($"The user or group {name} is not found in Azure AD.")
+            Return found.value.First
+        End Function
+
+        Private Async Function roleAssignments(token As String, applicationGroupId As String) As Task(Of List(Of roleDefinition))
+            Return (Await rmList(Of roleDefinition)(token, $"{applicationGroupId}/providers/Microsoft.Authorization/roleAssignments", "2015-07-01")).FindAll(Function(r) r.properties.roleDefinitionId.EndsWith(desktopVirtualizationUserRole))
+        End Function
+
+        Private Async Function applicationGroupMembersOf(token As String, graphToken As String, site As site, applicationGroupId As String) As Task(Of applicationGroupMembers)
+            Dim members As New applicationGroupMembers With {.Users = New List(Of String), .Groups = New List(Of String)}
+            Dim ids = (Await roleAssignments(token, applicationGroupId)).Select(Function(r) r.properties.principalId).ToList()
+            If ids.Count = 0 Then Return members
+            Dim found = Await graphCall(Of tenantObjects)("POST", graphToken, site, "getObjectsByObjectIds", New objectIds With {.objectIds = ids})
+            For Each o In found.value
+                If o.objectType = "User" Then members.Users.Add(o.userPrincipalName) Else members.Groups.Add(o.displayName)
+            Next
+            Return members
+        End Function
+
+        Public Async Function putApplicationGroupMember(token As String, graphToken As String, site As site, applicationGroupName As String, member As String) As Task
+            Dim groupId = $"{siteBase(site)}/applicationGroups/{applicationGroupName}"
+            Dim principal = Await directoryObject(graphToken, site, member)
+            If (Await roleAssignments(token, groupId)).Any(Function(r) r.properties.principalId = principal.objectId) Then Return
+            Await rmCall(Of JObject)("PUT", token, $"{groupId}/providers/Microsoft.Authorization/roleAssignments/{Guid.NewGuid()}", New newRoleDefinition With {.properties = New newRoleDefinitionProperties With {
+                .roleDefinitionId = $"/subscriptions/{site.subscriptionId}/providers/Microsoft.Authorization/roleDefinitions/{desktopVirtualizationUserRole}", .principalId = principal.objectId}}, "2015-07-01")
+        End Function
+
+        Public Async Function deleteApplicationGroupMember(token As String, graphToken As String, site As site, applicationGroupName As String, member As String) As Task
+            Dim groupId = $"{siteBase(site)}/applicationGroups/{applicationGroupName}"
+            Dim principal = Await directoryObject(graphToken, site, member)
+            For Each assignment In (Await roleAssignments(token, groupId)).FindAll(Function(r) r.properties.principalId = principal.objectId)
+                Await rmCall(Of JObject)("DELETE", token, assignment.id, apiVersion:="2015-07-01")
+            Next
+        End Function
+
+        ''' <summary>The users and groups of the host pool's application groups.</summary>
+        Public Async Function getHostPoolUsers(token As String, graphToken As String, companyCode As String, site As site, hostPoolName As String) As Task(Of applicationGroupMembers)
+            Dim members As New applicationGroupMembers With {.Users = New List(Of String), .Groups = New List(Of String)}
+            For Each g In If(Await getApplicationGroups(token, graphToken, companyCode, site, hostPoolName, ""), New List(Of applicationGroup))
+                members.Users = members.Users.Union(g.members.Users).ToList()
+                members.Groups = members.Groups.Union(g.members.Groups).ToList()
+            Next
+            Return members
+        End Function
+
+        ''' <summary>Takes the session host out of the pool and has its virtual machine register again with a new token; the error text, "" when all went well.</summary>
+        Public Async Function reRegisterSessionHost(token As String, companyCode As String, site As site, hostPoolName As String, sessionHostName As String) As Task(Of String)
+            Await deleteSessionHost(token, companyCode, site, hostPoolName, sessionHostName)
+            Dim registration = Await putRegistrationInfo(token, site, hostPoolName)
+            Dim client = QuadaRixWS.CWManager(companyCode)
+            Dim result = client.ApplyNewRegistrationToken(QuadaRixWS.GetAuthToken(companyCode), New QuadaRix.ArrayOfString From {sessionHostName.Split("."c).First()}, registration.token)
+            client.Close()
+            Return result
         End Function
 
         Private Function diagnosticsPath(site As site, type As String, name As String) As String

@@ -146,6 +146,7 @@ Namespace Helpers
                 Dim sessionHost As New sessionHost
                 sessionHost.properties = New sessionHostProperties
                 sessionHost.name = rmSessionHost.name.Split("/"c).Last()
+                sessionHost.properties.VMName = sessionHost.name.Split("."c).First()
                 sessionHost.properties.agentVersion = rmSessionHost.properties.agentVersion
                 sessionHost.properties.allowNewSession = rmSessionHost.properties.allowNewSession
                 sessionHost.properties.assignedUser = rmSessionHost.properties.assignedUser

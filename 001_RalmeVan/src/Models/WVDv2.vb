@@ -771,6 +771,8 @@ Namespace Models
             Public Property online As Boolean
             Public Property managed As Boolean
             Public Property isRegistered As Boolean
+            ''' <summary>The virtual machine's name: the session host's name up to its first dot.</summary>
+            Public Property VMName As String
 
         End Class
 
@@ -787,6 +789,11 @@ Namespace Models
             Public Property createTime As Date
             Public Property sessionId As Integer
             Public Property sessionState As String
+
+            ''' <summary>The session's id as the routes take it (the last segment of its resource name).</summary>
+            Public Function getSessionIdFromLink() As String
+                Return CStr(sessionId)
+            End Function
 
         End Class
 
