@@ -12,7 +12,7 @@ Public Class WVDv2Tests
     ''' <summary>A host pool of rvcl in the Resource Manager stand-in, with its desktop group, one session host and one user session; the pool's route.</summary>
     Private Shared Function SeedHostPool(hp As String, Optional type As String = "Pooled") As String
         AdminSignIn.StandIn("PUT", Rg & "hostPools/" & hp, "{""location"":""eastus"",""tags"":{""CompanyCode"":""rvcl""},""properties"":{""friendlyName"":""HP"",""hostPoolType"":""" & type & """,""loadBalancerType"":""BreadthFirst"",""maxSessionLimit"":5}}")
-        AdminSignIn.StandIn("PUT", Rg & $"applicationGroups/{hp}-DAG", $"{{""location"":""eastus"",""properties"":{{""applicationGroupType"":""Desktop"",""hostPoolArmPath"":""/{Rg.Substring(21)}hostPools/{hp}""}}}}")
+        AdminSignIn.StandIn("PUT", Rg & $"applicationGroups/{hp}-DAG", $"{{""location"":""eastus"",""properties"":{{""applicationGroupType"":""Desktop"",""hostPoolArmPath"":""/{Rg.Substring(21)}hostPools/{hp}"",""workspaceArmPath"":""/{Rg.Substring(21)}workspaces/rvcl""}}}}")
         AdminSignIn.StandIn("PUT", Rg & $"hostPools/{hp}/sessionHosts/vm1.rv.local", "{""properties"":{""status"":""Available"",""allowNewSession"":true}}")
         AdminSignIn.StandIn("PUT", Rg & $"hostPools/{hp}/sessionHosts/vm1.rv.local/userSessions/3", "{""properties"":{""userPrincipalName"":""demo.user@rv.local"",""sessionState"":""Active""}}")
         Return $"WVDv2/rvcl/sites/Site1/hostpools/{hp}"
@@ -31,7 +31,7 @@ Public Class WVDv2Tests
     <Fact>
     Public Sub WorkspacesAreCreatedChangedAndRefusedTwice()
         Dim headers = SignIn.WithToken(SignIn.Token())
-        Dim ws = Name("ws")
+        Dim ws = "rvcl"
         Dim created = Api.Send("POST", $"WVDv2/rvcl/sites/Site1/workspaces/{ws}", "{""friendlyName"":""First"",""description"":""d""}", headers)
         Assert.Equal(HttpStatusCode.OK, created.StatusCode)
         Assert.Equal(HttpStatusCode.BadRequest, Api.Send("POST", $"WVDv2/rvcl/sites/Site1/workspaces/{ws}", "{""friendlyName"":""Again""}", headers).StatusCode)
@@ -86,7 +86,7 @@ Public Class WVDv2Tests
         Dim headers = SignIn.WithToken(SignIn.Token())
         Dim hp = Name("hp")
         Dim pool = SeedHostPool(hp)
-        AdminSignIn.StandIn("PUT", Rg & $"applicationGroups/{hp}-RAG", $"{{""location"":""eastus"",""properties"":{{""applicationGroupType"":""RemoteApp"",""hostPoolArmPath"":""/{Rg.Substring(21)}hostPools/{hp}""}}}}")
+        AdminSignIn.StandIn("PUT", Rg & $"applicationGroups/{hp}-RAG", $"{{""location"":""eastus"",""properties"":{{""applicationGroupType"":""RemoteApp"",""hostPoolArmPath"":""/{Rg.Substring(21)}hostPools/{hp}"",""workspaceArmPath"":""/{Rg.Substring(21)}workspaces/rvcl""}}}}")
         AdminSignIn.StandIn("PUT", Rg & $"applicationGroups/{hp}-RAG/startMenuItems/calc", "{""properties"":{""friendlyName"":""Calculator"",""filePath"":""calc.exe""}}")
         Assert.Equal(2, JArray.Parse(Api.Text(Api.Send("GET", pool & "/applicationgroups", headers:=headers))).Count)
         Assert.Contains(JArray.Parse(Api.Text(Api.Send("GET", "WVDv2/rvcl/applicationgroups", headers:=headers))), Function(g) CStr(g("name")) = hp & "-DAG")
@@ -110,6 +110,24 @@ Public Class WVDv2Tests
         Assert.Equal(HttpStatusCode.OK, Api.Send("PUT", pool & "/sessionhosts/vm1.rv.local/manage", "", headers).StatusCode)
         Assert.Equal(HttpStatusCode.OK, Api.Send("DELETE", pool & "/sessionhosts/vm1.rv.local?removeFromHostPoolOnly=true", headers:=headers).StatusCode)
         Assert.Equal(HttpStatusCode.NotFound, Api.Send("GET", pool & "/sessionhosts/vm1.rv.local", headers:=headers).StatusCode)
+    End Sub
+
+    <Fact>
+    Public Sub ApplicationGroupsAreCreatedInAWorkspaceAndChanged()
+        Dim headers = SignIn.WithToken(SignIn.Token())
+        Dim hp = Name("hp")
+        Dim pool = SeedHostPool(hp)
+        Dim ws = "rvcl"
+        Dim created = Api.Send("POST", $"WVDv2/rvcl/sites/Site1/workspaces/{ws}/hostpools/{hp}/applicationgroups/{hp}-RAG", "{""properties"":{""friendlyName"":""Apps"",""applicationGroupType"":""RemoteApp""}}", headers)
+        Assert.Equal("RemoteApp", CStr(JObject.Parse(Api.Text(created))("properties")("applicationGroupType")))
+        Assert.Contains(hp & "-RAG", JObject.Parse(Api.Text(Api.Send("GET", $"WVDv2/rvcl/sites/Site1/workspaces/{ws}", headers:=headers)))("appGroups").Select(Function(g) CStr(g)))
+        Assert.Equal(HttpStatusCode.BadRequest, Api.Send("POST", $"WVDv2/rvcl/sites/Site1/workspaces/{ws}/hostpools/{hp}/applicationgroups/{hp}-DAG2", "{""properties"":{""applicationGroupType"":""Desktop""}}", headers).StatusCode)
+
+        Dim user = JObject.Parse(AdminSignIn.StandIn("POST", $"graph.windows.net/{Tenant}/users", $"{{""userPrincipalName"":""{hp}@rv.local""}}"))
+        AdminSignIn.StandIn("PUT", Rg & $"applicationGroups/{hp}-RAG/providers/Microsoft.Authorization/roleAssignments/{Guid.NewGuid()}", $"{{""properties"":{{""roleDefinitionId"":""/providers/Microsoft.Authorization/roleDefinitions/1d18fff3-a72a-46b5-b4a9-0b38a3cd7e63"",""principalId"":""{user("objectId")}""}}}}")
+        Dim changed = JObject.Parse(Api.Text(Api.Send("PUT", pool & $"/applicationgroups/{hp}-RAG", "{""properties"":{""friendlyName"":""Apps2""},""members"":{""Users"":[],""Groups"":[]},""remoteApplications"":[]}", headers)))
+        Assert.Equal("Apps2", CStr(changed("properties")("friendlyName")))
+        Assert.Empty(changed("members")("Users"))
     End Sub
 
 End Class
