@@ -109,3 +109,6 @@ INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `R
 -- desktops (WVDv2) live in, at the Resource Manager stand-in.
 UPDATE `DataCenterSites` SET `SubscriptionId` = '5a1b2c3d-0013-4e5f-8a9b-0c1d2e3f4a13', `ResourceGroup` = 'rg-dc1'
   WHERE `DataCenterSiteId` = 1 AND `SubscriptionId` IS NULL;
+-- issue 13: a service-broker authorization key of no single partner (PartnerId 0).
+INSERT IGNORE INTO `ServiceBrokerAuthorizationKeys` (`ServiceBrokerAuthorizationKeyId`, `AuthorizationKey`, `PartnerId`) VALUES
+  (1300, 'rv-service-broker-key-1300', 0);

@@ -14,7 +14,7 @@ Namespace Controllers
 	''' Applies to every action, so a browser page from any origin may call these endpoints with any
 	''' header and method.
 	''' </summary>
-	<EnableCors(origins:="*", headers:="*", methods:="*")>
+	<EnableCors("*", "*", "*")>
 	<RoutePrefix("ServiceBroker")>
 	Public Class ServiceBrokerController
 		Inherits ApiController
@@ -119,7 +119,7 @@ Namespace Controllers
 		''' ServiceBrokerAuthorizationKeys is accepted here, whatever its PartnerId. An unknown code
 		''' yields DataCenterNotFound rather than a 404.
 		''' </summary>
-		<Cors.EnableCors(origins:="*", headers:="*", methods:="*")>
+		<Cors.EnableCors("*", "*", "*")>
 		<Route("DataCenter/{DataCenter}")>
 		Public Function GetDataCenterConnectionInfo(<FromUri()> DataCenter As String) As ServiceBroker.DataCenterConnectionInfo
 			If Not Request.Headers.Contains("AuthorizationKey") Then
@@ -424,8 +424,8 @@ Namespace Controllers
 
 					Dim wvdh As New Helpers.WVDv2
 					Dim azureHelper As New Helpers.AzureAuthenticate
-					Dim managementToken = azureHelper.getAccessToken(dataCenter:=dataCenter)
-					Dim graphToken = azureHelper.getAccessToken(Helpers.AzureAuthenticate.AzureScope.GraphWindows, dataCenter:=dataCenter)
+					Dim managementToken = azureHelper.getAccessToken(Helpers.AzureAuthenticate.AzureScope.Management, dataCenter)
+					Dim graphToken = azureHelper.getAccessToken(Helpers.AzureAuthenticate.AzureScope.GraphWindows, dataCenter)
 
 					'-- for each host pool, I need to check if the user has access to the application group...
 					Dim allowedHostpools As New List(Of Models.WVDv2.hostpool)
@@ -554,8 +554,8 @@ Namespace Controllers
 					End If
 
 					Dim azureHelper As New Helpers.AzureAuthenticate
-					Dim managementToken = azureHelper.getAccessToken(dataCenter:=dataCenter)
-					Dim graphToken = azureHelper.getAccessToken(Helpers.AzureAuthenticate.AzureScope.GraphWindows, dataCenter:=dataCenter)
+					Dim managementToken = azureHelper.getAccessToken(Helpers.AzureAuthenticate.AzureScope.Management, dataCenter)
+					Dim graphToken = azureHelper.getAccessToken(Helpers.AzureAuthenticate.AzureScope.GraphWindows, dataCenter)
 
 					'-- getting the requested host pool...
 					Dim hostpools As List(Of Models.WVDv2.hostpool) = Await wvdh.getHostPools(managementToken, companyCode, site, hostPoolName)
@@ -677,8 +677,8 @@ Namespace Controllers
 					End If
 
 					Dim azureHelper As New Helpers.AzureAuthenticate
-					Dim managementToken = azureHelper.getAccessToken(dataCenter:=dataCenter)
-					Dim graphToken = azureHelper.getAccessToken(Helpers.AzureAuthenticate.AzureScope.GraphWindows, dataCenter:=dataCenter)
+					Dim managementToken = azureHelper.getAccessToken(Helpers.AzureAuthenticate.AzureScope.Management, dataCenter)
+					Dim graphToken = azureHelper.getAccessToken(Helpers.AzureAuthenticate.AzureScope.GraphWindows, dataCenter)
 
 					'-- getting the requested host pool...
 					Dim hostpool As List(Of Models.WVDv2.hostpool) = Await wvdh.getHostPools(managementToken, companyCode, site, hostPoolName)
@@ -801,7 +801,7 @@ Namespace Controllers
 								Try
 									Dim wvdHelper As New Helpers.WVD
 									Dim accessToken As String = wvdHelper.GetAccessToken(CompanyCode)
-									Dim Tenants As List(Of Models.WVD.TenantInfo) = Await wvdHelper.GetTenants(accessToken)
+									Dim Tenants As List(Of Models.WVD.TenantInfo) = Await wvdHelper.GetTenants(accessToken, "Default Tenant Group")
 
 									For Each Tenant In Tenants
 										If Tenant.HostPools.Count > 0 Then

@@ -414,7 +414,7 @@ Public Class WVDController
         Dim HostPoolWVD As Models.WVD.HostPoolWVD = WVD.GetHostPoolWVD(AccessToken, CompanyCode, TenantName, HostPool.HostPoolName)
 
         'create a New hostpool.
-        Await WVD.PostHostPool(AccessToken, HostPool)
+        Await WVD.PostHostPool(AccessToken, HostPoolWVD, HostPool)
 
         Return New HttpResponseMessage() With
             {
@@ -892,20 +892,14 @@ Public Class WVDController
         WVD.GetVMProvisionerHostAdminInfo(vmInfo, vmAdminUsername, vmPassword)
 
         ' The server is added through QuadaRix with the tenant location alongside the requested
-        ' location and zone. The returned code is checked by checkCWMResults under the
-        ' "WVDSessionHostServer" label.
+        ' location and zone.
         Dim QuadaRix As New QuadaRix.QuadaRixSoapClient
         Dim j As Integer = QuadaRix.AddWVDSessionHostServer(CompanyCode, PartnerId, Tenant.TenantName, HostPool.HostPoolName, SessionHostServer.Name, SessionHostServer.Location,
                                                              SessionHostServer.StorageType, SessionHostServer.CpuCores, SessionHostServer.MemoryMB, Tenant.Location, SessionHostServer.Zone)
-        Dim Results = RalmeVan.Helpers.General.checkCWMResults("WVDSessionHostServer", j)
 
-        ' The activity entry is written after the add call and saved under the company code. It
-        ' names the new session host and its tenant.
-        Dim ActivityHistoryRecord As New ActivityHistories.ActivityHistoryRecord(ActivityHistories.ActivityHistoryRecord.ActivityType.CreateWVDSessionHost,
-                                                                                 WVD.GetWVDUser(PartnerId).UserName,
-                                                                                 WVD.GetWVDUser(PartnerId).Email)
-        ActivityHistoryRecord.AppendActivity($"New WVD Session Host {SessionHostServer.Name} created in {Tenant.TenantName}")
-        Models.General.SaveCWMActivity(CompanyCode, ActivityHistoryRecord)
+        ' The activity entry is written after the add call. It names the new session host.
+        ActivityHistories.WriteActivityHistory(New ActivityHistories.ActivityHistoryRecord With {.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.CreateServer,
+            .PartnerID = PartnerId, .ClientID = Utilities.GetClientId(CompanyCode), .ServerName = SessionHostServer.Name, .RequestedBy = WVD.GetWVDUser(PartnerId).Email})
 
     End Function
 

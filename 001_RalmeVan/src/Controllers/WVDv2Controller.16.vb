@@ -9,6 +9,7 @@ Imports System.Net
 Imports System.Net.Http
 Imports System.Threading.Tasks
 Imports RalmeVan.Models.WVD
+Imports newHostPool = RalmeVan.Models.WVDv2.newHostPool
 
 Namespace Controllers
     Partial Public Class WVDv2Controller

@@ -30,8 +30,8 @@ Partial Public Class WVD
             newTenant.AzureSubscriptionId = kvp.SubscriptionId
         End Using
 
-        newTenant.Description = Client.GetClientName(companyCode)
-        newTenant.FriendlyName = Client.GetClientName(companyCode)
+        newTenant.Description = Utilities.GetClientName(companyCode)
+        newTenant.FriendlyName = Utilities.GetClientName(companyCode)
         newTenant.TenantGroupName = "Default Tenant Group"
         If Not String.IsNullOrWhiteSpace(newTenantName) Then
             newTenant.TenantName = newTenantName

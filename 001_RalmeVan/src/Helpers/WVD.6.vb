@@ -74,7 +74,7 @@ Partial Public Class WVD
                 myRecord.HostPoolType = "Shared"
             End If
 
-            Dim foundHr As ResourceManagment.ResourcePool = hrResources.Find(Function(x) x.Name = myRecord.HostPoolName)
+            Dim foundHr As ResourceManagment.ResourcePool = hrResources.Find(Function(x) x.ResourcePoolName = myRecord.HostPoolName)
 
             ' A name match alone makes the pool Managed, even when it has no fixed allocation
             ' settings.

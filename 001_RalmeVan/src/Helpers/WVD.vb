@@ -19,7 +19,7 @@ Namespace Helpers
         Dim CWManagementAPISecretKey As String = "YOUR_CLIENT_SECRET"
 
 
-        Public Function GetAccessToken(companyCode As String, AzureScope As WVD.AzureScope, isRefreshToken As Boolean, Optional refreshToken As String = Nothing) As String
+        Public Function GetAccessToken(companyCode As String, Optional AzureScope As WVD.AzureScope = WVD.AzureScope.WVD, Optional isRefreshToken As Boolean = False, Optional refreshToken As String = Nothing) As String
             Try
                 Dim azureAppId = CWManagementAPIAppId
                 Dim azureSecretKey = CWManagementAPISecretKey
@@ -104,11 +104,11 @@ Namespace Helpers
                 ' failures, so both reach the handler below.
                 Dim response = request.GetResponse()
 
-                Dim accToken As AzureAuthenticate.AzureAccessToken = Nothing
+                Dim accToken As Models.AzureAuthenticate.AzureAccessToken = Nothing
 
                 Dim dataStream As Stream = response.GetResponseStream()
                 Using reader As New StreamReader(dataStream)
-                    accToken = JsonConvert.DeserializeObject(Of AzureAuthenticate.AzureAccessToken)(reader.ReadToEnd())
+                    accToken = JsonConvert.DeserializeObject(Of Models.AzureAuthenticate.AzureAccessToken)(reader.ReadToEnd())
                 End Using
 
                 ' Only the access token is returned; any refresh token or expiry in the response

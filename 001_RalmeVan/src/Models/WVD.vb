@@ -16,6 +16,13 @@ Public Class WVD
 
     Public Class TenantInfo
         Public Property TenantName As String
+        Public Property Location As String
+        ''' <summary>The tenant's id in the helper's calls: its name.</summary>
+        Public ReadOnly Property Id As String
+            Get
+                Return TenantName
+            End Get
+        End Property
         Public Property FriendlyName As String
         ''' <summary>
         ''' Nothing until assigned; an empty list and a missing one are different states.
@@ -81,6 +88,11 @@ Public Class WVD
     End Class
 
     Public Class SessionHostServer
+        Public Property Name As String
+        Public Property Location As String
+        Public Property Zone As String
+        Public Property CpuCores As Integer
+        Public Property MemoryMB As Integer
         Public Property MachineSizeType As String
         Public Property StorageType As String
         Public Property HyperVisorTemplateName As String
@@ -138,6 +150,12 @@ Public Class WVD
 
     Public Class HostPool
         Inherits TenantHostPool
+        ''' <summary>The host pool's id in the helper's calls: "tenant/host pool".</summary>
+        Public ReadOnly Property Id As String
+            Get
+                Return $"{TenantName}/{HostPoolName}"
+            End Get
+        End Property
         Public Property SessionHostsCount As Integer
         Public Property EphemeralDisk As Boolean
         Public Property TemplateName As String
@@ -203,6 +221,12 @@ Public Class WVD
 
     Public Class AppGroup
         Public Property AppGroupName As String
+        ''' <summary>The application group's id in the helper's calls: its name.</summary>
+        Public ReadOnly Property Id As String
+            Get
+                Return AppGroupName
+            End Get
+        End Property
         Public Property FriendlyName As String
         Public Property ResourceType As Integer
         Public Property ResourceName As String
@@ -272,6 +296,7 @@ Public Class WVD
     End Class
 
     Public Class RDSStartMenuApp
+        Public Property RemoteAppName As String
         Public Property AppAlias As String
         Public Property FilePath As String
         Public Property AppCommandLineArguments As String
