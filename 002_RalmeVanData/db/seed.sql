@@ -454,3 +454,24 @@ INSERT IGNORE INTO `ProvisioningStatusActions` (`ProvisioningStatusActionId`, `A
 -- issue 8 and 11: the company code row of the application service rvas (GetApplicationService reads it)
 INSERT IGNORE INTO `CompanyCode` (`CompanyCodeId`, `CompanyCode`, `CompanyName`, `Active`, `ResellerCode`, `CreatedDate`, `DataCenter`, `ClientType`, `State`)
 VALUES (899, 'rvas', 'RalmeVan App Service', 1, 'rvm', '2024-03-01 00:00:00', 'dc1', 3, 200);
+
+-- issue 13: an API user of partner rvm with the Admin role (same password as apiuser), for the
+-- Admin-only routes (Marketplace, WVD's global administrators).
+INSERT IGNORE INTO `AspNetUsers`
+  (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
+   `LockoutEndDateUtc`, `LockoutEnabled`, `AccessFailedCount`, `UserName`)
+VALUES
+  ('6f1b2d4e-8a3c-4b5d-9e7f-000000001300', NULL, 0,
+   'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',
+   '3c2f6a10-5b7e-4d8a-9f01-000000001300', 0, 0, NULL, 1, 0, 'adminuser');
+INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
+  SELECT '6f1b2d4e-8a3c-4b5d-9e7f-000000001300', `Id` FROM `AspNetRoles` WHERE `Name` = 'Admin';
+INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
+  (1300, '6f1b2d4e-8a3c-4b5d-9e7f-000000001300', 'a13e0c5b7d9f4e21b3c6d8e0f2a4b613', 1, 0, UTC_TIMESTAMP(), 'seed');
+-- issue 13: dc1's default site gets the Azure subscription and resource group that the virtual
+-- desktops (WVDv2) live in, at the Resource Manager stand-in.
+UPDATE `DataCenterSites` SET `SubscriptionId` = '5a1b2c3d-0013-4e5f-8a9b-0c1d2e3f4a13', `ResourceGroup` = 'rg-dc1'
+  WHERE `DataCenterSiteId` = 1 AND `SubscriptionId` IS NULL;
+-- issue 13: a service-broker authorization key of no single partner (PartnerId 0).
+INSERT IGNORE INTO `ServiceBrokerAuthorizationKeys` (`ServiceBrokerAuthorizationKeyId`, `AuthorizationKey`, `PartnerId`) VALUES
+  (1300, 'rv-service-broker-key-1300', 0);

@@ -32,6 +32,9 @@ Module Program
         Handlers("_messages") = twilio
         Handlers("billing-api.example") = New CimBilling()
         Handlers("authorizenet") = New AuthorizeNet()
+        Handlers("_marketplace") = New MarketplaceApi() : Handlers("marketplaceapi.microsoft.com") = Handlers("_marketplace")
+        Chained.Add(Handlers, "management.azure.com", New ArmDesktopVirtualization())
+        Chained.Add(Handlers, "graph.windows.net", New GraphWvd())
         SmtpMail.Start(2525, "stubs/.mail")
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()

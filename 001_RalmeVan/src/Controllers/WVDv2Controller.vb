@@ -26,7 +26,7 @@ Namespace Controllers
             ' more than one value, so each request needs exactly one token.
             Dim partnerid = TokenServices.GetPartnerId(Request.Headers.GetValues("Token").Single())
             'Validate Client Company
-            If Not Client.isValidPartnerCompany(partnerid, companyCode, False) Then
+            If Not Validators.Client.isValidPartnerCompany(partnerid, companyCode, False) Then
                 ' Any company that fails the partner check gets 404 rather than 403, so the
                 ' response gives no hint that the code exists under another partner.
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested company code is not valid."))
@@ -69,7 +69,7 @@ Namespace Controllers
             Dim TokenServices As New authServices.TokenServices()
             Dim partnerid = TokenServices.GetPartnerId(Request.Headers.GetValues("Token").Single())
             'Validate Client Company
-            If Not Client.isValidPartnerCompany(partnerid, companyCode, False) Then
+            If Not Validators.Client.isValidPartnerCompany(partnerid, companyCode, False) Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested company code is not valid."))
             End If
 
@@ -84,7 +84,7 @@ Namespace Controllers
             Dim TokenServices As New authServices.TokenServices()
             Dim partnerid = TokenServices.GetPartnerId(Request.Headers.GetValues("Token").Single())
             'Validate Client Company
-            If Not Client.isValidPartnerCompany(partnerid, companyCode, False) Then
+            If Not Validators.Client.isValidPartnerCompany(partnerid, companyCode, False) Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested company code is not valid."))
             End If
             Dim AzureAuthenticate = New AzureAuthenticate()
@@ -103,7 +103,7 @@ Namespace Controllers
             Dim TokenServices As New authServices.TokenServices()
             Dim partnerid = TokenServices.GetPartnerId(Request.Headers.GetValues("Token").Single())
             'Validate Client Company
-            If Not Client.isValidPartnerCompany(partnerid, companyCode, False) Then
+            If Not Validators.Client.isValidPartnerCompany(partnerid, companyCode, False) Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested company code is not valid."))
             End If
             Dim AzureAuthenticate = New AzureAuthenticate()
@@ -128,7 +128,7 @@ Namespace Controllers
             Dim TokenServices As New authServices.TokenServices()
             Dim partnerid = TokenServices.GetPartnerId(Request.Headers.GetValues("Token").Single())
             'Validate Client Company
-            If Not Client.isValidPartnerCompany(partnerid, companyCode, False) Then
+            If Not Validators.Client.isValidPartnerCompany(partnerid, companyCode, False) Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested company code is not valid."))
             End If
             Dim wvdHost = New WVDv2

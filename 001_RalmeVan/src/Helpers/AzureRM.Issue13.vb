@@ -1,0 +1,36 @@
+Imports System.IO
+Imports System.Net
+Imports System.Text
+Imports Newtonsoft.Json
+Imports Newtonsoft.Json.Linq
+
+Namespace Helpers
+    ''' <summary>
+    ''' The smallest AzureRM members that the classic WVD helpers call (issue 13), on Microsoft Graph.
+    ''' Helpers/AzureRM.vb, AzureRM.2.vb and AzureRM.Users.vb hold the whole ones.
+    ''' </summary>
+    Partial Public Class AzureRM
+
+        Private Async Function graphGet(Of T)(accessToken As String, url As String) As Task(Of T)
+            Dim request As HttpWebRequest = WebRequest.Create(url)
+            request.Method = "GET"
+            request.ContentType = "application/json"
+            request.Headers.Add("Authorization", $"Bearer {accessToken}")
+            Using response = Await request.GetResponseAsync(), reader As New StreamReader(response.GetResponseStream())
+                Return JsonConvert.DeserializeObject(Of T)(reader.ReadToEnd())
+            End Using
+        End Function
+
+        ''' <summary>The id of the directory's Company (Global) Administrator role, Nothing when it is not activated.</summary>
+        Public Async Function GetCompanyAdministratorDirectoryRoleId(graphAccessToken As String) As Task(Of String)
+            Dim roles = Await graphGet(Of Models.CWAzureRM.DirectoryRoles)(graphAccessToken, "https://graph.microsoft.com/v1.0/directoryRoles")
+            Return roles.value.Where(Function(r) r.displayName = "Company Administrator" OrElse r.displayName = "Global Administrator").Select(Function(r) r.id).FirstOrDefault()
+        End Function
+
+        ''' <summary>The members of a directory role.</summary>
+        Public Async Function GetUserDirectoryRoles(graphAccessToken As String, roleId As String) As Task(Of Models.CWAzureRM.msGraphUsers)
+            Return Await graphGet(Of Models.CWAzureRM.msGraphUsers)(graphAccessToken, $"https://graph.microsoft.com/v1.0/directoryRoles/{roleId}/members")
+        End Function
+
+    End Class
+End Namespace
