@@ -1702,3 +1702,48 @@ CREATE TABLE IF NOT EXISTS `PricingData_Price` (
   `IncludeOsPricing` TINYINT(1) NULL,
   PRIMARY KEY (`PricingID`)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+-- issue 12
+CREATE TABLE IF NOT EXISTS `Environments` (
+  `EnvironmentId` INT NOT NULL AUTO_INCREMENT,
+  `PartnerId` INT NOT NULL,
+  `EnvironmentCode` VARCHAR(50) NOT NULL,
+  `Description` VARCHAR(255) NULL,
+  `CreatedDate` DATETIME NOT NULL,
+  `ModifiedDate` DATETIME NOT NULL,
+  PRIMARY KEY (`EnvironmentId`)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+CREATE TABLE IF NOT EXISTS `Regions` (
+  `RegionId` INT NOT NULL AUTO_INCREMENT,
+  `PartnerId` INT NOT NULL,
+  `CloudProviderRegionCode` VARCHAR(50) NOT NULL,
+  `Description` VARCHAR(255) NULL,
+  `PAICode` INT NOT NULL,
+  `CreatedDate` DATETIME NOT NULL,
+  `ModifiedDate` DATETIME NOT NULL,
+  PRIMARY KEY (`RegionId`)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+CREATE TABLE IF NOT EXISTS `PAIs` (
+  `PAIId` INT NOT NULL AUTO_INCREMENT,
+  `PartnerId` INT NOT NULL,
+  `PAICode` VARCHAR(20) NOT NULL,
+  `ClientCode` VARCHAR(50) NULL,
+  `CloudProviderRegionCode` VARCHAR(50) NULL,
+  `EnvironmentCode` VARCHAR(50) NULL,
+  `PartnerProductId` INT NOT NULL,
+  `ProductId` INT NOT NULL,
+  `Description` VARCHAR(255) NULL,
+  `CreatedDate` DATETIME NOT NULL,
+  PRIMARY KEY (`PAIId`)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+CREATE TABLE IF NOT EXISTS `PartnerProducts` (
+  `PartnerProductId` INT NOT NULL AUTO_INCREMENT,
+  `PartnerId` INT NOT NULL,
+  `ProductId` INT NOT NULL,
+  `PAICode` VARCHAR(20) NULL,
+  `EnvironmentCode` VARCHAR(50) NULL,
+  `Status` VARCHAR(20) NULL,
+  `CreatedDate` DATETIME NOT NULL,
+  `ModifiedDate` DATETIME NOT NULL,
+  PRIMARY KEY (`PartnerProductId`)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;

@@ -22,7 +22,7 @@ Namespace Controllers
             Else
                 ' Both the certificate and its password must be present, and a missing one returns
                 ' False rather than an error. The public domain name is sent without a check.
-                If String.IsNullOrWhiteSpace(Certificate.nts) Then Return False
+                If String.IsNullOrWhiteSpace(Certificate.Certificate) Then Return False
                 If String.IsNullOrWhiteSpace(Certificate.Password) Then Return False
 
                 Try
@@ -40,7 +40,7 @@ Namespace Controllers
 
                         ' The property names here are the field names the remote
                         ' ValidateWildcardCertificate endpoint reads.
-                        Dim provisioningRequestBody = New With {.WildCardCert = Certificate.nts, .WildCardCertPassword = Certificate.Password, .PublicDomainName = Certificate.ServerConnectionDNSAddress}
+                        Dim provisioningRequestBody = New With {.WildCardCert = Certificate.Certificate, .WildCardCertPassword = Certificate.Password, .PublicDomainName = Certificate.ServerConnectionDNSAddress}
                         Dim dataCenterProvisioningJson As String = js.Serialize(provisioningRequestBody)
                         writer.Write(dataCenterProvisioningJson)
                     End Using
@@ -87,7 +87,7 @@ Namespace Controllers
             Try
                 ' A missing code is sent as an empty path segment. Any other code is escaped so it
                 ' stays within one segment.
-                Dim uri = New Uri(String.Format(Helpers.APIUrls.BuildDataCenterAPI() & "/ValidateSMTP/" & Uri.EscapeDataString(If(DataCenterCode, String.Empty))))
+                Dim uri = New Uri(String.Format(Helpers.APIUrls.BuildDataCenterAPI() & "/ValidateSMTP/" & System.Uri.EscapeDataString(If(DataCenterCode, String.Empty))))
                 Dim dataCenterProvisioningRequest = CType(WebRequest.Create(uri), HttpWebRequest)
                 dataCenterProvisioningRequest.Method = "POST"
                 dataCenterProvisioningRequest.ContentType = "application/json"

@@ -458,7 +458,7 @@ Partial Public Class DataCenterProvisioningController
 
         Dim dct As Data.DataCenterProvisioning
         Dim ds As New deploymentSpecifics
-        Dim PrimarySubscriptionId As Guid
+        Dim PrimarySubscriptionId As String
         Dim PrimaryLocation As String
         Dim PrimaryResourceGroup As String = DataCenterCode
         Dim PartnerCode As String = Utilities.GetPartnerCode(PartnerId)
@@ -556,7 +556,7 @@ Partial Public Class DataCenterProvisioningController
         'need to add DNS record to the cloudflare DNS table for the cloudconnect domain
 
         Dim authTS As New authServices.TokenServices
-        Dim DataCenter As authServices.TokenServices.DataCenteProvisioningInfo = authTS.GetCustomAuthTokenDetail(Request.Headers.GetValues("Token")(0))
+        Dim DataCenter As authServices.TokenServices.DataCenteProvisioningInfo = authTS.GetDataCenterProvisioningInfo(Request.Headers.GetValues("Token")(0))
 
         Dim uriString As String = ConfigurationManager.AppSettings("DNSProvisioningAppPublicUri") & DataCenterCode
 

@@ -23,7 +23,7 @@ Namespace Controllers
             Dim partnerId As Integer = tokenServices.GetPartnerId(Me.Request.Headers.GetValues("Token").Single)
             Dim cjDeployer As New RalmeVan.Helpers.cjDeploy
             Dim deploymentSpecifics As New deploymentSpecifics
-            Dim DCProvisioning As DataCenterProvisioning
+            Dim DCProvisioning As Data.DataCenterProvisioning
 
             Using Context As New RalmeVanDbContext
                 ' The lookup is scoped to the calling partner, and the data center code match
@@ -67,7 +67,7 @@ Namespace Controllers
             Dim partnerId As Integer = tokenServices.GetPartnerId(Me.Request.Headers.GetValues("Token").Single)
             Dim cjDeployer As New RalmeVan.Helpers.cjDeploy
             Dim deploymentSpecifics As New deploymentSpecifics
-            Dim DCProvisioning As DataCenterProvisioning
+            Dim DCProvisioning As Data.DataCenterProvisioning
             Dim nets As List(Of Network)
 
             Using Context As New RalmeVanDbContext
@@ -109,7 +109,7 @@ Namespace Controllers
             Dim partnerId As Integer = tokenServices.GetPartnerId(Me.Request.Headers.GetValues("Token").Single)
             Dim cjDeployer As New RalmeVan.Helpers.cjDeploy
             Dim deploymentSpecifics As New deploymentSpecifics
-            Dim DCProvisioning As DataCenterProvisioning
+            Dim DCProvisioning As Data.DataCenterProvisioning
             Dim nets As List(Of Network)
 
             Using Context As New RalmeVanDbContext

@@ -355,6 +355,8 @@ Namespace DataCenterProvisioning
             MultiServer_NativeAD
             MultiServer_ExistingAD
             MultiServer_ExistingNet
+            Primary
+            PrimaryBackup
         End Enum
 
     End Class

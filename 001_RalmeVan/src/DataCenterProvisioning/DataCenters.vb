@@ -109,4 +109,14 @@ Namespace DataCenterProvisioning
         Public Property DnsAddress As String
         Public Property IpAddress As String
     End Class
+
+    ''' <summary>Stages of a data centre's provisioning, in order; Failed sorts before all.</summary>
+    Public Enum ProvisionStatus
+        Failed = -1
+        Pending
+        Validating
+        Validated
+        Provisioning
+        Completed
+    End Enum
 End Namespace

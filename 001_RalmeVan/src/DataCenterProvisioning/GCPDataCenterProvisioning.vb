@@ -103,9 +103,6 @@ Namespace DataCenterProvisioning
             ''' </summary>
             Public Property GCPInfrastructure As GCPInfrastructure
 
-            ''' <summary>
-            ''' BaseGCPAccounts has no LocalVMAdminUsername; the result model's Accounts type does.
-            ''' </summary>
             Public Overridable Property Accounts As BaseGCPAccounts
 
             Public Overridable Property Domain As BaseDomain
@@ -329,6 +326,8 @@ Namespace DataCenterProvisioning
         End Class
 
         Public Class BaseGCPAccounts
+
+            Public Property LocalVMAdminUsername As String
 
             <Required>
             Public Property LocalVMAdminPassword As String

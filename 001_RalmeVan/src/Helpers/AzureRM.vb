@@ -13,8 +13,8 @@ Namespace Helpers
 Partial Public Class AzureRM
 
     Public Async Function CreateCWAPIApp(graphAccessToken As String, managementAccessToken As String, tenantId As String, subscriptionId As String, CSP As Boolean) As Task(Of CWAPIAppResult)
-        Dim applications As Applications
-        Dim groups As Groups
+        Dim applications As Models.CWAzureRM.Applications
+        Dim groups As Models.CWAzureRM.Groups
 
         Dim result = New CWAPIAppResult
 

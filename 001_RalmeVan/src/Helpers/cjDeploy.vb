@@ -332,5 +332,27 @@ Public Class cjDeploy
         Dim response As WebResponse = Await request.GetResponseAsync
     End Function
 
+    ''' <summary>
+    ''' Validates a template against the data centre's Azure infrastructure subscription; returns the
+    ''' number of errors (0 or 1).
+    ''' </summary>
+    Public Async Function PerformVerification(Template As Models.cjDeploy.Template, DataCenterCode As String, PartnerCode As String) As Task(Of Integer)
+        Dim dc As Data.DataCenterProvisioning
+        Using db As New Data.RalmeVanDbContext
+            dc = db.DataCenterProvisionings.AsNoTracking().Where(Function(t) t.DataCenterCode = DataCenterCode).First()
+        End Using
+        Dim ds As New Models.cjDeploy.deploymentSpecifics With {.ClientId = dc.AzureInfrastructureDSApplicationClientId,
+            .ClientSecret = New encryptionHelper().DecryptData(dc.AzureInfrastructureDSApplicationKey), .DataCenterCode = DataCenterCode,
+            .PartnerCode = PartnerCode, .ResourceGroupLocation = dc.AzureInfrastructureLocation, .ResourceGroupName = DataCenterCode,
+            .SubscriptionId = dc.AzureInfrastructureSubscriptionId, .TenantId = dc.AzureInfrastructureTenantId}
+        Try
+            Await Validate(ds, Template.Id, 0)
+            Return 0
+        Catch ex As WebException
+            GlobalExceptionLogger.LogManual(ex)
+            Return 1
+        End Try
+    End Function
+
 End Class
 End Namespace

@@ -68,6 +68,26 @@ Public Class cjDeploy
         Public Property Description As String
         Public Property PrimaryUsage As String
         Public Property DefaultParameter As String
+        Public Property ProductId As Integer
+        Public Property IsBackup As Boolean
+    End Class
+
+    Public Class Organization
+        Public Property PartnerCode As String
+        Public Property CompanyName As String
+    End Class
+
+    Public Class ClientInformation
+        Public Property ClientCode As String
+        Public Property SubscriptionId As String
+    End Class
+
+    Public Class cloudTemplate
+        Public Property TemplateId As Integer
+        Public Property DeploymentId As Guid
+        Public Property PAICode As String
+        Public Property EnvironmentCode As String
+        Public Property Region As String
     End Class
 
     Public Class ResourceGroup
