@@ -91,3 +91,18 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
 
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (1, '6f1b2d4e-8a3c-4b5d-9e7f-0a1b2c3d4e5f', '981407bf55c08d4cf58e601c0b9eb50d', 1, 0, UTC_TIMESTAMP(), 'seed');
+
+-- issue 12
+-- An administrator API user of partner rvm (same password as apiuser, API key below) for the
+-- Admin-only routes (CWAzureRM, CloudInsights pre-provisioning, data-centre provisioning logs).
+INSERT IGNORE INTO `AspNetUsers`
+  (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
+   `LockoutEndDateUtc`, `LockoutEnabled`, `AccessFailedCount`, `UserName`)
+VALUES
+  ('1200a0b1-c2d3-4e5f-8a6b-7c8d9e0f1a2b', NULL, 0,
+   'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',
+   '1200c0d1-e2f3-4a5b-9c6d-7e8f9a0b1c2d', 0, 0, NULL, 1, 0, 'dcadmin');
+INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
+  SELECT '1200a0b1-c2d3-4e5f-8a6b-7c8d9e0f1a2b', `Id` FROM `AspNetRoles` WHERE `Name` IN ('PartnerAPIUser', 'Admin');
+INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
+  (1200, '1200a0b1-c2d3-4e5f-8a6b-7c8d9e0f1a2b', '12d0c1a2b3c4d5e6f7a8b9c0d1e2f3a4', 1, 0, UTC_TIMESTAMP(), 'seed');

@@ -29,6 +29,12 @@ Module Program
         Handlers("login.microsoftonline.com") = New LoginMicrosoftOnline()
         Handlers("api.twilio.com") = twilio
         Handlers("_messages") = twilio
+        For Each host In {"provisioning-beta.example", "provisioning.example"} : Handlers(host) = New BuildDataCenter() : Next
+        Dim cj As New CjDeploy() : For Each host In {"deploy-dev.example", "deploy-val.example", "deploy.example"} : Handlers(host) = cj : Next
+        Handlers("dnsprovisioning") = New DnsProvisioning()
+        Handlers("management.azure.com") = New AzureManagement(If(Handlers.ContainsKey("management.azure.com"), Handlers("management.azure.com"), Nothing))
+        Dim ci As New CloudInsightsGateway() : For Each host In {"gateway.staging", "gateway.c01", "rv-tenant.staging", "rv-tenant.c01"} : Handlers(host & ".cloudinsights.netapp.com") = ci : Next
+        Handlers("graph.microsoft.com") = New GraphProvisioning(If(Handlers.ContainsKey("graph.microsoft.com"), Handlers("graph.microsoft.com"), Nothing))
         SmtpMail.Start(2525, "stubs/.mail")
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()

@@ -62,7 +62,7 @@ Namespace Controllers
         <ReadWriteAccess>
         <AdminRoleAccess>
         <Route("{CompanyCode}")>
-        Public Async Function PostCIPreProvisionTenant(<FromUri> CompanyCode As String, <FromBody> CompanyName As String, <FromBody> Email As String) As Task(Of HttpResponseMessage)
+        Public Async Function PostCIPreProvisionTenant(<FromUri> CompanyCode As String, <FromBody> CompanyName As String, <FromUri> Email As String) As Task(Of HttpResponseMessage)
             Dim ts As New authServices.TokenServices()
             ' The partner comes from the Token header. GetValues throws when the header is absent,
             ' and Single throws when the header is sent more than once.
@@ -214,7 +214,6 @@ Namespace Controllers
         <ReadWriteAccess>
         <Route("{DataCenterCode}/{VirtualMachineName}/Performance")>
         Public Async Function GetCIVirtualMachinePerformanceStats(<FromUri> virtualMachineName As String, <FromUri> DataCenterCode As String, <FromUri> Optional fromDate As Long = 0, <FromUri> Optional toDate As Long = Long.MaxValue, <FromUri> Optional sort As String = "processors", <FromUri> Optional limit As Int16 = 100, <FromUri> Optional offset As Int16 = 0) As Task(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse)
-            Dim allVMs As List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse) = Await GetVirtualMachineStats(DataCenterCode)
 
             Dim ts As New authServices.TokenServices()
             Dim partnerId As Integer = ts.GetPartnerId(Request.Headers.GetValues("Token").Single())

@@ -577,6 +577,7 @@ Partial Public Class DataCenterProvisioningController
 
         Try
             resp = Await req.GetResponseAsync
+            resp.Close()
 
         Catch ex As WebException
             Dim r As HttpWebResponse = ex.Response

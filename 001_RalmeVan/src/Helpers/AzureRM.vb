@@ -159,6 +159,7 @@ Partial Public Class AzureRM
         ' GetResponseAsync throws a WebException for an error status, so a failed delete reaches
         ' the caller as an exception.
         Dim deleteResponse = Await appWebRequest.GetResponseAsync
+        deleteResponse.Close()
     End Function
 
 End Class

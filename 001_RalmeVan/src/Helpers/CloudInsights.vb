@@ -40,7 +40,7 @@ Namespace Helpers
       Dim PreProvisionResult As New ciPreProvisionResult
       Try
         PreProvisionResult = JsonConvert.DeserializeObject(Of ciPreProvisionResult)(apiResponseData, jSetting)
-        If (PreProvisionResult.errorMessage.Length Or PreProvisionResult.message.Length) <> 0 Then
+        If String.IsNullOrEmpty(PreProvisionResult.errorMessage) AndAlso String.IsNullOrEmpty(PreProvisionResult.message) Then
           PreProvisionResult.success = True
         Else
           PreProvisionResult.success = False

@@ -305,6 +305,7 @@ Public Class cjDeploy
         End Using
 
         Dim response As WebResponse = Await request.GetResponseAsync
+        response.Close()
     End Function
 
     ''' <summary>
@@ -330,6 +331,7 @@ Public Class cjDeploy
         End Using
 
         Dim response As WebResponse = Await request.GetResponseAsync
+        response.Close()
     End Function
 
     ''' <summary>
