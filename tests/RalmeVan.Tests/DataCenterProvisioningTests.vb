@@ -32,6 +32,8 @@ Public Class DataCenterProvisioningTests
         Assert.Contains(JArray.Parse(Api.Text(Dc("Azure"))), Function(d) CStr(d("DataCenterCode")) = azure)
         Assert.Contains(JArray.Parse(Api.Text(Dc("AWS"))), Function(d) CStr(d("DataCenterCode")) = aws)
         Assert.Contains(JArray.Parse(Api.Text(Dc("GCP"))), Function(d) CStr(d("DataCenterCode")) = gcp)
+        Dim all = JArray.Parse(Api.Text(Api.Send("GET", "DataCenterProvisioning", headers:=SignIn.WithToken(SignIn.Token()))))
+        Assert.Contains(all, Function(d) CStr(d("DataCenterCode")) = gcp AndAlso CStr(d("Hypervisor")) = "GCP")
         Dim summary = JObject.Parse(Api.Text(Dc(azure)))
         Assert.Equal("Azure", CStr(summary("Hypervisor")))
         Assert.False(CBool(summary("RDPEnabled")))

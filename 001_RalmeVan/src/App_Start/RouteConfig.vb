@@ -3,6 +3,9 @@ Imports System.Web.Routing
 
 Public Module RouteConfig
     Public Sub RegisterRoutes(ByVal routes As RouteCollection)
+        ' The site folder holds the source folders (e.g. DataCenterProvisioning/), which must not hide
+        ' the API routes of the same name.
+        routes.RouteExistingFiles = True
         routes.IgnoreRoute("{resource}.axd/{*pathInfo}")
 
         routes.MapRoute(
