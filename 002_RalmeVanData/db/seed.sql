@@ -475,3 +475,18 @@ UPDATE `DataCenterSites` SET `SubscriptionId` = '5a1b2c3d-0013-4e5f-8a9b-0c1d2e3
 -- issue 13: a service-broker authorization key of no single partner (PartnerId 0).
 INSERT IGNORE INTO `ServiceBrokerAuthorizationKeys` (`ServiceBrokerAuthorizationKeyId`, `AuthorizationKey`, `PartnerId`) VALUES
   (1300, 'rv-service-broker-key-1300', 0);
+
+-- issue 12
+-- An administrator API user of partner rvm (same password as apiuser, API key below) for the
+-- Admin-only routes (CWAzureRM, CloudInsights pre-provisioning, data-centre provisioning logs).
+INSERT IGNORE INTO `AspNetUsers`
+  (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
+   `LockoutEndDateUtc`, `LockoutEnabled`, `AccessFailedCount`, `UserName`)
+VALUES
+  ('1200a0b1-c2d3-4e5f-8a6b-7c8d9e0f1a2b', NULL, 0,
+   'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',
+   '1200c0d1-e2f3-4a5b-9c6d-7e8f9a0b1c2d', 0, 0, NULL, 1, 0, 'dcadmin');
+INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
+  SELECT '1200a0b1-c2d3-4e5f-8a6b-7c8d9e0f1a2b', `Id` FROM `AspNetRoles` WHERE `Name` IN ('PartnerAPIUser', 'Admin');
+INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
+  (1200, '1200a0b1-c2d3-4e5f-8a6b-7c8d9e0f1a2b', '12d0c1a2b3c4d5e6f7a8b9c0d1e2f3a4', 1, 0, UTC_TIMESTAMP(), 'seed');

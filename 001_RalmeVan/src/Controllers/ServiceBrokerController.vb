@@ -705,7 +705,7 @@ Namespace Controllers
 
 					If Not rmSessionHost Is Nothing Then
 						'--- the user has a computer assigned to him/her...
-						CWML.wakeOnDemandWVD(authtoken, companyCode, rmSessionHost.name, hostPoolName, siteName, rmSessionHost.properties.assignedUser, username, Environment.MachineName)
+						CWML.wakeOnDemandWVD(authtoken, companyCode, rmSessionHost.name, hostPoolName, siteName, rmSessionHost.properties.assignedUser, username, System.Environment.MachineName)
 					Else
 						'--- now checking if a computer is available in the hostpool for the user (pooled)...
 						Dim availComputers = rmSessionHosts.FindAll(Function(f) f.properties.status = "Available" And f.properties.assignedUser = "")
@@ -716,7 +716,7 @@ Namespace Controllers
 						Else
 							' No host name or assigned user is given. Only the host pool, the site
 							' and the requesting user identify the request.
-							CWML.wakeOnDemandWVD(authtoken, companyCode, "", hostPoolName, siteName, "", username, Environment.MachineName)
+							CWML.wakeOnDemandWVD(authtoken, companyCode, "", hostPoolName, siteName, "", username, System.Environment.MachineName)
 						End If
 					End If
 
@@ -1028,7 +1028,7 @@ Namespace Controllers
 												' The wake request goes out before the hosts are
 												' read, so the flags below show the state at that
 												' moment, not after the start completes.
-												wvdHelper.WakeOnDemand(accessToken, CompanyCode, TenantName, HostPoolName, Usr.UserPrincipalName, Environment.MachineName)
+												wvdHelper.WakeOnDemand(accessToken, CompanyCode, TenantName, HostPoolName, Usr.UserPrincipalName, System.Environment.MachineName)
 
 												'--- getting session hosts...
 												Dim SessionHosts As List(Of Models.WVD.HostPoolSessionHost) = Await wvdHelper.GetHostPoolSessionHosts(accessToken, CompanyCode, hp.TenantName, "Default Tenant Group", hp.HostPoolName)

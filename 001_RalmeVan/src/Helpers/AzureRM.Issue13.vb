@@ -21,12 +21,6 @@ Namespace Helpers
             End Using
         End Function
 
-        ''' <summary>The id of the directory's Company (Global) Administrator role, Nothing when it is not activated.</summary>
-        Public Async Function GetCompanyAdministratorDirectoryRoleId(graphAccessToken As String) As Task(Of String)
-            Dim roles = Await graphGet(Of Models.CWAzureRM.DirectoryRoles)(graphAccessToken, "https://graph.microsoft.com/v1.0/directoryRoles")
-            Return roles.value.Where(Function(r) r.displayName = "Company Administrator" OrElse r.displayName = "Global Administrator").Select(Function(r) r.id).FirstOrDefault()
-        End Function
-
         ''' <summary>The members of a directory role.</summary>
         Public Async Function GetUserDirectoryRoles(graphAccessToken As String, roleId As String) As Task(Of Models.CWAzureRM.msGraphUsers)
             Return Await graphGet(Of Models.CWAzureRM.msGraphUsers)(graphAccessToken, $"https://graph.microsoft.com/v1.0/directoryRoles/{roleId}/members")

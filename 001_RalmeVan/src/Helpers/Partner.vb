@@ -30,15 +30,16 @@ Public Class Partner
             If distributor.RequireOrderCode.GetValueOrDefault() AndAlso (Account.OrderProperties Is Nothing OrElse String.IsNullOrWhiteSpace(Account.OrderProperties.orderCode)) Then
                 Return New CreateMasterPartnerResult With {.ErrorMessage = "orderCode is required."}
             End If
-            Return CreateMasterPartner(Account, distributor.Name, DistributorId)
+            Return CreateMasterPartner(Account, Account.AzureADTenantId, DistributorId)
         End Using
     End Function
 
     ''' <summary>
     ''' Writes the reseller row with a new unique three-character code and its primary CWMS
-    ''' administrator (CWMSUsername/CWMSPassword). Nothing is kept when the administrator cannot be made.
+    ''' administrator (CWMSUsername/CWMSPassword), with the Azure tenant it signed up from (if any).
+    ''' Nothing is kept when the administrator cannot be made.
     ''' </summary>
-    Public Function CreateMasterPartner(Account As baseNewMasterPartner, CreatedBy As String, Optional DistributorId As Integer? = Nothing) As CreateMasterPartnerResult
+    Public Function CreateMasterPartner(Account As baseNewMasterPartner, tenantId As String, Optional DistributorId As Integer? = Nothing) As CreateMasterPartnerResult
         Dim result As New CreateMasterPartnerResult
         For Each p In GetType(baseNewMasterPartner).GetProperties()
             If p.IsDefined(GetType(RequiredAttribute), False) AndAlso String.IsNullOrWhiteSpace(CStr(p.GetValue(Account))) Then
@@ -68,7 +69,7 @@ Public Class Partner
                 .ResellerCode = code, .CompanyName = Account.CompanyName, .Address1 = Account.Address1, .Address2 = Account.Address2,
                 .City = Account.City, .State = Account.State, .Zip = Account.Zip, .Country = Account.Country, .Phone = Account.Phone,
                 .Website = Account.WebSite, .ContactFirstName = Account.ContactFirstName, .ContactLastName = Account.ContactLastName,
-                .ContactEmailAddress = Account.ContactEmailAddress, .CreatedBy = CreatedBy, .CreatedDateTime = DateTime.UtcNow,
+                .ContactEmailAddress = Account.ContactEmailAddress, .AzureTenantId = If(String.IsNullOrEmpty(tenantId), Nothing, tenantId), .CreatedDateTime = DateTime.UtcNow,
                 .Deleted = 0, .MasterPartner = 0, .PlatformOnly = 0, .SoftwareOnly = 1, .DemoPartner = 0, .ShowDefaultAppList = 0,
                 .DistributorId = DistributorId}
             Dim signUp = TryCast(Account, NewMasterPartner)
