@@ -89,7 +89,9 @@ Public Class DataCenterProvisioningTests
             Assert.Contains("Validation Network", operations)
             Assert.Contains(operations, Function(o) o.StartsWith("Deploy VPNGateway "))
             Assert.Contains(operations, Function(o) o.StartsWith("Deploy Orchestration "))
-            Assert.True(db.Database.SqlQuery(Of Integer)("SELECT COUNT(*) FROM PAIs WHERE PartnerId = 1 AND EnvironmentCode = @p0", code.ToUpperInvariant()).Single() > 0)
+            Dim environment = code.ToUpperInvariant()
+            Assert.True(db.PAIs.Any(Function(t) t.PartnerId = 1 And t.EnvironmentCode = environment))
+            Assert.True(db.Environments.Any(Function(t) t.PartnerId = 1 And t.EnvironmentCode = environment))
             db.DataCenterProvisionings.Single(Function(t) t.DataCenterCode = code).Status = "Validation Completed"
             db.SaveChanges()
         End Using

@@ -1,11 +1,9 @@
-Imports Dapper
 Imports RalmeVan.Data
 
 Namespace Helpers
     ''' <summary>
     ''' Look-ups and additions for data-centre provisioning: PAIs, environments, regions, products
-    ''' and the calling partner's organization and clients. Environments, Regions, PAIs and
-    ''' PartnerProducts are plain tables reached with Dapper through the context's connection.
+    ''' and the calling partner's organization and clients.
     ''' </summary>
     Public Class Utils
 
@@ -14,28 +12,19 @@ Namespace Helpers
             Public Property Description As String
         End Class
 
-        Friend Shared Function Query(Of T)(sql As String, Optional param As Object = Nothing) As List(Of T)
-            Using db As New RalmeVanDbContext
-                Return db.Database.Connection.Query(Of T)(sql, param).ToList()
-            End Using
-        End Function
-
-        Friend Shared Sub Execute(sql As String, param As Object)
-            Using db As New RalmeVanDbContext
-                db.Database.Connection.Execute(sql, param)
-            End Using
-        End Sub
-
         ''' <summary>The next free PAI code of the partner (codes start at 1000).</summary>
         Public Shared Function NewPAI(PartnerId As Integer) As String
-            Dim codes = Query(Of String)("SELECT PAICode FROM PAIs WHERE PartnerId = @PartnerId", New With {PartnerId})
-            Return (codes.Select(Function(c) CInt(Val(c))).DefaultIfEmpty(999).Max() + 1).ToString()
+            Using db As New RalmeVanDbContext
+                Dim codes = db.PAIs.Where(Function(t) t.PartnerId = PartnerId).Select(Function(t) t.PAICode).ToList()
+                Return (codes.Select(Function(c) CInt(Val(c))).DefaultIfEmpty(999).Max() + 1).ToString()
+            End Using
         End Function
 
         ''' <summary>The PAI code of the partner's PAI of this client, environment and region; 0 when there is none.</summary>
         Public Shared Function GetPAI(ClientCode As String, EnvironmentCode As String, RegionCode As String, Description As String, PartnerId As Integer) As Integer
-            Return CInt(Val(Query(Of String)("SELECT PAICode FROM PAIs WHERE PartnerId = @PartnerId AND EnvironmentCode = @EnvironmentCode AND CloudProviderRegionCode = @RegionCode",
-                New With {PartnerId, EnvironmentCode, RegionCode}).FirstOrDefault()))
+            Using db As New RalmeVanDbContext
+                Return CInt(Val(db.PAIs.Where(Function(t) t.PartnerId = PartnerId And t.EnvironmentCode = EnvironmentCode And t.CloudProviderRegionCode = RegionCode).Select(Function(t) t.PAICode).FirstOrDefault()))
+            End Using
         End Function
 
         ''' <summary>The PAI code of the data centre's environment and region, a new one when there is none.</summary>
@@ -45,17 +34,28 @@ Namespace Helpers
         End Function
 
         Public Shared Sub AddPAI(p As PAI)
-            Execute("INSERT INTO PAIs (PartnerId, PAICode, ClientCode, CloudProviderRegionCode, EnvironmentCode, PartnerProductId, ProductId, Description, CreatedDate) " &
-                    "VALUES (@PartnerId, @PAICode, @ClientCode, @CloudProviderRegionCode, @EnvironmentCode, @PartnerProductId, @ProductId, @Description, @CreatedDate)", p)
+            Add(Function(db) db.PAIs.Add(p))
         End Sub
 
         Public Shared Function EnvironmentExists(EnvironmentCode As String, PartnerId As Integer) As Boolean
-            Return Query(Of Integer)("SELECT 1 FROM Environments WHERE PartnerId = @PartnerId AND EnvironmentCode = @EnvironmentCode", New With {PartnerId, EnvironmentCode}).Any()
+            Using db As New RalmeVanDbContext
+                Return db.Environments.Any(Function(t) t.PartnerId = PartnerId And t.EnvironmentCode = EnvironmentCode)
+            End Using
         End Function
 
         Public Shared Function RegionExists(RegionCode As String, PartnerId As Integer) As Boolean
-            Return Query(Of Integer)("SELECT 1 FROM Regions WHERE PartnerId = @PartnerId AND CloudProviderRegionCode = @RegionCode", New With {PartnerId, RegionCode}).Any()
+            Using db As New RalmeVanDbContext
+                Return db.Regions.Any(Function(t) t.PartnerId = PartnerId And t.CloudProviderRegionCode = RegionCode)
+            End Using
         End Function
+
+        ''' <summary>Adds one row through the context.</summary>
+        Friend Shared Sub Add(addRow As Func(Of RalmeVanDbContext, Object))
+            Using db As New RalmeVanDbContext
+                addRow(db)
+                db.SaveChanges()
+            End Using
+        End Sub
 
         ''' <summary>The Azure regions: the names the Azure/Location route lists with their short codes (e.g. eastus).</summary>
         Public Shared Function GetRegions() As List(Of RegionInfo)
@@ -100,20 +100,20 @@ Namespace Helpers
 
     Public Class Environments
         Public Shared Function AddEnvironment(e As Data.Environment) As Boolean
-            Utils.Execute("INSERT INTO Environments (PartnerId, EnvironmentCode, Description, CreatedDate, ModifiedDate) VALUES (@PartnerId, @EnvironmentCode, @Description, @CreatedDate, @ModifiedDate)", e)
+            Utils.Add(Function(db) db.Environments.Add(e))
             Return True
         End Function
     End Class
 
     Public Class Regions
         Public Shared Sub AddRegion(r As Region)
-            Utils.Execute("INSERT INTO Regions (PartnerId, CloudProviderRegionCode, Description, PAICode, CreatedDate, ModifiedDate) VALUES (@PartnerId, @CloudProviderRegionCode, @Description, @PAICode, @CreatedDate, @ModifiedDate)", r)
+            Utils.Add(Function(db) db.Regions.Add(r))
         End Sub
     End Class
 
     Public Class PartnerProducts
         Public Shared Sub AddPartnerProduct(p As Data.PartnerProducts)
-            Utils.Execute("INSERT INTO PartnerProducts (PartnerId, ProductId, PAICode, EnvironmentCode, Status, CreatedDate, ModifiedDate) VALUES (@PartnerId, @ProductId, @PAICode, @EnvironmentCode, @Status, @CreatedDate, @ModifiedDate)", p)
+            Utils.Add(Function(db) db.PartnerProducts.Add(p))
         End Sub
 
         ''' <summary>The partner's root management PAI, once.</summary>
