@@ -36,10 +36,7 @@ Public Class CWAzureRMTests
     <Fact>
     Public Sub SignUpValidatesTheAccountAndRefusesATenantThatHasOne()
         Assert.Equal(HttpStatusCode.BadRequest, Call_("POST", "", EnterpriseTenant, "{""CompanyName"":""Contoso""}").StatusCode)
-        Using db = Database.Context()
-            db.dradario_Reseller.Single(Function(t) t.ResellerCode = "rvs").AzureTenantId = CspTenant
-            db.SaveChanges()
-        End Using
+        SetResellerTenant(CspTenant)
         Try
             Dim account = "{""CompanyName"":""Fabrikam"",""Address1"":""1 Main St"",""City"":""Seattle"",""State"":""WA"",""Zip"":""98101"",""Country"":""US"",
                 ""Phone"":""2065550100"",""ContactFirstName"":""Carl"",""ContactLastName"":""Csp"",""ContactEmailAddress"":""carl@fabrikam.example"",""CWMSUsername"":""carl"",
@@ -50,11 +47,36 @@ Public Class CWAzureRMTests
             Assert.Equal(HttpStatusCode.BadRequest, duplicate.StatusCode)
             Assert.Contains("already exist", Api.Text(duplicate))
         Finally
-            Using db = Database.Context()
-                db.dradario_Reseller.Single(Function(t) t.ResellerCode = "rvs").AzureTenantId = Nothing
-                db.SaveChanges()
-            End Using
+            SetResellerTenant(Nothing)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub CspAccountOfAResellerGetsTheApiAppOnceAndItsSecretStoredEncrypted()
+        SetResellerTenant(CspTenant)
+        Try
+            Dim first = JObject.Parse(Api.Text(Call_("GET", "", CspTenant)))
+            Assert.Equal("rvs", CStr(first("partnerCode")))
+            Dim again = JObject.Parse(Api.Text(Call_("GET", "", CspTenant)))
+            Assert.Equal(CStr(first("CSPAzureAppId")), CStr(again("CSPAzureAppId")))
+            Assert.Equal(CStr(first("CSPAzureAppSecret")), CStr(again("CSPAzureAppSecret")))
+            Using db = Database.Context()
+                Dim stored = db.dradario_Reseller.Single(Function(t) t.ResellerCode = "rvs")
+                Assert.Equal(CStr(first("CSPAzureAppId")), stored.CSPAzureAppId)
+                Assert.NotEqual(CStr(first("CSPAzureAppSecret")), stored.CSPAzureAppSecret)
+            End Using
+        Finally
+            SetResellerTenant(Nothing)
+        End Try
+    End Sub
+
+    Private Shared Sub SetResellerTenant(tenant As String)
+        Using db = Database.Context()
+            Dim reseller = db.dradario_Reseller.Single(Function(t) t.ResellerCode = "rvs")
+            reseller.AzureTenantId = tenant
+            If tenant Is Nothing Then reseller.CSPAzureAppId = Nothing : reseller.CSPAzureAppSecret = Nothing
+            db.SaveChanges()
+        End Using
     End Sub
 
     <Fact>

@@ -1,4 +1,3 @@
-Imports System.Web.Http
 Imports RalmeVan.Data
 
 Namespace Controllers
