@@ -50,7 +50,11 @@ Public Class GraphProvisioning
         Dim tenant = TenantOf(request)
         Dim known = parts(1) = "me" OrElse {"domains", "organization", "contracts", "applications", "servicePrincipals", "directoryRoles", "groups"}.Contains(If(parts.Length > 2, parts(2), ""))
         If Not known Then Return Nothing
-        If tenant Is Nothing Then Return If(Fallback Is Nothing, Response.Json(401, GraphError("InvalidAuthenticationToken", "Access token validation failure.")), Nothing)
+        If tenant Is Nothing Then
+            ' A token of another tenant may be the fallback's; a token nobody knows is refused.
+            Dim other = If(Fallback Is Nothing, Nothing, Fallback.Handle(request))
+            Return If(other, Response.Json(401, GraphError("InvalidAuthenticationToken", "Access token validation failure.")))
+        End If
         If parts(1) = "me" Then Return Response.Json(200, tenant("user"))
         If parts(1) <> CStr(tenant("tenant")) Then Return Response.Json(403, GraphError("Authorization_RequestDenied", "Insufficient privileges to complete the operation."))
         Dim s = State.GetOrAdd(parts(1), Function(k) New JObject From {{"applications", New JArray()}, {"servicePrincipals", New JArray()}, {"members", New JObject()}})
