@@ -31,7 +31,8 @@ Module Program
         Handlers("_messages") = twilio
         Handlers("_marketplace") = New MarketplaceApi() : Handlers("marketplaceapi.microsoft.com") = Handlers("_marketplace")
         Chained.Add(Handlers, "management.azure.com", New ArmDesktopVirtualization())
-        Chained.Add(Handlers, "graph.windows.net", New GraphWvd())
+        Dim graphWvd As New GraphWvd() : Chained.Add(Handlers, "graph.windows.net", graphWvd) : Chained.Add(Handlers, "graph.microsoft.com", graphWvd)
+        Handlers("rdbroker.wvd.microsoft.com") = New RdBroker()
         SmtpMail.Start(2525, "stubs/.mail")
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()

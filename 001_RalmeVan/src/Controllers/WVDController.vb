@@ -900,6 +900,7 @@ Public Class WVDController
         ' The activity entry is written after the add call. It names the new session host.
         ActivityHistories.WriteActivityHistory(New ActivityHistories.ActivityHistoryRecord With {.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.CreateServer,
             .PartnerID = PartnerId, .ClientID = Utilities.GetClientId(CompanyCode), .ServerName = SessionHostServer.Name, .RequestedBy = WVD.GetWVDUser(PartnerId).Email})
+        Return New HttpResponseMessage(HttpStatusCode.Created)
 
     End Function
 

@@ -177,7 +177,7 @@ Namespace Helpers
                 Next
             End If
             If Not String.IsNullOrWhiteSpace(appGroup.RemoteDesktopFriendlyName) Then
-                Await rdsSend("PATCH", wvdAccessToken, $"{hostPoolPath(tenantName & "/" & hostPoolName)}/AppGroups/{appGroupName}/RemoteDesktop", New With {.friendlyName = appGroup.RemoteDesktopFriendlyName})
+                Await rdsSend("PATCH", wvdAccessToken, $"{hostPoolPath(tenantName & "/" & hostPoolName)}/AppGroups/{appGroupName}/Desktop", New With {.friendlyName = appGroup.RemoteDesktopFriendlyName})
             End If
         End Function
 
