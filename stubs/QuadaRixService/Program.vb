@@ -204,8 +204,8 @@ Module Program
             Return list
         End If
         Dim value = Activator.CreateInstance(t)
-        If TypeOf value Is IList AndAlso t.IsGenericType Then
-            CType(value, IList).Add(Make(t.GetGenericArguments()(0), name, sent, depth + 1))
+        If TypeOf value Is IList AndAlso (t.IsGenericType OrElse t.BaseType.IsGenericType) Then ' List(Of T) or a class deriving from it (ArrayOfString)
+            CType(value, IList).Add(Make(If(t.IsGenericType, t, t.BaseType).GetGenericArguments()(0), name, sent, depth + 1))
             Return value
         End If
         For Each m In Members(t)

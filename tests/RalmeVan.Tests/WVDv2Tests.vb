@@ -130,4 +130,20 @@ Public Class WVDv2Tests
         Assert.Empty(changed("members")("Users"))
     End Sub
 
+    <Fact>
+    Public Sub HostPoolsAreCreatedWithTheirDesktopGroupAndGetSessionHostsRequested()
+        Dim headers = SignIn.WithToken(SignIn.Token())
+        Dim hp = Name("hp")
+        Dim pool = $"WVDv2/rvcl/sites/Site1/hostpools/{hp}"
+        Dim body = "{""properties"":{""friendlyName"":""HP"",""hostPoolType"":""Pooled"",""loadBalancerType"":""BreadthFirst""},""vmTemplate"":{""TemplateName"":""Name1"",""MachineSize"":""Name1"",""StorageType"":""StorageTypes1"",""Quantity"":1}}"
+        Assert.Equal(HttpStatusCode.BadRequest, Api.Send("POST", pool & "?workspaceName=rvcl", body.Replace("Pooled", "Shared"), headers).StatusCode)
+        Dim created = JObject.Parse(Api.Text(Api.Send("POST", pool & "?workspaceName=rvcl", body, headers)))
+        Assert.Equal("rvcl", CStr(JObject.Parse(Api.Text(Api.Send("GET", pool, headers:=headers)))("properties")("workspace")))
+        Assert.False(String.IsNullOrEmpty(CStr(created("properties")("registrationInfo")("token"))))
+        Assert.Equal(HttpStatusCode.Conflict, Api.Send("POST", pool & "?workspaceName=rvcl", body, headers).StatusCode)
+        Assert.Equal("Desktop", CStr(JArray.Parse(Api.Text(Api.Send("GET", pool & "/applicationgroups", headers:=headers))).Single()("properties")("applicationGroupType")))
+        Assert.Equal(HttpStatusCode.OK, Api.Send("POST", pool & "/sessionhosts", "{""TemplateName"":""Name1"",""MachineSize"":""Name1"",""StorageType"":""StorageTypes1"",""Quantity"":1}", headers).StatusCode)
+        Assert.Equal(HttpStatusCode.BadRequest, Api.Send("POST", pool & "/sessionhosts", "{""TemplateName"":""Name1"",""Quantity"":0}", headers).StatusCode)
+    End Sub
+
 End Class
