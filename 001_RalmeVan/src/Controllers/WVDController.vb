@@ -1145,7 +1145,7 @@ Public Class WVDController
             AppsAndAliases.Add(app, CurrentApp.AppAlias)
         Next
 
-        Dim CurrentApps As List(Of Models.WVD.AppGroupRemoteApps) = Await WVD.GetAppGroupRemoteApps(AccessToken, CompanyCode, TenantName, HostPoolName, AppGroupName)
+        Dim CurrentApps As List(Of Models.WVD.AppGroupRemoteApps) = Await WVD.GetAppGroupRemoteApps(AccessToken, TenantName, "Default Tenant Group", HostPoolName, AppGroupName)
         For Each kvp In AppsAndAliases
             Dim CurrentApp As Models.WVD.AppGroupRemoteApps = CurrentApps.Find(Function(f) f.AppAlias.Equals(kvp))
         Next
