@@ -146,4 +146,21 @@ Public Class WVDv2Tests
         Assert.Equal(HttpStatusCode.BadRequest, Api.Send("POST", pool & "/sessionhosts", "{""TemplateName"":""Name1"",""Quantity"":0}", headers).StatusCode)
     End Sub
 
+    <Fact>
+    Public Sub ClassicHostPoolsAreMigrated()
+        Dim headers = SignIn.WithToken(SignIn.Token())
+        Dim hp = Name("v1")
+        Const Broker As String = "rdbroker.wvd.microsoft.com/RdsManagement/V1/TenantGroups/Default%20Tenant%20Group/Tenants/"
+        AdminSignIn.StandIn("POST", Broker & hp, "{}")
+        AdminSignIn.StandIn("POST", Broker & hp & "/HostPools/" & hp, "{""maxSessionLimit"":5,""loadBalancerType"":1,""friendlyName"":""Classic""}")
+        AdminSignIn.StandIn("POST", Broker & hp & "/HostPools/" & hp & "/AppGroups/Desktop%20Application%20Group/AssignedUsers/" & hp & "@rv.local", "{}")
+        AdminSignIn.StandIn("POST", $"graph.windows.net/{Tenant}/users", $"{{""userPrincipalName"":""{hp}@rv.local""}}")
+        Dim migrated = JObject.Parse(Api.Text(Api.Send("PUT", $"WVDv2/v1migration/rvcl/{hp}?workspaceName=rvcl", "", headers)))
+        Assert.Equal(hp & "-v2", CStr(migrated("name")))
+        Assert.Equal("DepthFirst", CStr(migrated("properties")("loadBalancerType")))
+        Dim pool = $"WVDv2/rvcl/sites/Site1/hostpools/{hp}-v2"
+        Assert.Equal(hp & "@rv.local", CStr(JObject.Parse(Api.Text(Api.Send("GET", pool & "/members", headers:=headers)))("Users").Single()))
+        Assert.Equal(HttpStatusCode.NotFound, Api.Send("PUT", $"WVDv2/v1migration/rvcl/{hp}?workspaceName=rvcl", "", headers).StatusCode)
+    End Sub
+
 End Class
