@@ -34,7 +34,8 @@ Module Program
         Handlers("authorizenet") = New AuthorizeNet()
         Handlers("_marketplace") = New MarketplaceApi() : Handlers("marketplaceapi.microsoft.com") = Handlers("_marketplace")
         Chained.Add(Handlers, "management.azure.com", New ArmDesktopVirtualization())
-        Chained.Add(Handlers, "graph.windows.net", New GraphWvd())
+        Dim graphWvd As New GraphWvd() : Chained.Add(Handlers, "graph.windows.net", graphWvd) : Chained.Add(Handlers, "graph.microsoft.com", graphWvd)
+        Handlers("rdbroker.wvd.microsoft.com") = New RdBroker()
         For Each host In {"provisioning-beta.example", "provisioning.example"} : Handlers(host) = New BuildDataCenter() : Next
         Dim cj As New CjDeploy() : For Each host In {"deploy-dev.example", "deploy-val.example", "deploy.example"} : Handlers(host) = cj : Next
         Handlers("dnsprovisioning") = New DnsProvisioning()

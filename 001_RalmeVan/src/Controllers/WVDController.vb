@@ -900,6 +900,7 @@ Public Class WVDController
         ' The activity entry is written after the add call. It names the new session host.
         ActivityHistories.WriteActivityHistory(New ActivityHistories.ActivityHistoryRecord With {.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.CreateServer,
             .PartnerID = PartnerId, .ClientID = Utilities.GetClientId(CompanyCode), .ServerName = SessionHostServer.Name, .RequestedBy = WVD.GetWVDUser(PartnerId).Email})
+        Return New HttpResponseMessage(HttpStatusCode.Created)
 
     End Function
 
@@ -1144,7 +1145,7 @@ Public Class WVDController
             AppsAndAliases.Add(app, CurrentApp.AppAlias)
         Next
 
-        Dim CurrentApps As List(Of Models.WVD.AppGroupRemoteApps) = Await WVD.GetAppGroupRemoteApps(AccessToken, CompanyCode, TenantName, HostPoolName, AppGroupName)
+        Dim CurrentApps As List(Of Models.WVD.AppGroupRemoteApps) = Await WVD.GetAppGroupRemoteApps(AccessToken, TenantName, "Default Tenant Group", HostPoolName, AppGroupName)
         For Each kvp In AppsAndAliases
             Dim CurrentApp As Models.WVD.AppGroupRemoteApps = CurrentApps.Find(Function(f) f.AppAlias.Equals(kvp))
         Next
