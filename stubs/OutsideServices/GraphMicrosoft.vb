@@ -10,7 +10,7 @@ Imports Newtonsoft.Json.Linq
 Public Class GraphMicrosoft
     Inherits Handler
 
-    Private ReadOnly Directories As New Dictionary(Of String, JObject)(StringComparer.OrdinalIgnoreCase)
+    Private Shared ReadOnly Directories As New Dictionary(Of String, JObject)(StringComparer.OrdinalIgnoreCase)
 
     Public Overrides Function Handle(request As Request) As Response
         Dim parts = request.Path.Trim("/"c).Split("/"c)
@@ -66,7 +66,14 @@ Public Class GraphMicrosoft
     End Function
 
     ''' <summary>The tenant's directory, made on first use from settings.json (member names turned into ids).</summary>
-    Private Function Directory(tenant As String) As JObject
+    ''' <summary>A user that the graph.windows.net stand-in created, under the same id, so one directory answers both.</summary>
+    Public Shared Sub AddUser(tenant As String, user As JObject)
+        SyncLock Directories
+            CType(Directory(tenant)("users"), JArray).Add(user)
+        End SyncLock
+    End Sub
+
+    Private Shared Function Directory(tenant As String) As JObject
         If Not Directories.ContainsKey(tenant) Then
             Dim seed = CType(If(Program.Settings("graphDirectory")?(tenant), New JObject From {{"users", New JArray()}, {"groups", New JArray()}}).DeepClone(), JObject)
             For Each o In seed("users").Concat(seed("groups"))

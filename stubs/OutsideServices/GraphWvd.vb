@@ -37,6 +37,8 @@ Public Class GraphWvd
             item("objectType") = type
             item("tenant") = tenant
             Objects(CStr(item("objectId"))) = item
+            If type = "User" Then GraphMicrosoft.AddUser(tenant, New JObject From {{"id", item("objectId")}, {"userPrincipalName", item("userPrincipalName")},
+                {"displayName", item("displayName")}, {"accountEnabled", True}})
             Return Response.Json(201, item)
         End If
         If request.Method <> "GET" Then Return Nothing
@@ -45,14 +47,14 @@ Public Class GraphWvd
             (Not filter.Success OrElse String.Equals(CStr(o(filter.Groups(1).Value)), filter.Groups(2).Value, StringComparison.OrdinalIgnoreCase))))
     End Function
 
-    ''' <summary>Microsoft Graph for the token's directory: GET v1.0/users, v1.0/directoryRoles (the Global Administrator) and its members (the users created with "directoryRoles": ["Global Administrator"]).</summary>
+    ''' <summary>Microsoft Graph for the token's directory: GET v1.0/users, v1.0/directoryRoles (also as beta/{tenant}/directoryRoles) (the Global Administrator) and its members (the users created with "directoryRoles": ["Global Administrator"]).</summary>
     Private Function MicrosoftGraph(request As Request) As Response
         Dim tenant As String = Nothing
         Dim auth = request.Header("Authorization")
         If request.Method <> "GET" OrElse Not auth.StartsWith("Bearer ") OrElse Not LoginMicrosoftOnline.Tokens.TryGetValue(auth.Substring(7), tenant) Then Return Nothing
         Dim users = Objects.Values.Where(Function(o) CStr(o("tenant")) = tenant.ToLowerInvariant() AndAlso CStr(o("objectType")) = "User").
             Select(Function(o) New JObject From {{"id", o("objectId")}, {"userPrincipalName", o("userPrincipalName")}, {"displayName", o("displayName")}, {"directoryRoles", o("directoryRoles")}})
-        Select Case request.Path
+        Select Case Regex.Replace(request.Path, "^/beta/[^/]+/directoryRoles", "/v1.0/directoryRoles")
             Case "/v1.0/users"
                 Return Response.Json(200, New JObject From {{"value", New JArray(users)}})
             Case "/v1.0/directoryRoles"

@@ -27,7 +27,6 @@ Module Program
         Settings = JObject.Parse(File.ReadAllText(If(args.Length > 2, args(2), "stubs/OutsideServices/settings.json")))
         Dim twilio As New ApiTwilio()
         Handlers("login.microsoftonline.com") = New LoginMicrosoftOnline()
-        Handlers("graph.microsoft.com") = New GraphMicrosoft()
         Handlers("api.twilio.com") = twilio
         Handlers("_messages") = twilio
         Handlers("billing-api.example") = New CimBilling()
@@ -35,6 +34,7 @@ Module Program
         Handlers("_marketplace") = New MarketplaceApi() : Handlers("marketplaceapi.microsoft.com") = Handlers("_marketplace")
         Chained.Add(Handlers, "management.azure.com", New ArmDesktopVirtualization())
         Dim graphWvd As New GraphWvd() : Chained.Add(Handlers, "graph.windows.net", graphWvd) : Chained.Add(Handlers, "graph.microsoft.com", graphWvd)
+        Chained.Add(Handlers, "graph.microsoft.com", New GraphMicrosoft())
         Handlers("rdbroker.wvd.microsoft.com") = New RdBroker()
         For Each host In {"provisioning-beta.example", "provisioning.example"} : Handlers(host) = New BuildDataCenter() : Next
         Dim cj As New CjDeploy() : For Each host In {"deploy-dev.example", "deploy-val.example", "deploy.example"} : Handlers(host) = cj : Next

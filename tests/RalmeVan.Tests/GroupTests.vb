@@ -13,7 +13,22 @@ Public Class GroupTests
         Assert.Equal(HttpStatusCode.Created, Send("POST", "Group/rv9cw?Group=sales&RequestedBy=tests", "[{""Name"":""a@rv9cw.local""}]").StatusCode)
         Assert.Equal(HttpStatusCode.BadRequest, Send("POST", "Group/rv9cw?Group=RV9CW&RequestedBy=tests", "[]").StatusCode)
         Assert.Equal("sales", JObject.Parse(Api.Text(Send("GET", "Group?CompanyCode=rv9cw&Group=sales")))("Name").ToString())
-        Assert.Equal(HttpStatusCode.OK, Send("GET", "Group/Detailed/rv9cw?Group=sales").StatusCode)
+        ' The QuadaRix stand-in names the group's one member GetSecurityGroupsResult1; Detailed needs
+        ' that member to be a user of the client, for this call only.
+        Dim member As Data.dradario_ClientUsers
+        Using db = Database.Context()
+            member = New Data.dradario_ClientUsers With {.ClientID = db.dradario_ResellerClients.Single(Function(c) c.ClientCode = "rv9cw").ID, .UserName = "GetSecurityGroupsResult1"}
+            db.dradario_ClientUsers.Add(member)
+            db.SaveChanges()
+        End Using
+        Try
+            Assert.Equal("GetSecurityGroupsResult1", JObject.Parse(Api.Text(Send("GET", "Group/Detailed/rv9cw?Group=sales")))("Members")(0)("Name").ToString())
+        Finally
+            Using db = Database.Context()
+                db.dradario_ClientUsers.Remove(db.dradario_ClientUsers.Single(Function(u) u.ID = member.ID))
+                db.SaveChanges()
+            End Using
+        End Try
         Assert.Equal(HttpStatusCode.NotFound, Send("GET", "Group?CompanyCode=nosuchclient&Group=sales").StatusCode)
     End Sub
 
