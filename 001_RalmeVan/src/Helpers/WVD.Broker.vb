@@ -4,7 +4,7 @@ Imports Newtonsoft.Json
 Imports RalmeVan.Models.WVD
 
 Namespace Helpers
-    ''' <summary>The classic WVD members that the controllers call beyond the broker calls of WVD.*.vb (issue 13).</summary>
+    ''' <summary>The classic WVD members that the controllers call beyond the broker calls of WVD.*.vb.</summary>
     Partial Public Class WVD
 
         ''' <summary>The host pool's application groups (of "Default Tenant Group") with their users, and how many distinct users they have.</summary>

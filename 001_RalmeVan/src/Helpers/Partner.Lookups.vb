@@ -2,7 +2,7 @@ Imports RalmeVan.Data
 
 Namespace Helpers
     ''' <summary>
-    ''' Partner look-ups that the application service routes need (issue 8 piece).
+    ''' Partner look-ups that the application service routes need.
     ''' </summary>
     Partial Public Class Partner
 

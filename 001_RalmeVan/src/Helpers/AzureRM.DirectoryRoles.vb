@@ -6,8 +6,7 @@ Imports Newtonsoft.Json.Linq
 
 Namespace Helpers
     ''' <summary>
-    ''' The smallest AzureRM members that the classic WVD helpers call (issue 13), on Microsoft Graph.
-    ''' Helpers/AzureRM.vb, AzureRM.2.vb and AzureRM.Users.vb hold the whole ones.
+    ''' The directory-role calls that the classic WVD helpers make, on Microsoft Graph.
     ''' </summary>
     Partial Public Class AzureRM
 

@@ -5,7 +5,7 @@ Imports RalmeVan.Models
 
 Namespace Helpers
 ''' <summary>
-''' Issue 10's piece: the Microsoft Graph user and group calls that PAMController (with a Graph
+''' The Microsoft Graph user and group calls that PAMController (with a Graph
 ''' access token) and UtilitiesController (with a data center's domain) make.
 ''' </summary>
 Partial Public Class AzureRM

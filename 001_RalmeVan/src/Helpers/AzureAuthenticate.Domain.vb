@@ -1,6 +1,6 @@
 Namespace Helpers
 ''' <summary>
-''' Issue 10's piece: an authentication bound to the data center that has this domain, as
+''' An authentication bound to the data center that has this domain, as
 ''' UtilitiesController makes it.
 ''' </summary>
 Partial Public Class AzureAuthenticate
