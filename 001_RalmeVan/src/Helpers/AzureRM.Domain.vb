@@ -24,21 +24,6 @@ Partial Public Class AzureRM
         boundToken = AzureAuth.AccessToken
     End Sub
 
-    Private Async Function Graph(Method As String, Path As String, Token As String, Optional Body As Object = Nothing) As Task(Of String)
-        Dim request As HttpWebRequest = WebRequest.Create(graphV1 & Path)
-        request.Method = Method
-        request.ContentType = "application/json"
-        request.Headers.Add("Authorization", "Bearer " & Token)
-        If Body IsNot Nothing Then
-            Using writer As New StreamWriter(Await request.GetRequestStreamAsync())
-                writer.Write(JsonConvert.SerializeObject(Body))
-            End Using
-        End If
-        Using response = Await request.GetResponseAsync(), reader As New StreamReader(response.GetResponseStream())
-            Return reader.ReadToEnd()
-        End Using
-    End Function
-
     Public Async Function GetUser(UserPrincipalName As String, IncludeDisabled As Boolean, Optional APIRequestResponseLogID As Integer = 0) As Task(Of CWAzureRM.GraphUser)
         Dim user = Await GetUser(boundToken, UserPrincipalName)
         If user Is Nothing OrElse Not (IncludeDisabled Or user.accountEnabled) Then Throw New Exception("The user " & UserPrincipalName & " was not found.")
@@ -52,7 +37,7 @@ Partial Public Class AzureRM
 
     Public Async Function DisableUserCloud(UserPrincipalName As String) As Task(Of DisableUserResult)
         Try
-            Await Graph("PATCH", "users/" & Uri.EscapeDataString(UserPrincipalName), boundToken, New With {.accountEnabled = False})
+            Await SendAzureAsync(Of Object)("PATCH", graphV1 & "users/" & Uri.EscapeDataString(UserPrincipalName), boundToken, New With {.accountEnabled = False})
             Return New DisableUserResult With {.Success = True}
         Catch ex As Exception
             GlobalExceptionLogger.LogManual(ex)
