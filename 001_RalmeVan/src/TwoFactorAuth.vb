@@ -73,6 +73,7 @@ Public Class TwoFactorAuth
                     Dim sendError As String = New StreamReader(ex.Response.GetResponseStream()).ReadToEnd()
                     GlobalExceptionLogger.LogManual(New Exception(sendError))
                 End If
+                httpResponse?.Close()
                 response = "There was an error sending the two factor code, please try again. Error: " & ex.Message
             Catch ex As Exception
                 response = "There was an error sending the two factor code, please try again. Error: " & ex.Message

@@ -97,6 +97,21 @@ Public Class WVDTests
         Assert.Single(JArray.Parse(Api.Text(Api.Send("GET", pool & "/AppGroup", headers:=headers))))
     End Sub
 
+    ''' <summary>More broker calls than Web.config's connection limit (48) on one running API: none waits for a connection left open.</summary>
+    <Fact>
+    Public Sub CallsBeyondTheConnectionLimitAllAnswerAtOnce()
+        Dim headers = SignIn.WithToken(SignIn.Token())
+        Dim watch = Diagnostics.Stopwatch.StartNew()
+        For i = 1 To 60
+            Dim tenant As String = Nothing
+            Dim route = SeedTenant(tenant)
+            Assert.Equal(HttpStatusCode.OK, Api.Send("PATCH", route, "{""FriendlyName"":""R""}", headers).StatusCode)
+            Assert.Equal(HttpStatusCode.OK, Api.Send("DELETE", route, headers:=headers).StatusCode)
+        Next
+        Assert.Equal(HttpStatusCode.OK, Api.Send("GET", "WVD/rvcl/Tenant", headers:=headers).StatusCode)
+        Assert.InRange(watch.Elapsed.TotalSeconds, 0, 90)
+    End Sub
+
     <Fact>
     Public Sub DiagnosticActivitiesAndGlobalAdministrators()
         Dim headers = SignIn.WithToken(SignIn.Token())

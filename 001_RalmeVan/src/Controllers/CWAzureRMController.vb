@@ -38,12 +38,13 @@ Namespace Controllers
                 Dim defaultDomain As Models.CWAzureRM.azureDomain = Await azure.GetDefaultDomainInfoAsync(accessToken)
                 userInfo.defaultDomainName = defaultDomain.id
             Catch ex As Net.WebException
-                Dim response As Net.HttpWebResponse = ex.Response
-                If response.StatusCode = HttpStatusCode.Unauthorized Then
-                    Throw New Web.Http.HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.Unauthorized, ""))
-                Else
-                    Throw New Web.Http.HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, ex.Message))
-                End If
+                Using response As Net.HttpWebResponse = ex.Response
+                    If response.StatusCode = HttpStatusCode.Unauthorized Then
+                        Throw New Web.Http.HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.Unauthorized, ""))
+                    Else
+                        Throw New Web.Http.HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, ex.Message))
+                    End If
+                End Using
             End Try
 
             Dim uiReturnObj As Models.CWAzureRM.UserInfo = userInfo
@@ -526,13 +527,14 @@ Namespace Controllers
                 Dim subscriptions As List(Of Models.CWAzureRM.TenantSubscription) = Await azure.GetTenantSubscriptions(accessToken)
                 Return subscriptions
             Catch ex As Net.WebException
-                Dim response As Net.HttpWebResponse = ex.Response
-                If response.StatusCode = HttpStatusCode.Unauthorized Then
-                    Throw New Web.Http.HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "The current account does not have access to any subscriptions."))
-                Else
-                    GlobalExceptionLogger.LogManual(ex)
-                    Throw New Web.Http.HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "There was an error getting the list of subscriptions."))
-                End If
+                Using response As Net.HttpWebResponse = ex.Response
+                    If response.StatusCode = HttpStatusCode.Unauthorized Then
+                        Throw New Web.Http.HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "The current account does not have access to any subscriptions."))
+                    Else
+                        GlobalExceptionLogger.LogManual(ex)
+                        Throw New Web.Http.HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "There was an error getting the list of subscriptions."))
+                    End If
+                End Using
             End Try
 
         End Function

@@ -138,15 +138,16 @@ Namespace Controllers
                 ' through unchanged.
                 nets = Await cjDeployer.ValidateAzureNetwork(DataCenterCode, deploymentSpecifics, AddressSpace, ExistingADNetworkName)
             Catch ex As WebException
-                Dim response As HttpWebResponse = ex.Response
-                ' Only a 409 from the remote call reaches the caller with its body unchanged. Any
-                ' other WebException is logged, and the caller gets a generic 400 message.
-                If response.StatusCode = HttpStatusCode.Conflict Then
-                    Dim responseContent = New StreamReader(ex.Response.GetResponseStream()).ReadToEnd()
-                    Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.Conflict, responseContent))
-                End If
-                GlobalExceptionLogger.LogManual(ex)
-                Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "There was an error validating the network."))
+                Using response As HttpWebResponse = ex.Response
+                    ' Only a 409 from the remote call reaches the caller with its body unchanged. Any
+                    ' other WebException is logged, and the caller gets a generic 400 message.
+                    If response.StatusCode = HttpStatusCode.Conflict Then
+                        Dim responseContent = New StreamReader(ex.Response.GetResponseStream()).ReadToEnd()
+                        Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.Conflict, responseContent))
+                    End If
+                    GlobalExceptionLogger.LogManual(ex)
+                    Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "There was an error validating the network."))
+                End Using
             End Try
 
             Return nets

@@ -28,6 +28,7 @@ Public Class CIMBilling
             ' The token comes back in the "token" response header, not in the body. It is Nothing
             ' if the header is absent.
             token = response.Headers.Get("token")
+            response.Close()
             Return token
         Catch ex As Exception
             exp = ex

@@ -323,6 +323,7 @@ Namespace Helpers
         ' The server's error body becomes ErrorMessage, so callers see the service's own error
         ' text.
         Dim strBadResponse As String = New StreamReader(ex.Response.GetResponseStream()).ReadToEnd()
+        result.Close()
         newTenantResult.Success = False
         newTenantResult.ErrorMessage = strBadResponse
         Return (newTenantResult)

@@ -236,6 +236,7 @@ Namespace Helpers
                 ' only recorded once the marketplace has accepted the request.
                 Dim webResponseSubscriptionPatched As WebResponse = Await webRequestPatchSubscription.GetResponseAsync
                 Dim location() As String = webResponseSubscriptionPatched.Headers.GetValues("Operation-Location")
+                webResponseSubscriptionPatched.Close()
                 createSubscriptionEvent(subscriptionId, "ChangePlan", subscriptionPlanUpdate.planId, 0, "RalmeVan", "PendingChangePlan", Date.UtcNow)
 
             End Function
@@ -257,6 +258,7 @@ Namespace Helpers
                 End Using
                 Dim webResponseSubscriptionPatched As WebResponse = Await webRequestPatchSubscription.GetResponseAsync
                 Dim location() As String = webResponseSubscriptionPatched.Headers.GetValues("Operation-Location")
+                webResponseSubscriptionPatched.Close()
                 createSubscriptionEvent(subscriptionId, "ChangeQuantity", "", subscriptionQTYUpdate.quantity, "RalmeVan", "PendingChangeQuantity", Date.UtcNow)
 
             End Function
@@ -274,6 +276,7 @@ Namespace Helpers
                 webRequestDeleteSubscription.Headers.Add("Authorization", $"{"Bearer"} {SasSAccessToken}")
                 Dim webResponseDelete As WebResponse = Await webRequestDeleteSubscription.GetResponseAsync
                 Dim location() As String = webResponseDelete.Headers.GetValues("Operation-Location")
+                webResponseDelete.Close()
                 createSubscriptionEvent(subscriptionId, "Unsubscribe", "", 0, "RalmeVan", "PendingUnsubscribe", Date.UtcNow)
 
             End Function
@@ -296,6 +299,7 @@ Namespace Helpers
                 ' The local row is written only after the marketplace has accepted the activation,
                 ' because a failed call throws before this point.
                 Dim webResponseSubscriptionActivated As WebResponse = Await webRequestActivateSubscription.GetResponseAsync
+                webResponseSubscriptionActivated.Close()
 
                 Using azDB As New RalmeVanDbContext
                     Dim mktplaceSubscription As New MarketplaceSubscription
@@ -361,8 +365,8 @@ Namespace Helpers
                     Dim json As String = (New JavaScriptSerializer).Serialize(requestPatchOperation)
                     writerPatchSubscription.Write(json)
                 End Using
-                Dim webResponseOperationPatch As WebResponse = Await webRequestPatchOperations.GetResponseAsync
-
+                Using webResponseOperationPatch As WebResponse = Await webRequestPatchOperations.GetResponseAsync
+                End Using
             End Function
 
             ''' <summary>

@@ -46,13 +46,13 @@ Namespace Helpers
 
             ' GetResponse throws WebException for error statuses. False therefore comes back only
             ' for non-200 codes that do not throw.
-            Dim response = CType(request.GetResponse(), HttpWebResponse)
-
-            If response.StatusCode = HttpStatusCode.OK Then
-                Return True
-            Else
-                Return False
-            End If
+            Using response = CType(request.GetResponse(), HttpWebResponse)
+                If response.StatusCode = HttpStatusCode.OK Then
+                    Return True
+                Else
+                    Return False
+                End If
+            End Using
 
         End Function
 

@@ -124,8 +124,8 @@ Partial Public Class WVD
 
         ' The response body is not read. A non-success status surfaces as a WebException, because
         ' this method has no handler.
-        Dim response As WebResponse = Await (request.GetResponseAsync())
-
+        Using response As WebResponse = Await (request.GetResponseAsync())
+        End Using
     End Function
 #End Region
 
@@ -149,8 +149,8 @@ Partial Public Class WVD
 
         End Using
 
-        Dim response As WebResponse = Await (request.GetResponseAsync())
-
+        Using response As WebResponse = Await (request.GetResponseAsync())
+        End Using
 
     End Function
 #End Region
@@ -173,8 +173,8 @@ Partial Public Class WVD
 
         End Using
 
-        Dim response As WebResponse = Await (request.GetResponseAsync())
-
+        Using response As WebResponse = Await (request.GetResponseAsync())
+        End Using
 
     End Function
 End Class

@@ -113,6 +113,7 @@ Partial Public Class WVD
                 res.WVDConsentRequired = True
                 res.AppConsentRequired = True
             End If
+            httpResponse.Close()
         End Try
 
         '--------- Look for initialized indicator

@@ -63,6 +63,7 @@ Partial Public Class WVD
             End Using
 
             res = Await ApiReq.GetResponseAsync
+            res.Close()
         Catch ex As Net.WebException
             Dim webEx = ex
             Dim response = CType(webEx.Response, Net.HttpWebResponse)
@@ -70,10 +71,12 @@ Partial Public Class WVD
             ' and rethrown with only the message.
             If response.StatusCode = Net.HttpStatusCode.Conflict Then
                 _RetryFlg = True
+                response.Close()
                 GlobalExceptionLogger.LogManual(New Exception($"Tenant Name: {companyCode} already exist. Will alter tenant name and recreate."))
             Else
                 Dim _ErrorMessage As String = (New StreamReader(webEx.Response.GetResponseStream())).ReadToEnd()
                 GlobalExceptionLogger.LogManual(New Exception(_ErrorMessage))
+                response.Close()
                 Throw New Exception(webEx.Message)
             End If
 

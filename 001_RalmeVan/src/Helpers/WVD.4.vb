@@ -39,8 +39,9 @@ Partial Public Class WVD
                 streamWriter.Write(output)
             End Using
 
-            Dim webres = Await http.GetResponseAsync()
-            Dim httpres As HttpWebResponse = DirectCast(webres, HttpWebResponse)
+            Using webres = Await http.GetResponseAsync()
+                Dim httpres As HttpWebResponse = DirectCast(webres, HttpWebResponse)
+            End Using
 
         Catch ex
             ' Any failure here moves on to the next attempt. This includes a non-success status,
@@ -67,8 +68,9 @@ Partial Public Class WVD
                     streamWriter.Write(output)
                 End Using
 
-                Dim webres = Await http.GetResponseAsync()
-                Dim httpres As HttpWebResponse = DirectCast(webres, HttpWebResponse)
+                Using webres = Await http.GetResponseAsync()
+                    Dim httpres As HttpWebResponse = DirectCast(webres, HttpWebResponse)
+                End Using
                 tryNext = False
             Catch ex
                 tryNext = True
@@ -95,8 +97,9 @@ Partial Public Class WVD
                     streamWriter.Write(output)
                 End Using
 
-                Dim webres = Await http.GetResponseAsync()
-                Dim httpres As HttpWebResponse = DirectCast(webres, HttpWebResponse)
+                Using webres = Await http.GetResponseAsync()
+                    Dim httpres As HttpWebResponse = DirectCast(webres, HttpWebResponse)
+                End Using
             Catch ex
                 GlobalExceptionLogger.LogManual(ex)
                 Throw New Exception("Error adding tenant creator to WVD application.")
@@ -116,9 +119,9 @@ Partial Public Class WVD
         http.Headers.Add("Authorization", String.Format("{0} {1}", "Bearer", wvdAccessToken))
         ' The PUT carries no body, so the length is set to zero explicitly.
         http.ContentLength = 0
-        Dim webres = Await http.GetResponseAsync()
-        Dim httpres As HttpWebResponse = DirectCast(webres, HttpWebResponse)
-
+        Using webres = Await http.GetResponseAsync()
+            Dim httpres As HttpWebResponse = DirectCast(webres, HttpWebResponse)
+        End Using
     End Function
 
     ''' <summary>

@@ -26,7 +26,8 @@ Partial Public Class WVD
             Dim sJson As String = New System.Web.Script.Serialization.JavaScriptSerializer().Serialize(Tenant)
             writer.Write(sJson)
         End Using
-        Dim webResp As WebResponse = Await request.GetResponseAsync()
+        Using webResp As WebResponse = Await request.GetResponseAsync()
+        End Using
     End Function
 
     Async Function GetTenant(ByVal wvdAccessToken As String, ByVal tenantName As String, ByVal tenantGroupName As String, Optional ByVal nextPage As String = "") As Task(Of TenantInfo)
@@ -52,6 +53,7 @@ Partial Public Class WVD
             Return aadClient
         Catch ex As WebException
             Dim webResponse = DirectCast(ex.Response, HttpWebResponse)
+            webResponse?.Close()
             Return Nothing
         End Try
     End Function
@@ -63,7 +65,8 @@ Partial Public Class WVD
         request.Method = "DELETE"
         request.ContentType = "application/json"
         request.Headers.Add("Authorization", String.Format("{0} {1}", "Bearer", wvdAccessToken))
-        Dim webResp As WebResponse = Await request.GetResponseAsync()
+        Using webResp As WebResponse = Await request.GetResponseAsync()
+        End Using
     End Function
 #End Region
 

@@ -193,7 +193,7 @@ Partial Public Class WVD
                 Dim strErr = New StreamReader(WebEx.Response.GetResponseStream()).ReadToEnd()
                 GlobalExceptionLogger.LogManual(New Exception(strErr))
             End If
-
+            httpResponse.Close()
             Return Nothing
 
         Catch ex As Exception
@@ -221,8 +221,8 @@ Partial Public Class WVD
 
         ' A non-success status throws here, so the default desktop is only created after the pool
         ' itself was created.
-        Dim response As WebResponse = Await request.GetResponseAsync()
-
+        Using response As WebResponse = Await request.GetResponseAsync()
+        End Using
         Dim newRDSApp As New RDSRemoteDesktop
         newRDSApp.appGroupName = "Desktop Application Group"
         newRDSApp.description = ""

@@ -38,8 +38,8 @@ Partial Public Class WVD
 		End Using
 
 		' An error status throws a WebException to the caller; the response body is not read.
-		Dim TenantGroups As WebResponse = Await request.GetResponseAsync
-
+		Using TenantGroups As WebResponse = Await request.GetResponseAsync
+		End Using
 	End Function
 
 	''' <summary>
@@ -60,8 +60,8 @@ Partial Public Class WVD
 
 		' GetResponseAsync throws on an error status, so the pool is removed from the management
 		' service only after the DELETE succeeds.
-		Dim TenantGroups As WebResponse = Await request.GetResponseAsync
-
+		Using TenantGroups As WebResponse = Await request.GetResponseAsync
+		End Using
 		Dim cwSoap As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(companyCode)
 		Dim b As Boolean = cwSoap.DeleteResourcePool(QuadaRixWS.GetAuthToken(companyCode), companyCode, HostPoolName)
 		cwSoap.Close()

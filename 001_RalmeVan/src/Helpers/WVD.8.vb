@@ -82,7 +82,7 @@ Partial Public Class WVD
             If excResponse Is Nothing OrElse excResponse.StatusCode <> HttpStatusCode.NotFound Then
                 GlobalExceptionLogger.LogManual(ex)
             End If
-
+            excResponse?.Close()
             Return Nothing
         End Try
     End Function
@@ -126,7 +126,7 @@ Partial Public Class WVD
             If excResponse Is Nothing OrElse excResponse.StatusCode <> HttpStatusCode.NotFound Then
                 GlobalExceptionLogger.LogManual(ex)
             End If
-
+            excResponse?.Close()
             Return Nothing
         End Try
     End Function
@@ -156,6 +156,7 @@ Partial Public Class WVD
         ' Nothing is caught here, so a failed remote-app or group delete throws to the caller. The
         ' getters return Nothing instead.
         response = Await request.GetResponseAsync()
+        response.Close()
     End Function
 
 End Class

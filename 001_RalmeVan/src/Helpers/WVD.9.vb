@@ -169,12 +169,13 @@ Partial Public Class WVD
 
         Catch ex As WebException
             'error handler here
-            Dim errorResp As HttpWebResponse = DirectCast(ex.Response, HttpWebResponse)
-            ' A missing session host returns Nothing without logging. Other web errors are logged
-            ' and also return Nothing, and non-web exceptions propagate.
-            If errorResp IsNot Nothing AndAlso errorResp.StatusCode = HttpStatusCode.NotFound Then Return Nothing
-            GlobalExceptionLogger.LogManual(ex)
-            Return Nothing
+            Using errorResp As HttpWebResponse = DirectCast(ex.Response, HttpWebResponse)
+                ' A missing session host returns Nothing without logging. Other web errors are logged
+                ' and also return Nothing, and non-web exceptions propagate.
+                If errorResp IsNot Nothing AndAlso errorResp.StatusCode = HttpStatusCode.NotFound Then Return Nothing
+                GlobalExceptionLogger.LogManual(ex)
+                Return Nothing
+            End Using
         End Try
 
     End Function

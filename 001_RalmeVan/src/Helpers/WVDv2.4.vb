@@ -47,7 +47,7 @@ Partial Public Class WVDv2
             ' A 404 means the host does not exist and yields Nothing instead of an error. Callers
             ' must test for Nothing.
             If errorResponse IsNot Nothing AndAlso errorResponse.StatusCode = HttpStatusCode.NotFound Then
-
+                errorResponse.Close()
                 Return Nothing
 
             Else
@@ -55,6 +55,7 @@ Partial Public Class WVDv2
                 ' Every other failure is logged with full detail here, because the caller only
                 ' sees this generic message.
                 GlobalExceptionLogger.LogManual(ex)
+                errorResponse?.Close()
                 Throw New Exception("There was an error getting the session host.")
 
             End If
@@ -120,8 +121,8 @@ Partial Public Class WVDv2
 
         ' The response body is not read. A failed delete surfaces as a WebException to the caller.
         ' By then the management server delete and the history record have already happened.
-        Await request.GetResponseAsync
-
+        Using response = Await request.GetResponseAsync
+        End Using
     End Function
 
     <System.Diagnostics.DebuggerStepThrough()>

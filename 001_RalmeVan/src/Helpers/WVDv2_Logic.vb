@@ -34,7 +34,8 @@ Namespace Helpers
 
             ' There is no catch here, so any non-success status reaches the caller as a
             ' WebException. The response is awaited only so the call finishes before returning.
-            Dim response = Await request.GetResponseAsync()
+            Using response = Await request.GetResponseAsync()
+            End Using
         End Function
 
 
@@ -69,6 +70,7 @@ Namespace Helpers
                 'API errors will throw a web exception but the web exception might contain a valid response.
                 Dim e = ex
                 Dim httpResponse = CType(e.Response, HttpWebResponse)
+                httpResponse?.Close()
                 ' Every web error, a rate limit included, comes back as an empty list, so callers
                 ' cannot tell a failed call from a group with no start menu apps.
                 Return New List(Of Models.WVD.RDSStartMenuApp)
@@ -112,7 +114,8 @@ Namespace Helpers
                 streamWriter.Write(requestJson)
             End Using
 
-            Dim response = Await request.GetResponseAsync()
+            Using response = Await request.GetResponseAsync()
+            End Using
         End Function
 
 
@@ -134,7 +137,8 @@ Namespace Helpers
 
             ' Unlike the user assignment methods, failures are not caught here and reach the
             ' caller.
-            Dim response = Await request.GetResponseAsync()
+            Using response = Await request.GetResponseAsync()
+            End Using
         End Function
 
 
@@ -158,8 +162,8 @@ Namespace Helpers
             request.ContentLength = 0
 
             Try
-                Dim response = Await request.GetResponseAsync()
-
+                Using response = Await request.GetResponseAsync()
+                End Using
             Catch ex As WebException
                 'API errors will throw a web exception but the web exception might contain a valid response.
                 Dim e = ex
@@ -179,6 +183,7 @@ Namespace Helpers
                     ' recorded next to the exception.
                     Dim stringResponse As String = New StreamReader(e.Response.GetResponseStream()).ReadToEnd()
                     GlobalExceptionLogger.LogManual(New Exception(stringResponse))
+                    httpResponse.Close()
                 End If
             End Try
         End Function
@@ -201,8 +206,8 @@ Namespace Helpers
             request.Headers.Add("Authorization", $"{"Bearer"} {wvdAccessToken}")
 
             Try
-                Dim response = Await request.GetResponseAsync()
-
+                Using response = Await request.GetResponseAsync()
+                End Using
             Catch ex As WebException
                 'API errors will throw a web exception but the web exception might contain a valid response.
                 Dim e = ex
@@ -221,6 +226,7 @@ Namespace Helpers
                     ' not the user was removed.
                     Dim stringResponse As String = New StreamReader(e.Response.GetResponseStream()).ReadToEnd()
                     GlobalExceptionLogger.LogManual(New Exception(stringResponse))
+                    httpResponse.Close()
                 End If
             End Try
         End Function
