@@ -35,6 +35,8 @@ Public Class Reports
         Public Property CompanyId As Integer
         Public Property CompanyCode As String
         Public Property CompanyName As String
+        ''' <summary>The company name as the master-client report's query names its column.</summary>
+        Public Property CustomerName As String
         Public Property CompanyIsDeleted As Boolean
         Public Property PartnerCharacters As PartnerCharacters
         Public Property nextline As String

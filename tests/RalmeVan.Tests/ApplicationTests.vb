@@ -44,4 +44,15 @@ Public Class ApplicationTests
         Assert.True(CBool(custom("Subscription")))
     End Sub
 
+    <Fact>
+    Public Sub CustomApplicationsAreRefusedToAPartnerOnTheDefaultList()
+        Dim token = SignIn.Token()
+        For Each refused In {ClientTests.Post(token, "Application/Custom", New With {.ApplicationName = ClientTests.Unique("Custom "), .CreatedBy = "tests", .VersionInfoNotRequired = True}),
+                             ClientTests.Put(token, "Application/Custom/800", New With {.ApplicationName = "Any", .CreatedBy = "tests", .UpdatedBy = "tests"}),
+                             ClientTests.Put(token, "Application/Custom/SubPartner/rvs", {New With {.ApplicationId = 800}})}
+            Assert.Equal(HttpStatusCode.BadRequest, refused.StatusCode)
+            Assert.Contains("only supported when enabled", Api.Text(refused))
+        Next
+    End Sub
+
 End Class

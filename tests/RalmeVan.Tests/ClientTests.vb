@@ -123,10 +123,12 @@ Public Class ClientTests
     Public Sub PutClientUpdatesAClientOnlyOnceItIsCreated()
         Dim token = SignIn.Token()
         Dim body = NewClient("Put Client")
+        body("Address2") = "Suite 1"
         Dim code = JToken.Parse(Api.Text(Post(token, "Client", body))).ToString()
         body.Remove("CreatedBy") : body.Remove("DataCenter")
         body("UpdatedBy") = "tests"
         body("Address1") = "2 Road"
+        body("Address2") = "Suite 2"
         body("forcePasswordComplexity") = True
         Dim pending = Put(token, "Client/" & code, body)
         Assert.Equal(HttpStatusCode.BadRequest, pending.StatusCode)
@@ -139,6 +141,8 @@ Public Class ClientTests
             Assert.Equal("2 Road", client.Address1)
             Assert.Equal(1, client.ForcePasswordComplexity)
             Assert.Equal(103, db.CompanyCodes.Single(Function(t) t.CompanyCode1 = code).State)
+            Dim history = db.ActivityHistories.Single(Function(h) h.ClientID = client.ID AndAlso h.PreviousAddress2 IsNot Nothing)
+            Assert.Equal({"1 Road", "Suite 1"}, {history.PreviousAddress1, history.PreviousAddress2})
         End Using
     End Sub
 

@@ -74,8 +74,8 @@ Public Class CustomAuthenticationTests
     End Sub
 
     <Fact>
-    Public Sub TwoFactorSignInSendsACodeAndValidateTurnsOnlyTheRightCodeIntoAToken()
-        Dim name = NewUser(Admin())
+    Public Sub TwoFactorSignInOfASubPartnersUserSendsACodeAndValidateTurnsOnlyTheRightCodeIntoAToken()
+        Dim name = NewUser(Admin(), ",""PartnerCode"":""rvs""")
         SetTwoFactor(name, True, Nothing)
         Dim pending = JObject.Parse(Api.Text(SignInUser(name, "Secret-Pass-1")))
         Assert.Null(pending("token"))

@@ -69,6 +69,7 @@ Public Class ReportTests
         Dim clients = GetJson("Report/MasterClient?CompanyCode=rvsc")
         Dim rvsc = clients.Single()
         Assert.Equal("RVSC", CStr(rvsc("CompanyCode")))
+        Assert.Equal("RalmeVan Sub Client", CStr(rvsc("CompanyName")))
         Assert.Equal(3, CInt(rvsc("EndUserCount")))
         Assert.Equal("rvs", CStr(rvsc("PartnerCharacters")("PartnerCode")))
     End Sub

@@ -57,6 +57,16 @@ Public Class UserTests
     End Sub
 
     <Fact>
+    Public Sub StandardUserIsRenamed()
+        Dim name = "s" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Send("POST", "User/rv9ns", "[{""FirstName"":""F" & name & """,""LastName"":""L"",""UserName"":""" & name & """,""CreatedBy"":""tests""}]")
+        Dim user = name & "@rv9ns.local"
+        SetState(user, 200)
+        Assert.Equal(HttpStatusCode.OK, Send("PUT", "User/rv9ns/" & user, "{""FirstName"":""F" & name & """,""LastName"":""L"",""UserName"":""r" & name & """,""UpdatedBy"":""tests""}").StatusCode)
+        Assert.Equal("r" & user, Row(user).UpdatedUserName)
+    End Sub
+
+    <Fact>
     Public Sub CloudWorkspaceUserIsShownListedPagedAndUpdated()
         Dim user = NewWorkspaceUser(True)
         Assert.Equal("Available", JObject.Parse(Api.Text(Send("GET", "User/CloudWorkspace/rv9cw/" & user)))("Status").ToString())

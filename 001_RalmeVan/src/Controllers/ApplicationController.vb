@@ -282,7 +282,7 @@ Namespace Controllers
                                                                  Where t.ID = PartnerID).Single
 
                 'verify that show default app list is off
-                If reseller.ShowDefaultAppList = True Then
+                If reseller.ShowDefaultAppList = 1 Then
                     Return Request.CreateResponse(Net.HttpStatusCode.BadRequest, (
                         New HttpError("Custom applications are only supported when enabled.")))
                 End If
@@ -377,7 +377,7 @@ Namespace Controllers
                                                                  Where t.ID = PartnerID).Single
 
                 'verify that show default app list is off
-                If reseller.ShowDefaultAppList = True Then
+                If reseller.ShowDefaultAppList = 1 Then
                     Return Request.CreateResponse(Net.HttpStatusCode.BadRequest, (
                         New HttpError("Custom applications are only supported when enabled.")))
                 End If
@@ -662,7 +662,7 @@ Namespace Controllers
                 Dim customer = (From t In db.dradario_Reseller
                                 Where t.ID = PartnerID).Single
 
-                If customer.ShowDefaultAppList = -1 Then
+                If customer.ShowDefaultAppList = 1 Then
 
                     Return Request.CreateResponse(Net.HttpStatusCode.BadRequest, (
                        New HttpError("Custom applications are only supported when enabled.")))

@@ -173,7 +173,7 @@ Namespace Controllers
                 End If
 
                 If cpr.t.Address2 <> Client.Address2 Then
-                    ah.PreviousAddress1 = cpr.t.Address1
+                    ah.PreviousAddress2 = cpr.t.Address2
                     cpr.t.Address2 = Client.Address2
                 End If
 

@@ -93,6 +93,7 @@ Namespace Controllers
                 Dim _manager As UserManager(Of Microsoft.AspNet.Identity.EntityFramework.IdentityUser) = New UserManager(Of Microsoft.AspNet.Identity.EntityFramework.IdentityUser)(New Microsoft.AspNet.Identity.EntityFramework.UserStore(Of Microsoft.AspNet.Identity.EntityFramework.IdentityUser)(_dbcontext))
                 Dim UseIdentityUser As Microsoft.AspNet.Identity.EntityFramework.IdentityUser = _manager.FindById(CustomAuthenticationUser.UserId)
 
+                GetUserPartnerId = PartnerId
                 If UseIdentityUser IsNot Nothing Then
                     CAUserDetails.User = GetUser(UseIdentityUser.UserName)
                 Else

@@ -595,7 +595,7 @@ Namespace Controllers
                     Dim tempResult As New MasterClient
 
                     tempResult.CompanyCode = mc.CompanyCode.ToUpper
-                    tempResult.CompanyName = mc.CompanyName
+                    tempResult.CompanyName = mc.CustomerName
                     tempResult.CompanyIsDeleted = False
 
                     Dim gh As New GetHelpers

@@ -92,7 +92,7 @@ Namespace Controllers
             If String.IsNullOrWhiteSpace(User.UserName) Then Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("User UserName is required."))
             If String.IsNullOrWhiteSpace(User.LastName) Then User.LastName = ""
 
-            If UsernameExist(User.UserName.Trim, CompanyCode) = False Then
+            If UsernameExist(Username.Trim, CompanyCode) = False Then
                 Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("User does not exist."))
             End If
 
