@@ -6,8 +6,12 @@
 ' POST /tenants/{id}/authorize gave (else 401). Tenants are the one in settings.json's
 ' cloudInsights.tenant and those pre-provisioned with POST /tenants; each is RUNNING. The tenant
 ' host answers fixed assets (virtual machines named after the seeded data centre dc1 and client
-' rvcl, one acquisition unit and its data source), the lake metadata and time series, and keeps the
-' data collectors it is sent, so a later GET /rest/v1/collector/datasources sees them.
+' rvcl, one acquisition unit and its data source) and the lake metadata, and keeps the data
+' collectors it is sent, so a later GET /rest/v1/collector/datasources sees them. Time series are
+' those a test sets with POST http://127.0.0.1:8888/rv-tenant.staging.cloudinsights.netapp.com/_timeseries
+' ({"host", "measurement", "metric", "timeseries": [{"time", "value"}]}); the time-series query
+' answers those of its measurement and metric whose host its filter (host:*name*) matches, with the
+' points between fromTimeMs and toTimeMs.
 Imports Newtonsoft.Json.Linq
 
 Public Class CloudInsightsGateway
@@ -15,6 +19,7 @@ Public Class CloudInsightsGateway
 
     Private ReadOnly Tenants As New Concurrent.ConcurrentDictionary(Of String, JObject)
     Private ReadOnly GreenTokens As New Concurrent.ConcurrentDictionary(Of String, String)
+    Private ReadOnly Series As New Concurrent.ConcurrentQueue(Of JObject)
     Private ReadOnly DataSources As New JArray(New JObject From {{"id", "ds-1"}, {"name", "dc1 Azure"}, {"status", "SUCCESS"}, {"vendor", "Microsoft"},
         {"model", "Azure"}, {"acquisitionUnit", New JObject From {{"id", "au-1"}, {"name", "dc1-au"}, {"status", "CONNECTED"}}}})
 
@@ -47,6 +52,10 @@ Public Class CloudInsightsGateway
                     {"expiresAt", DateTime.UtcNow.AddHours(1).ToString("o")}, {"self", $"/api/v1/tenants/{parts(3)}/authorize"}})
             End If
             Return Nothing
+        End If
+        If parts.Length = 2 AndAlso parts(1) = "_timeseries" AndAlso request.Method = "POST" Then
+            Series.Enqueue(JObject.Parse(request.Body))
+            Return Response.Json(201, New JObject())
         End If
         If parts.Length < 3 OrElse parts(0) <> "rest" Then Return Nothing
         If Not GreenTokens.ContainsKey(bearer) Then Return Failure(401, "Invalid token.")
@@ -85,7 +94,10 @@ Public Class CloudInsightsGateway
                 Return Response.Json(200, New JObject From {{"tenantId", GreenTokens(bearer)}, {"measurements", New JArray(
                     New JObject From {{"category", "cloudworkspace"}, {"name", "win_cpu"}, {"metricSet", New JObject From {{"usage", New JObject From {{"name", "Percent_Processor_Time"}}}}}})}})
             Case "GET lake/query/timeseries"
-                Return Response.Json(200, New JArray(New JObject From {{"id", "ts-1"}, {"isDownsampled", False}, {"timeseries", New JArray()}}))
+                Dim host = request.QueryValue("filter").Replace("host:", "").Trim("*"c)
+                Dim from = Long.Parse(request.QueryValue("fromTimeMs")), upTo = Long.Parse(request.QueryValue("toTimeMs"))
+                Return Response.Json(200, New JArray(Series.Where(Function(s) CStr(s("host")).Contains(host) AndAlso CStr(s("measurement")) = request.QueryValue("measurement") AndAlso CStr(s("metric")) = request.QueryValue("metric")).
+                    Select(Function(s) New JObject From {{"id", s("host")}, {"isDownsampled", False}, {"timeseries", New JArray(s("timeseries").Where(Function(p) CLng(p("time")) >= from AndAlso CLng(p("time")) <= upTo))}})))
         End Select
         Return Nothing
     End Function

@@ -14,6 +14,15 @@ Public Class Request
     Public Method, Target, Host, Path, Query, Body As String
     Public ReadOnly Headers As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
+    ''' <summary>A query-string value, unescaped; "" when it is absent.</summary>
+    Public Function QueryValue(name As String) As String
+        For Each pair In If(Query, "").TrimStart("?"c).Split("&"c)
+            Dim eq = pair.IndexOf("="c)
+            If eq > 0 AndAlso Uri.UnescapeDataString(pair.Substring(0, eq)).Equals(name, StringComparison.OrdinalIgnoreCase) Then Return Uri.UnescapeDataString(pair.Substring(eq + 1).Replace("+", " "))
+        Next
+        Return ""
+    End Function
+
     ''' <summary>Reads one request (head and body); Nothing when the client has closed the connection.</summary>
     Public Shared Function Read(stream As Stream) As Request
         Dim line = ReadLine(stream)

@@ -1,7 +1,7 @@
 ' Stands in for the Azure Marketplace SaaS fulfilment API, https://marketplaceapi.microsoft.com/api/saas
 ' (Helpers/Marketplace.Azure): subscriptions (list, get, listAvailablePlans, resolve, PATCH plan or
-' quantity, DELETE). It is billing: a subscription nobody has set answers as unpaid
-' ("PendingFulfillmentStart", no plan change allowed). A test sets a subscription with
+' quantity, activate, DELETE). It is billing: a subscription nobody has set answers as unpaid
+' ("PendingFulfillmentStart", no plan change or activation allowed). A test sets a subscription with
 ' POST http://127.0.0.1:8888/_marketplace/subscriptions and the subscription's JSON (its "id",
 ' "saasSubscriptionStatus", ...; an optional "token" is what resolve accepts for it). Calls need a
 ' bearer token from the login.microsoftonline.com stand-in.
@@ -40,8 +40,9 @@ Public Class MarketplaceApi
             Return Response.Json(200, New JObject From {{"plans", New JArray(New JObject From {{"planId", "basic"}, {"displayName", "Basic"}, {"isPrivate", False}},
                 New JObject From {{"planId", "premium"}, {"displayName", "Premium"}, {"isPrivate", False}})}})
         End If
-        If parts.Length <> 4 Then Return Nothing
-        Select Case request.Method
+        Dim activate = parts.Length = 5 AndAlso parts(4) = "activate" AndAlso request.Method = "POST" ' takes the plan and quantity as a PATCH does
+        If parts.Length <> 4 AndAlso Not activate Then Return Nothing
+        Select Case If(activate, "PATCH", request.Method)
             Case "GET"
                 Return Response.Json(200, Shown(subscription))
             Case "PATCH"

@@ -47,7 +47,11 @@ Public Class CloudInsightsTests
         Dim collector = JObject.Parse(Api.Text(Ci("dc1/Azure/DataCollector" & query, "POST", "")))
         Assert.Equal("au-1", CStr(collector("acquisitionUnit")))
         Assert.Contains("cloudworkspace.win_cpu.Percent_Processor_Time", JArray.Parse(Api.Text(Ci("dc1/TimeSeriesMetrics/"))).Values(Of String))
-        Assert.Equal(HttpStatusCode.OK, Ci("dc1/win_cpu?IsTimeSeries=true").StatusCode)
+        Dim metric = "m" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        AdminSignIn.StandIn("POST", "rv-tenant.staging.cloudinsights.netapp.com/_timeseries", $"{{""host"":""dc1cwmgr1"",""measurement"":""win_cpu"",""metric"":""{metric}"",""timeseries"":[{{""time"":1000,""value"":42}},{{""time"":9000,""value"":7}}]}}")
+        Dim data = JObject.Parse(Api.Text(Ci($"dc1/win_cpu.{metric}?IsTimeSeries=true&fromDate=0&toDate=5000")))
+        Assert.Equal(1, CInt(data("count")))
+        Assert.Equal(42, CInt(data("timeseries")("timeseries").Single()("value")))
         Assert.Equal(HttpStatusCode.BadRequest, Ci("dc9/AcquisitionUnit").StatusCode)
     End Sub
 

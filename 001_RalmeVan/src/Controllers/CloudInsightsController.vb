@@ -918,8 +918,15 @@ Namespace Controllers
             Next
 
             Dim result As New List(Of RalmeVan.Models.CloudInsights.CITimeSeriesQueryResponse)
+            For Each vm In VMlist
+                result.AddRange(Await DRARORO.GETciTimeSeries(accessToken, ciStatus.hostname, vm.Value, Query, fromDate, toDate))
+            Next
 
-            Return New RalmeVan.Models.CloudInsights.CIDataResponse()
+            ' One row a series (its id and number of points); the series' points together under the query.
+            Return New RalmeVan.Models.CloudInsights.CIDataResponse() With {.count = result.Count, .objectCount = VMlist.Count,
+                .rows = result.Select(Function(r) New RalmeVan.Models.CloudInsights.rowInfo With {.id = r.id, .objectCount = If(r.timeseries, New List(Of RalmeVan.Models.CloudInsights.CITimeseries)).Count}).ToList(),
+                .timeseries = New RalmeVan.Models.CloudInsights.CITimeSeriesQueryResponse With {.id = Query, .isDownsampled = result.Any(Function(r) r.isDownsampled),
+                    .timeseries = result.Where(Function(r) r.timeseries IsNot Nothing).SelectMany(Function(r) r.timeseries).ToList()}}
         End Function
 
 

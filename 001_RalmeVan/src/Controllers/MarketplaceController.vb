@@ -160,5 +160,24 @@ Namespace Controllers
 
         End Function
 
+        ''' <summary>
+        ''' Activates a resolved purchase for the caller's partner; the subscription's tenant is its
+        ''' beneficiary's, as the marketplace gives it.
+        ''' </summary>
+        <Route("azure/subscriptions/{subscriptionId}/activate")>
+        <AuthorizationRequiredCustomAuth>
+        <AdminRoleAccess>
+        Public Async Function PostSasSSubscriptionActivation(<FromUri()> ByVal subscriptionId As String, <FromBody()> ByVal SasSSubscriptionActivationInfo As Models.Marketplace.Azure.SasSSubscriptionActivationInfo) As Task(Of System.Net.Http.HttpResponseMessage)
+
+            Dim helper As New Helpers.Marketplace.Azure
+            Dim tHelper As New Helpers.AzureAuthenticate()
+            Dim token As String = tHelper.getAccessToken(Helpers.AzureAuthenticate.AzureScope.SaaS, "")
+            Dim partnerCode As String = (New authServices.TokenServices).GetPartnerCode(Request.Headers.GetValues("Token").Single)
+            Dim subscription = Await helper.getSasSSubscriptionAsync(token, subscriptionId)
+            Await helper.activateSasSSubscriptionAsync(token, subscriptionId, partnerCode, subscription.beneficiary?.tenantId, SasSSubscriptionActivationInfo)
+            Return Request.CreateResponse(HttpStatusCode.OK)
+
+        End Function
+
     End Class
 End Namespace

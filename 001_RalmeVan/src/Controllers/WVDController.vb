@@ -1147,7 +1147,11 @@ Public Class WVDController
 
         Dim CurrentApps As List(Of Models.WVD.AppGroupRemoteApps) = Await WVD.GetAppGroupRemoteApps(AccessToken, TenantName, "Default Tenant Group", HostPoolName, AppGroupName)
         For Each kvp In AppsAndAliases
-            Dim CurrentApp As Models.WVD.AppGroupRemoteApps = CurrentApps.Find(Function(f) f.AppAlias.Equals(kvp))
+            Dim CurrentApp As Models.WVD.AppGroupRemoteApps = CurrentApps.Find(Function(f) f.AppAlias.Equals(kvp.Value))
+            If CurrentApp Is Nothing Then Await WVD.PostRDSRemoteApp(AccessToken, TenantName, "Default Tenant Group", HostPoolName, AppGroupName, kvp.Key, kvp.Value)
+        Next
+        For Each CurrentApp In CurrentApps.Where(Function(f) Not AppsAndAliases.ContainsValue(f.AppAlias))
+            Await WVD.DeleteRDSRemoteApp(AccessToken, TenantName, "Default Tenant Group", HostPoolName, AppGroupName, CurrentApp.RemoteAppName)
         Next
 
         Return New HttpResponseMessage() With
@@ -1193,6 +1197,13 @@ Public Class WVDController
         Dim CurrentUsers As List(Of Models.WVD.AppGroupUser) = Await WVD.GetAppGroupUsers(AccessToken, CompanyCode, TenantName, HostPoolName, AppGroupName)
 
         Dim sessionHosts As List(Of Models.WVD.HostPoolSessionHost) = Await WVD.GetHostPoolSessionHosts(AccessToken, CompanyCode, TenantName, "Default Tenant Group", HostPoolName, "")
+        Dim CurrentNames = CurrentUsers.Select(Function(u) u.UserPrincipalName).ToList()
+        For Each upn As String In CurrentNames.Except(Usernames, StringComparer.OrdinalIgnoreCase)
+            Await WVD.DeleteHostPoolAppGroupUser(AccessToken, TenantName, "Default Tenant Group", HostPoolName, AppGroupName, upn)
+        Next
+        For Each upn As String In Usernames.Except(CurrentNames, StringComparer.OrdinalIgnoreCase)
+            Await WVD.PostHostPoolAppGroupUser(AccessToken, TenantName, "Default Tenant Group", HostPoolName, AppGroupName, upn)
+        Next
 
         Return New HttpResponseMessage() With {
             .StatusCode = HttpStatusCode.OK
