@@ -20,7 +20,8 @@ VALUES
   (2, 'RalmeVan Sub Partner', 'rvs', '2 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0101', 'https://example.com',
    0, 'seed', UTC_TIMESTAMP(), 0, 1, 1, 0, 'Sam', 'Sub', 'sub@example.com', 1);
 
--- The QuadaRix address is the local stand-in (stubs/QuadaRixService), which stamps HeartBeatTimeUTC
+-- The QuadaRix address is the local stand-in (stubs/QuadaRixService), one path a data centre (so the
+-- company codes it hands out are registered under it); it stamps HeartBeatTimeUTC
 -- every minute, so the data centre stays online (Helpers.DataCenter.isDataCenterOnline).
 INSERT IGNORE INTO `dradario_DataCenters`
   (`DataCenterId`, `DataCenterCode`, `QuadaRixWebServiceAddress`, `Location`, `Domain`, `ServerConnectionDomain`,
@@ -28,9 +29,9 @@ INSERT IGNORE INTO `dradario_DataCenters`
    `ResourceAllocationType`, `HyperVisor`, `MultiSite`, `DisableProvisioning`, `Status`, `Environment`,
    `HeartBeatTimeUTC`, `HeartBeatIntervalMin`, `WVDEnabled`, `PAMClientAuthRequired`)
 VALUES
-  (1, 'dc1', 'https://127.0.0.1:8443/QuadaRix.asmx', 'Local', 'dc1.local', 'dc1.local',
+  (1, 'dc1', 'https://127.0.0.1:8443/dc1/QuadaRix.asmx', 'Local', 'dc1.local', 'dc1.local',
    '127.0.0.1', '127.0.0.1', '127.0.0.1', '127.0.0.1', '127.0.0.1',
-   'Fixed', 'AzureRM', 0, 0, 'Online', 'Development',
+   'Fixed', 'Azure', 0, 0, 'Online', 'Development',
    UTC_TIMESTAMP(), 5, 0, 0);
 
 INSERT IGNORE INTO `DataCenterSites`
@@ -68,7 +69,7 @@ INSERT IGNORE INTO `dradario_ResellerClients`
    `PendingUpdate`, `DataCenter`, `NewClientType`, `MFAEnabled`)
 VALUES
   (1, 1, 'RalmeVan Demo Client', 'rvcl', '3 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0102',
-   'rvcl', 0, 'seed', UTC_TIMESTAMP(), 'UTC', 1, 0, 0, 'dc1', 1, 0);
+   '@rvcl.local', 0, 'seed', UTC_TIMESTAMP(), 'UTC', 1, 0, 0, 'dc1', 1, 0);
 
 INSERT IGNORE INTO `dradario_ClientUsers`
   (`ID`, `ClientID`, `FirstName`, `LastName`, `UserName`, `Deleted`, `CreatedBy`, `CreatedDateTime`, `AccountCreated`,
@@ -147,7 +148,7 @@ INSERT IGNORE INTO `dradario_DataCenters`
    `HeartBeatTimeUTC`, `HeartBeatIntervalMin`, `WVDEnabled`, `PAMClientAuthRequired`, `AzureAD_TenantID`,
    `AzureAD_ClientID`, `AzureAD_SecretKeyEncrypted`)
 VALUES
-  (900, 'dc2', 'https://127.0.0.1:8443/QuadaRix.asmx', 'Local', 'rvad.onmicrosoft.com', 'rvad.onmicrosoft.com',
+  (900, 'dc2', 'https://127.0.0.1:8443/dc2/QuadaRix.asmx', 'Local', 'rvad.onmicrosoft.com', 'rvad.onmicrosoft.com',
    '127.0.0.1', '127.0.0.1', '127.0.0.1', '127.0.0.1', '127.0.0.1', 'Fixed', 'AzureRM', 0, 0, 'Online', 'Development',
    UTC_TIMESTAMP(), 5, 0, 0, '7d3c5a1e-2b4f-4e6a-9c8d-0f1e2d3c4b5a',
    '2a6f0c1d-5e3b-4a7c-8d9e-1b2c3d4e5f60', '0QtCuPbzJB22Q3i4S4gx/ZHy2Sw110uO1cxoyO5p9kQn9hia5sOeWMpVYaNNYkKXM0G/NOAZqiA=');
@@ -192,7 +193,7 @@ VALUES
   (900, 902, 'Amy', 'Aad', 'amy@rvad.onmicrosoft.com', 0, 'seed', UTC_TIMESTAMP(), 1, 0, 0, 'amy@example.com', 200, 0, 0, 1, 0);
 
 INSERT IGNORE INTO `dradario_ServerRoles` (`ServerRoleID`, `ServerRoleName`, `Description`) VALUES
-  (900, 'TSData', 'Terminal and data server');
+  (1, 'TSData', 'Terminal and data server'), (2, 'TS', 'Terminal server'), (3, 'Data', 'Data server');
 
 INSERT IGNORE INTO `ProvisioningCollections`
   (`ProvisioningCollectionId`, `Name`, `Description`, `DataCenter`, `DefaultDataShareDrive`, `MinimumCacheLevel`, `Status`,
@@ -204,7 +205,7 @@ INSERT IGNORE INTO `ProvisioningCollectionServers`
   (`ProvisioningCollectionServerId`, `ProvisioningCollectionId`, `HyperVisorTemplateName`, `StorageType`, `ServerRoleId`,
    `ServerName`, `Qty`)
 VALUES
-  (900, 900, 'Win2019', 'Standard', 900, 'pc9srv1', 1);
+  (900, 900, 'Win2019', 'Standard', 1, 'pc9srv1', 1);
 
 INSERT IGNORE INTO `ASAPEventSchedulingOptions` (`ASAPEventSchedulingOptionId`, `Name`) VALUES (900, 'Scheduled');
 INSERT IGNORE INTO `ASAPServerExecutionOptions` (`ASAPServerExecutionOptionId`, `Name`) VALUES (900, 'AllServers'), (901, 'ServiceBoard');
@@ -379,7 +380,7 @@ INSERT IGNORE INTO `dradario_DataCenters`
    `ResourceAllocationType`, `HyperVisor`, `MultiSite`, `DisableProvisioning`, `Status`, `Environment`,
    `HeartBeatTimeUTC`, `HeartBeatIntervalMin`, `WVDEnabled`, `PAMClientAuthRequired`)
 VALUES
-  (1000, 'dc10', 'https://127.0.0.1:8443/QuadaRix.asmx', 'Local', 'dc10.local', 'dc10.local',
+  (1000, 'dc10', 'https://127.0.0.1:8443/dc10/QuadaRix.asmx', 'Local', 'dc10.local', 'dc10.local',
    '127.0.0.1', '127.0.0.1', '127.0.0.1', '127.0.0.1', '127.0.0.1',
    'Fixed', 'AzureRM', 0, 0, 'Online', 'Development', UTC_TIMESTAMP(), 5, 0, 0);
 UPDATE `dradario_DataCenters` SET `DeployedQuadaRixAPIVersion` = '5.4.0.0' WHERE `DataCenterId` = 1000;
@@ -402,7 +403,7 @@ INSERT IGNORE INTO `dradario_DataCenters`
    `HyperVisor`, `DisableProvisioning`, `Status`, `HeartBeatTimeUTC`, `HeartBeatIntervalMin`, `WVDEnabled`,
    `PAMClientAuthRequired`, `DeployedQuadaRixAPIVersion`)
 VALUES
-  (800, 'dc8', 'https://127.0.0.1:8443/QuadaRix.asmx', 'Local 8', 'dc8.local', 'dc8.local', '127.0.0.1', '127.0.0.1',
+  (800, 'dc8', 'https://127.0.0.1:8443/dc8/QuadaRix.asmx', 'Local 8', 'dc8.local', 'dc8.local', '127.0.0.1', '127.0.0.1',
    '127.0.0.1', '127.0.0.1', 'Fixed', 'AzureRM', 0, 'Online', UTC_TIMESTAMP(), 5, 0, 0, '5.4.0.0');
 
 INSERT IGNORE INTO `dradario_Reseller`
@@ -422,6 +423,11 @@ INSERT IGNORE INTO `ProvisioningCollections`
    `ProvisioningCollectionTypeId`, `CreatedDateTime`)
 VALUES
   (800, 'Shared 8', 'dc8', 1, 'Available', 'Windows Server 2019', 1, 1, 1, UTC_TIMESTAMP());
+INSERT IGNORE INTO `ProvisioningCollectionServers`
+  (`ProvisioningCollectionServerId`, `ProvisioningCollectionId`, `HyperVisorTemplateName`, `StorageType`, `ServerRoleId`,
+   `ServerName`, `Qty`)
+VALUES
+  (800, 800, 'Win2019', 'Standard', 1, 'pc8srv1', 1);
 
 INSERT IGNORE INTO `dradario_Applications`
   (`id`, `Application`, `CreatedBy`, `Subscription`, `Supported`, `SubscriptionOnly`, `VersionInfoNotRequired`,
@@ -490,3 +496,19 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
   SELECT '1200a0b1-c2d3-4e5f-8a6b-7c8d9e0f1a2b', `Id` FROM `AspNetRoles` WHERE `Name` IN ('PartnerAPIUser', 'Admin');
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (1200, '1200a0b1-c2d3-4e5f-8a6b-7c8d9e0f1a2b', '12d0c1a2b3c4d5e6f7a8b9c0d1e2f3a4', 1, 0, UTC_TIMESTAMP(), 'seed');
+
+-- issue 20
+-- A data-centre provisioning API user of partner rvm (same password as apiuser, API key below), with
+-- the Identity role DataCenterProvisioning only; it signs in with PartnerCode rvm and the
+-- DataCenterProvisioningCode of one of rvm's provisioning requests (the cjDeploy routes).
+INSERT IGNORE INTO `AspNetUsers`
+  (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
+   `LockoutEndDateUtc`, `LockoutEnabled`, `AccessFailedCount`, `UserName`)
+VALUES
+  ('2000a0b1-c2d3-4e5f-8a6b-7c8d9e0f2000', NULL, 0,
+   'AFofPJ57LUBoocPl9wgZKjuZCi2Jk8vM78b0xk5LlSF48xGpm93sX1XdaLQ+BFEObA==',
+   '2000c0d1-e2f3-4a5b-9c6d-7e8f9a0b2000', 0, 0, NULL, 1, 0, 'dcprovisioner');
+INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
+  SELECT '2000a0b1-c2d3-4e5f-8a6b-7c8d9e0f2000', `Id` FROM `AspNetRoles` WHERE `Name` = 'DataCenterProvisioning';
+INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
+  (2000, '2000a0b1-c2d3-4e5f-8a6b-7c8d9e0f2000', '20d0c1a2b3c4d5e6f7a8b9c0d1e2f320', 1, 0, UTC_TIMESTAMP(), 'seed');

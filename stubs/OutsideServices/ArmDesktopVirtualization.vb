@@ -2,11 +2,17 @@
 ' desktops (Helpers/WVDv2*.vb): Microsoft.DesktopVirtualization (workspaces, host pools with their
 ' registration tokens, application groups, session hosts, user sessions, ...), the provider's
 ' registration, role assignments under them, microsoft.insights diagnostic settings and Microsoft.OperationalInsights (Log
-' Analytics workspaces and their query API). A plain store: what is PUT is kept in memory by its
+' Analytics workspaces and their query API: a query answers the rows that a test posted to
+' {workspace}/api/rows, {"TimeGenerated", "UserName", "State", "SessionHostName"}, whose
+' TimeGenerated lies between the query's two datetime(...) bounds, latest first). A plain store: what is PUT is kept in memory by its
 ' resource path, PATCH merges into it, GET returns it (or lists a collection), DELETE removes it with
 ' what lies under it. Other paths of the host are left to the other handlers (Chained). Calls need a
 ' bearer token from the login.microsoftonline.com stand-in, except when tests call it directly at
 ' http://127.0.0.1:8888/management.azure.com/... (e.g. to PUT a session host or a user session).
+' A deleted session host's agent can register again: POST .../management.azure.com/_agents/register
+' {"token", "computerName"} (the QuadaRix stand-in sends it when told to apply a new registration
+' token) puts the host of that computer back, with no user assigned, under the host pool whose
+' registration token it is.
 Imports Newtonsoft.Json.Linq
 
 Public Class ArmDesktopVirtualization
@@ -15,12 +21,16 @@ Public Class ArmDesktopVirtualization
     Private Shared ReadOnly Spaces As String() = {"microsoft.desktopvirtualization", "microsoft.operationalinsights", "microsoft.insights"}
     Private ReadOnly Store As New Concurrent.ConcurrentDictionary(Of String, JObject)
     Private ReadOnly Registered As New Concurrent.ConcurrentDictionary(Of String, Boolean)
+    Private ReadOnly Retired As New Concurrent.ConcurrentDictionary(Of String, JObject) ' deleted session hosts, by computer name
+    Private ReadOnly Logs As New Concurrent.ConcurrentDictionary(Of String, Concurrent.ConcurrentQueue(Of JObject))
+    Private Shared ReadOnly LogColumns As String() = {"TimeGenerated", "UserName", "State", "SessionHostName"}
 
     Public Overrides Function Handle(request As Request) As Response
         Dim path = request.Path.TrimEnd("/"c)
         Dim direct = path.StartsWith("/management.azure.com/")
         If direct Then path = path.Substring("/management.azure.com".Length)
         Dim key = path.ToLowerInvariant()
+        If direct AndAlso key = "/_agents/register" AndAlso request.Method = "POST" Then Return Reregister(JObject.Parse(request.Body))
         Dim at = key.LastIndexOf("/providers/")
         If at < 0 Then Return Nothing
         Dim rest = path.Substring(at + 11).Split("/"c)
@@ -34,10 +44,18 @@ Public Class ArmDesktopVirtualization
             Return Response.Json(200, New JObject From {{"id", path.Replace("/register", "")}, {"namespace", rest(0)},
                 {"registrationState", If(Registered.ContainsKey(key.Replace("/register", "")), "Registered", "NotRegistered")}, {"registrationPolicy", "RegistrationRequired"}})
         End If
-        If rest.Length >= 3 AndAlso rest(rest.Length - 2) = "api" AndAlso rest.Last() = "query" Then ' Log Analytics query API through Resource Manager
+        If rest.Length >= 3 AndAlso rest(rest.Length - 2) = "api" Then ' Log Analytics query API through Resource Manager, and a test's rows
+            Dim workspace = Logs.GetOrAdd(key.Substring(0, key.LastIndexOf("/api/")), Function(k) New Concurrent.ConcurrentQueue(Of JObject))
+            If direct AndAlso rest.Last() = "rows" AndAlso request.Method = "POST" Then
+                workspace.Enqueue(JObject.Parse(request.Body))
+                Return Response.Json(201, New JObject())
+            End If
+            If rest.Last() <> "query" Then Return Nothing
+            Dim bounds = Text.RegularExpressions.Regex.Matches(CStr(JObject.Parse(request.Body)("query")), "datetime\(([^)]*)\)").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) Date.Parse(m.Groups(1).Value)).ToList()
+            Dim rows = workspace.Where(Function(r) CDate(r("TimeGenerated")) >= bounds(0) AndAlso CDate(r("TimeGenerated")) <= bounds(1)).OrderByDescending(Function(r) CDate(r("TimeGenerated")))
             Return Response.Json(200, New JObject From {{"tables", New JArray(New JObject From {{"name", "PrimaryResult"},
-                {"columns", New JArray({"TimeGenerated", "UserName", "State", "SessionHostName"}.Select(Function(c) New JObject From {{"name", c}, {"type", If(c = "TimeGenerated", "datetime", "string")}}))},
-                {"rows", New JArray()}})}})
+                {"columns", New JArray(LogColumns.Select(Function(c) New JObject From {{"name", c}, {"type", If(c = "TimeGenerated", "datetime", "string")}}))},
+                {"rows", New JArray(rows.Select(Function(r) New JArray(LogColumns.Select(Function(c) r(c)))))}})}})
         End If
         Dim isItem = rest.Length Mod 2 = 1
         Dim existing As JObject = Nothing
@@ -75,12 +93,26 @@ Public Class ArmDesktopVirtualization
                 End If
                 Return Response.Json(If(existing Is Nothing, 201, 200), item)
             Case "DELETE"
+                If existing IsNot Nothing AndAlso rest.Length = 5 AndAlso rest(3).ToLowerInvariant() = "sessionhosts" Then Retired(rest(4).Split("."c)(0).ToLowerInvariant()) = existing
                 For Each k In Store.Keys.Where(Function(s) s = key OrElse s.StartsWith(key & "/")).ToList()
                     Store.TryRemove(k, Nothing)
                 Next
                 Return New Response With {.Status = If(existing Is Nothing, 204, 200), .Body = ""}
         End Select
         Return Nothing
+    End Function
+
+    ''' <summary>A retired session host's agent registering with a host pool's token.</summary>
+    Private Function Reregister(agent As JObject) As Response
+        Dim pool = Store.FirstOrDefault(Function(e) CStr(e.Value.SelectToken("properties.registrationInfo.token")) = CStr(agent("token")))
+        Dim host As JObject = Nothing
+        If pool.Value Is Nothing OrElse Not Retired.TryRemove(CStr(agent("computerName")).ToLowerInvariant(), host) Then Return ArmError(404, "ResourceNotFound", "No host pool has this token, or no such session host.")
+        Dim fullName = CStr(host("name")).Split("/"c).Last()
+        host("id") = CStr(pool.Value("id")) & "/sessionHosts/" & fullName
+        host("name") = CStr(pool.Value("name")) & "/" & fullName
+        TryCast(host("properties"), JObject)?.Remove("assignedUser")
+        Store(pool.Key & "/sessionhosts/" & fullName.ToLowerInvariant()) = host
+        Return Response.Json(200, host)
     End Function
 
     Private Shared Function ArmError(status As Integer, code As String, message As String) As Response

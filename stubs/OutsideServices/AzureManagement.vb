@@ -25,6 +25,7 @@ Public Class AzureManagement
 
     Private Function Answer(request As Request) As Response
         Dim parts = request.Path.Trim("/"c).Split("/"c)
+        If parts(0) = "management.azure.com" Then parts = parts.Skip(1).ToArray() ' a test's direct call
         Dim tenant = GraphProvisioning.TenantOf(request)
         If tenant Is Nothing Then Return If(Fallback IsNot Nothing, Nothing, Response.Json(401, GraphProvisioning.GraphError("InvalidAuthenticationToken", "The access token is invalid.")))
         Dim tid = CStr(tenant("tenant"))

@@ -16,6 +16,8 @@ Public Class GraphProvisioning
 
     Private ReadOnly Fallback As Handler
     Private ReadOnly State As New Concurrent.ConcurrentDictionary(Of String, JObject)
+    ''' <summary>The secrets given to the applications made here ({"tenant", "clientId", "secret"}), which Azure AD sign-in knows.</summary>
+    Public Shared ReadOnly CreatedApps As New Concurrent.ConcurrentQueue(Of JObject)
 
     Public Sub New(fallback As Handler)
         Me.Fallback = fallback
@@ -82,8 +84,11 @@ Public Class GraphProvisioning
                     CType(s("applications"), JArray).Add(app)
                     Return Response.Json(201, app)
                 Case "POST applications/{id}/addPassword"
-                    If Not s("applications").Any(Function(a) CStr(a("id")) = parts(3)) Then Return Response.Json(404, GraphError("Request_ResourceNotFound", "The application does not exist."))
-                    Return Response.Json(200, New JObject From {{"secretText", "Rv~" & Guid.NewGuid().ToString("N")}, {"endDateTime", DateTime.UtcNow.AddYears(2).ToString("o")}})
+                    Dim made = s("applications").FirstOrDefault(Function(a) CStr(a("id")) = parts(3))
+                    If made Is Nothing Then Return Response.Json(404, GraphError("Request_ResourceNotFound", "The application does not exist."))
+                    Dim secret = "Rv~" & Guid.NewGuid().ToString("N")
+                    CreatedApps.Enqueue(New JObject From {{"tenant", parts(1)}, {"clientId", made("appId")}, {"secret", secret}})
+                    Return Response.Json(200, New JObject From {{"secretText", secret}, {"endDateTime", DateTime.UtcNow.AddYears(2).ToString("o")}})
                 Case "GET servicePrincipals"
                     Return Response.Json(200, New JObject From {{"value", New JArray(s("servicePrincipals").Where(Function(p) filter Is Nothing OrElse CStr(p("appId")) = filter OrElse CStr(p("displayName")) = filter))}})
                 Case "POST servicePrincipals"

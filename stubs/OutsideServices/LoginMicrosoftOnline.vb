@@ -1,6 +1,7 @@
 ' Stands in for Azure AD's token endpoint, https://login.microsoftonline.com/{tenant}/oauth2/token
 ' (Helpers/AzureAuthenticate.getAccessToken, Helpers/WVD.GetAccessToken). A client id and secret
-' listed under "azureAd" in settings.json, posted to that entry's tenant, get a JWT-shaped access
+' listed under "azureAd" in settings.json, or an application and secret that the Graph stand-in
+' made (GraphProvisioning.CreatedApps), posted to that entry's tenant, get a JWT-shaped access
 ' token for the requested resource; anything else gets Azure AD's error form (error,
 ' error_description, error_codes, ...) with status 400 or 401.
 Imports System.Text
@@ -19,11 +20,11 @@ Public Class LoginMicrosoftOnline
         Dim tenant = parts(0)
         Dim form = request.Form()
         Dim clientId = form("client_id")
-        Dim apps = Program.Settings("azureAd").Where(Function(a) tenant.Equals(CStr(a("tenant")), StringComparison.OrdinalIgnoreCase)).ToList()
+        Dim apps = Program.Settings("azureAd").Concat(GraphProvisioning.CreatedApps).Where(Function(a) tenant.Equals(CStr(a("tenant")), StringComparison.OrdinalIgnoreCase)).ToList()
         If apps.Count = 0 Then
             Return AadError(400, "invalid_request", 90002, $"Tenant '{tenant}' not found. Check to make sure you have the correct tenant ID and are signing into the correct cloud.")
         End If
-        Dim app = apps.FirstOrDefault(Function(a) CStr(a("clientId")) = clientId)
+        Dim app = apps.Where(Function(a) CStr(a("clientId")) = clientId).OrderByDescending(Function(a) CStr(a("secret")) = form("client_secret")).FirstOrDefault()
         If app Is Nothing Then
             Return AadError(400, "unauthorized_client", 700016, $"Application with identifier '{clientId}' was not found in the directory '{tenant}'.")
         End If

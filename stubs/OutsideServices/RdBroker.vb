@@ -1,7 +1,9 @@
 ' Stands in for the classic Windows Virtual Desktop broker, https://rdbroker.wvd.microsoft.com/
 ' RdsManagement/V1 (Helpers/WVD*.vb): tenant groups, tenants, host pools, session hosts and their
 ' sessions, app groups with assigned users, remote apps, start-menu apps and the desktop,
-' registration infos and diagnostic activities. A plain store: what is POSTed or PUT is kept in
+' registration infos and diagnostic activities (each with its own activityId, the last part of its
+' path, and a startTime, by default when it was posted; a tenant's list holds those that started
+' between StartDate and EndDate). A plain store: what is POSTed or PUT is kept in
 ' memory by its path (with its name field filled in, nulls left out), PATCH merges into it, GET returns it or lists
 ' a collection as a JSON array (PageSize and InitialSkip, the rest named by a "next" header),
 ' DELETE removes it with what lies under it. A new host pool gets its "Desktop Application Group".
@@ -17,7 +19,7 @@ Public Class RdBroker
     Private Shared ReadOnly NameFields As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
         {"TenantGroups", "tenantGroupName"}, {"Tenants", "tenantName"}, {"HostPools", "hostPoolName"}, {"SessionHosts", "sessionHostName"},
         {"Sessions", "sessionId"}, {"AppGroups", "appGroupName"}, {"AssignedUsers", "userPrincipalName"}, {"RemoteApps", "remoteAppName"},
-        {"StartMenuApps", "appAlias"}, {"DiagnosticActivities", "activityId"}}
+        {"StartMenuApps", "appAlias"}}
     Private Shared ReadOnly Singletons As String() = {"desktop", "registrationinfos"}
     Private ReadOnly Store As New Concurrent.ConcurrentDictionary(Of String, JObject)
 
@@ -51,6 +53,10 @@ Public Class RdBroker
                     Dim hosts = key.Substring(0, key.Length - 8) & "sessionhosts/"
                     items = Store.Where(Function(e) e.Key.StartsWith(hosts) AndAlso Regex.IsMatch(e.Key.Substring(hosts.Length), "^[^/]+/sessions/[^/]+$"))
                 End If
+                If parts(0).Equals("DiagnosticActivities", StringComparison.OrdinalIgnoreCase) Then
+                    Dim from = Date.Parse(request.QueryValue("StartDate")), upTo = Date.Parse(request.QueryValue("EndDate"))
+                    items = items.Where(Function(e) CDate(e.Value("startTime")) >= from AndAlso CDate(e.Value("startTime")) <= upTo)
+                End If
                 Dim all = items.OrderBy(Function(e) e.Key).Select(Function(e) e.Value).ToList()
                 Dim skip = QueryNumber(request.Query, "InitialSkip", 0)
                 Dim size = QueryNumber(request.Query, "PageSize", all.Count)
@@ -68,6 +74,10 @@ Public Class RdBroker
                     Dim field As String = Nothing
                     If NameFields.TryGetValue(parts(i), field) Then item(field) = If(field = "sessionId", CType(Integer.Parse(parts(i + 1)), JToken), parts(i + 1))
                 Next
+                If parts(0).Equals("DiagnosticActivities", StringComparison.OrdinalIgnoreCase) Then
+                    item("activityId") = parts.Last()
+                    If item("startTime") Is Nothing Then item("startTime") = DateTime.UtcNow
+                End If
                 If last = "registrationinfos" AndAlso method <> "PATCH" Then
                     item("token") = "eyJhbGciOiJSUzI1NiJ9." & Convert.ToBase64String(Guid.NewGuid().ToByteArray()).TrimEnd("="c)
                     If item("expirationTime") Is Nothing Then item("expirationTime") = DateTime.UtcNow.AddDays(1)

@@ -3,9 +3,11 @@
 ' SOAPAction header and answers every operation of the QuadaRixSoap contract in RalmeVan.dll with a
 ' reply built by reflection over the contract's own message types: booleans named *Success* or
 ' *Result true (so CommandSuccessful is true), the strings the request sent echoed back where the
-' reply has a member of the same name (other strings: the member's name and 1, or 08:00 for a *Time),
+' reply has a member of the same name (other strings: the member's name and 1, or 08:00 for a *Time;
+' none for SetProfileSharePath and ApplyNewRegistrationToken, whose text is an error message),
 ' lists with one item, a token for CWAuthenticateUser, and for GetCompanyCode a new code that it
-' registers in the CompanyCode table.
+' registers in the CompanyCode table under the data centre whose QuadaRixWebServiceAddress the call
+' came to (each seeded data centre has its own path here, https://127.0.0.1:8443/{dc}/QuadaRix.asmx).
 ' It is not a WCF ServiceHost: Mono cannot host a contract whose Async twins share an Action.
 ' Like a data centre's agent it stamps HeartBeatTimeUTC of the data centres whose
 ' QuadaRixWebServiceAddress points at it, every minute.
@@ -28,6 +30,7 @@ Module Program
     ReadOnly Operations As New Dictionary(Of String, MethodInfo)
     Dim Address As String
     Dim HeartBeat As Threading.Timer
+    <ThreadStatic> Dim RequestPath As String
 
     Sub Main(args As String())
         Dim cert As New X509Certificate2(args(0), args(1))
@@ -81,6 +84,7 @@ Module Program
                         read += n
                     End While
                     Dim status = "200 OK", reply As Byte()
+                    RequestPath = lines(0).Split(" "c)(1)
                     Try
                         reply = Answer(If(headers.ContainsKey("SOAPAction"), headers("SOAPAction"), "").Trim(""""c), body)
                     Catch ex As Exception
@@ -141,6 +145,7 @@ Module Program
             Next
         End Using
         Console.WriteLine(op.Name & " " & String.Join(", ", sent.Select(Function(kv) kv.Key & "=" & kv.Value)))
+        If op.Name = "ApplyNewRegistrationToken" Then Reregister(sent)
 
         Dim mc = op.ReturnType.GetCustomAttribute(Of MessageContractAttribute)()
         Dim ms As New MemoryStream
@@ -176,24 +181,44 @@ Module Program
             Dim v = If(TypeOf m Is FieldInfo, CType(m, FieldInfo).GetValue(value), CType(m, PropertyInfo).GetValue(value))
             If TypeOf v Is String Then
                 If Not String.IsNullOrWhiteSpace(v) Then sent(m.Name) = v
+            ElseIf TypeOf v Is IEnumerable(Of String) Then
+                sent(m.Name) = String.Join(",", CType(v, IEnumerable(Of String)))
             ElseIf v IsNot Nothing AndAlso Not v.GetType().IsPrimitive AndAlso Not TypeOf v Is IEnumerable Then
                 Collect(v, sent, depth + 1)
             End If
         Next
     End Sub
 
-    ' A new company code, registered in the CompanyCode table as the management service does before
-    ' it hands the code out.
+    ' A new company code, registered in the CompanyCode table under the data centre that the call
+    ' came to, as the management service does before it hands the code out.
     Function NewCompanyCode() As String
         Dim code = "q" & Guid.NewGuid().ToString("N").Substring(0, 7)
         Using cn As New MySqlConnection("server=127.0.0.1;port=3306;database=ralmevan;uid=ralmevan;pwd=ralmevan"),
-              cmd As New MySqlCommand("INSERT INTO CompanyCode (CompanyCode, Active, CreatedDate) VALUES (@code, 0, UTC_TIMESTAMP())", cn)
+              cmd As New MySqlCommand("INSERT INTO CompanyCode (CompanyCode, Active, CreatedDate, DataCenter) VALUES (@code, 0, UTC_TIMESTAMP(), " &
+                                      "(SELECT DataCenterCode FROM dradario_DataCenters WHERE QuadaRixWebServiceAddress = @address LIMIT 1))", cn)
             cmd.Parameters.AddWithValue("@code", code)
+            cmd.Parameters.AddWithValue("@address", Address.TrimEnd("/"c) & RequestPath)
             cn.Open()
             cmd.ExecuteNonQuery()
         End Using
         Return code
     End Function
+
+    ' The servers' virtual-desktop agents register again with the new token, at the Resource Manager
+    ' stand-in (stubs/OutsideServices); a server it does not know is left as it is.
+    Sub Reregister(sent As Dictionary(Of String, String))
+        For Each server In If(sent.ContainsKey("serverNames"), sent("serverNames").Split(","c), {})
+            Try
+                Using client As New WebClient()
+                    client.Headers(HttpRequestHeader.ContentType) = "application/json"
+                    client.UploadString("http://127.0.0.1:8888/management.azure.com/_agents/register",
+                                        "{""token"":""" & sent("registrationToken") & """,""computerName"":""" & server & """}")
+                End Using
+            Catch ex As WebException
+                Console.WriteLine("re-register " & server & ": " & ex.Message)
+            End Try
+        Next
+    End Sub
 
     ' A plausible value of type t for a member named name.
     Function Make(t As Type, name As String, sent As Dictionary(Of String, String), depth As Integer) As Object
@@ -201,6 +226,7 @@ Module Program
         If t Is GetType(String) Then
             If name.EndsWith("AuthenticateUserResult") Then Return Guid.NewGuid().ToString("N")
             If name = "GetCompanyCodeResult" Then Return NewCompanyCode()
+            If name = "SetProfileSharePathResult" OrElse name = "ApplyNewRegistrationTokenResult" Then Return "" ' their callers read any text as the error
             If sent.ContainsKey(name) Then Return sent(name)
             If name.ToLower().Contains("error") Then Return Nothing
             If name.EndsWith("Time") Then Return "08:00"

@@ -18,6 +18,7 @@ Public Class ApplicationTests
         Assert.Contains(ClientTests.GetJson(admin, "Application/DefaultList"), Function(a) a("ApplicationName").ToString() = "Issue8 Editor")
         Dim code = ClientTests.NewCloudWorkspaceClient(token)
         Assert.Equal(JTokenType.Array, ClientTests.GetJson(token, "Application/Paths?CompanyCodeOrApplicationServiceCode=" & code).Type)
+        Assert.NotEmpty(ClientTests.GetJson(token, "Application/Paths?ProvisioningCollectionId=800"))
     End Sub
 
     <Fact>

@@ -110,6 +110,10 @@ Public Class CWAzureRMTests
             Assert.Equal("Contoso Enterprise", db.PendingCWAzureEnterpriseClients.OrderByDescending(Function(t) t.PendingCWAzureEnterpriseClientId).First(Function(t) t.AzureTenantId = EnterpriseTenant).CompanyName)
         End Using
         Assert.Equal(code, CStr(JArray.Parse(Api.Text(Call_("GET", "/Subscriptions", EnterpriseTenant)))(0)("dataCenterCode")))
+        Using client As New HttpClient()
+            client.DefaultRequestHeaders.Add("Authorization", "Bearer " & AccessToken(EnterpriseTenant))
+            Assert.NotEmpty(JObject.Parse(client.GetStringAsync("http://127.0.0.1:8888/management.azure.com/providers/Microsoft.ManagementPartner/partners").Result)("value"))
+        End Using
         Assert.Equal(HttpStatusCode.BadRequest, Call_("POST", $"/DataCenter?subscriptionId={OwnedSubscription}&PartnerCode=rvm", EnterpriseTenant).StatusCode)
     End Sub
 

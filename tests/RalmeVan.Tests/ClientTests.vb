@@ -54,9 +54,10 @@ Public Class ClientTests
 
     ''' <summary>
     ''' POST /Client/CloudWorkspace with two users, a group holding the first and application 800
-    ''' for the second user and the group; returns the company code.
+    ''' for the second user and the group; returns the company code (a cached one, or else one that
+    ''' the management service hands out).
     ''' </summary>
-    Friend Shared Function NewCloudWorkspaceClient(token As String) As String
+    Friend Shared Function NewCloudWorkspaceClient(token As String, Optional cached As Boolean = True) As String
         Dim body = NewClient("CW Tests")
         body("ProvisioningCollectionId") = 800
         For Each flag In {"DisablePrintingAccess", "EnableTaskManager", "RemoteAppAccessEnabled", "AppLockerEnabled", "FileAuditLogging", "MigrationMode", "AzureFileServices", "NetAppFiles"}
@@ -66,11 +67,17 @@ Public Class ClientTests
                          New With {.FirstName = "Cy", .LastName = "Two", .UserName = "cy.two", .CreatedBy = "tests"}}
         body("Groups") = {New With {.Name = "Editors", .Members = {New With {.Name = "bo.one"}}}}
         body("Applications") = {New With {.ApplicationID = 800, .Version = "1.0", .AddedBy = "tests", .Users = {"cy.two"}, .Groups = {"Editors"}}}
-        Dim code = CachedCompany()
+        Dim code = If(cached, CachedCompany(), Nothing)
+        If Not cached Then
+            Using db = Database.Context()
+                db.CompanyCodes.Where(Function(t) t.DataCenter = "dc8" AndAlso t.ProvisioningCollectionId = 800 AndAlso t.State = 1).ToList().ForEach(Sub(c) c.State = 0)
+                db.SaveChanges()
+            End Using
+        End If
         Dim response = Post(token, "Client/CloudWorkspace", body)
         Assert.Equal(HttpStatusCode.Created, response.StatusCode)
-        Assert.Equal(code, JToken.Parse(Api.Text(response)).ToString())
-        Return code
+        If cached Then Assert.Equal(code, JToken.Parse(Api.Text(response)).ToString())
+        Return JToken.Parse(Api.Text(response)).ToString()
     End Function
 
     <Fact>
@@ -96,9 +103,9 @@ Public Class ClientTests
     End Sub
 
     <Fact>
-    Public Sub PostCloudWorkspaceCreatesTheClientWithUsersApplicationsAndGroupsAndTheRoutesShowIt()
+    Public Sub PostCloudWorkspaceWithANewCompanyCodeCreatesTheClientWithUsersApplicationsAndGroupsAndTheRoutesShowIt()
         Dim token = SignIn.Token()
-        Dim code = NewCloudWorkspaceClient(token)
+        Dim code = NewCloudWorkspaceClient(token, cached:=False)
 
         Dim client = GetJson(token, "Client/CloudWorkspace/" & code)
         Assert.Equal("CW Tests", client("CompanyName").ToString())

@@ -107,12 +107,10 @@ Public Class DataCenterProvisioningTests
         Assert.Equal(HttpStatusCode.BadRequest, Dc("Log/" & code, "POST", """""", admin).StatusCode)
         Assert.Equal(HttpStatusCode.Forbidden, Dc("Log/" & code, "POST", """Started""").StatusCode)
 
-        Dim dcToken = SignIn.Token()
-        Assert.Equal(HttpStatusCode.Forbidden, Dc("cjDeploy/Azure/" & code, token:=dcToken).StatusCode)
-        Using db = Database.Context()
-            db.Tokens.Single(Function(t) t.AuthToken = dcToken).DataCenterProvisioningCode = code
-            db.SaveChanges()
-        End Using
+        Assert.Equal(HttpStatusCode.Forbidden, Dc("cjDeploy/Azure/" & code).StatusCode)
+        Dim provisioner = Api.Send("POST", "Authenticate", "", New Dictionary(Of String, String) From {{"APIKey", "20d0c1a2b3c4d5e6f7a8b9c0d1e2f320"},
+            {"Authorization", "Basic " & Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes("dcprovisioner:" & SignIn.SeedPassword))}, {"PartnerCode", "rvm"}, {"DataCenterProvisioningCode", code}})
+        Dim dcToken = provisioner.Headers.GetValues("Token").Single()
         Assert.Equal(code, CStr(JObject.Parse(Api.Text(Dc("cjDeploy/Azure/" & code, token:=dcToken)))("DataCenterCode")))
         Assert.Equal(HttpStatusCode.Created, Dc("cjDeploy/Log/" & code, "POST", """Deploying""", dcToken).StatusCode)
         Assert.Equal(HttpStatusCode.BadRequest, Dc("cjDeploy/Log/zzzz", "POST", """Deploying""", dcToken).StatusCode)

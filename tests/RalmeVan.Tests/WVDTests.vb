@@ -26,7 +26,7 @@ Public Class WVDTests
         Dim headers = SignIn.WithToken(SignIn.Token())
         Assert.Equal({"BreadthFirst", "DepthFirst"}, JArray.Parse(Api.Text(Api.Send("GET", "WVD/LoadBalancerTypes", headers:=headers))).Select(Function(t) CStr(t)).ToArray())
         Assert.Equal({"Shared", "VDI User"}, JArray.Parse(Api.Text(Api.Send("GET", "WVD/HostPoolTypes", headers:=headers))).Select(Function(t) CStr(t)).ToArray())
-        Assert.Equal(HttpStatusCode.OK, Api.Send("GET", "WVD/rvcl", headers:=headers).StatusCode)
+        Assert.True(CBool(JObject.Parse(Api.Text(Api.Send("GET", "WVD/rvcl", headers:=headers)))("WVDSupported")))
         Assert.Equal(HttpStatusCode.NotFound, Api.Send("GET", "WVD/nosuchclient/Tenant", headers:=headers).StatusCode)
     End Sub
 
@@ -124,8 +124,11 @@ Public Class WVDTests
         Dim headers = SignIn.WithToken(SignIn.Token())
         Dim tenant As String = Nothing
         Dim route = SeedTenant(tenant)
-        AdminSignIn.StandIn("POST", $"rdbroker.wvd.microsoft.com/RdsManagement/V1/DiagnosticActivities/TenantGroups/Default%20Tenant%20Group/Tenants/{tenant}/a1", "{""activityType"":""Connection"",""outcome"":""Failure""}")
-        Assert.Equal("Failure", CStr(JArray.Parse(Api.Text(Api.Send("GET", route & "/DiagnosticActivities?StartDate=2026-01-01&EndDate=2026-12-31", headers:=headers))).Single()("outcome")))
+        Dim activities = $"rdbroker.wvd.microsoft.com/RdsManagement/V1/DiagnosticActivities/TenantGroups/Default%20Tenant%20Group/Tenants/{tenant}/"
+        AdminSignIn.StandIn("POST", activities & "a1", "{""activityType"":""Connection"",""outcome"":""Failure"",""startTime"":""2026-03-01T10:00:00""}")
+        AdminSignIn.StandIn("POST", activities & "a2", "{""activityType"":""Connection"",""outcome"":""Failure"",""startTime"":""2025-03-01T10:00:00""}")
+        Dim found = JArray.Parse(Api.Text(Api.Send("GET", route & "/DiagnosticActivities?StartDate=2026-01-01&EndDate=2026-12-31", headers:=headers))).Single()
+        Assert.Equal({"a1", "Failure"}, {CStr(found("activityId")), CStr(found("outcome"))})
 
         Dim admin = "ga" & tenant & "@rv.local"
         AdminSignIn.StandIn("POST", "graph.windows.net/7d3c5a1e-2b4f-4e6a-9c8d-0f1e2d3c4b5a/users", $"{{""userPrincipalName"":""{admin}"",""directoryRoles"":[""Global Administrator""]}}")

@@ -44,8 +44,15 @@ Public Class WVDv2Tests
     <Fact>
     Public Sub DiagnosticActivitiesComeFromTheSitesLogAnalyticsWorkspace()
         Dim headers = SignIn.WithToken(SignIn.Token())
+        Dim inRange = Name("in"), outside = Name("out")
+        Const Rows As String = "management.azure.com/subscriptions/5a1b2c3d-0013-4e5f-8a9b-0c1d2e3f4a13/resourceGroups/rg-dc1/providers/Microsoft.OperationalInsights/workspaces/rg-dc1-wvd/api/rows"
+        AdminSignIn.StandIn("POST", Rows, $"{{""TimeGenerated"":""2026-03-01T10:00:00Z"",""UserName"":""{inRange}"",""State"":""Connected"",""SessionHostName"":""vm1""}}")
+        AdminSignIn.StandIn("POST", Rows, $"{{""TimeGenerated"":""2025-06-01T10:00:00Z"",""UserName"":""{outside}"",""State"":""Connected"",""SessionHostName"":""vm1""}}")
         Dim table = JObject.Parse(Api.Text(Api.Send("GET", "WVDv2/rvcl/sites/Site1/diagnosticActivities?startDate=2026-01-01&endDate=2026-12-31", headers:=headers)))
         Assert.Equal("TimeGenerated", CStr(table("columns")(0)("name")))
+        Dim users = table("rows").Select(Function(r) CStr(r(1))).ToList()
+        Assert.Contains(inRange, users)
+        Assert.DoesNotContain(outside, users)
         Assert.Equal(HttpStatusCode.NotFound, Api.Send("GET", "WVDv2/rvcl/sites/NoSite/diagnosticActivities?startDate=2026-01-01&endDate=2026-12-31", headers:=headers).StatusCode)
     End Sub
 
@@ -55,7 +62,7 @@ Public Class WVDv2Tests
         Dim pool = SeedHostPool(Name("hp"))
         Assert.Equal("HP", CStr(JObject.Parse(Api.Text(Api.Send("GET", pool, headers:=headers)))("properties")("friendlyName")))
         Assert.Contains(JArray.Parse(Api.Text(Api.Send("GET", "WVDv2/rvcl/hostpools", headers:=headers))), Function(h) pool.EndsWith(CStr(h("name"))))
-        Dim changed = JObject.Parse(Api.Text(Api.Send("PUT", pool, "{""properties"":{""friendlyName"":""HP2"",""loadBalancerType"":""DepthFirst"",""maxSessionLimit"":7}}", headers)))
+        Dim changed = JObject.Parse(Api.Text(Api.Send("PUT", pool, "{""properties"":{""friendlyName"":""HP2"",""loadBalancerType"":""DepthFirst"",""maxSessionLimit"":7,""ProfileSharePath"":""\\\\fs1\\profiles""}}", headers)))
         Assert.Equal(7, CInt(changed("properties")("maxSessionLimit")))
         Assert.Equal(HttpStatusCode.OK, Api.Send("PUT", pool & "/manage", "", headers).StatusCode)
         Assert.False(String.IsNullOrEmpty(CStr(JObject.Parse(Api.Text(Api.Send("POST", pool & "/registrationtoken", "", headers)))("token"))))
@@ -79,6 +86,10 @@ Public Class WVDv2Tests
         Dim host = JObject.Parse(Api.Text(Api.Send("PUT", pool & $"/sessionhosts/assigneduser?sessionHostName=vm1.rv.local&assignedUser={hp}@rv.local", "", headers)))
         Assert.Equal(hp & "@rv.local", CStr(host("properties")("assignedUser")))
         Assert.Equal(HttpStatusCode.BadRequest, Api.Send("PUT", pool & "/sessionhosts/assigneduser?sessionHostName=vm1.rv.local&assignedUser=other@rv.local", "", headers).StatusCode)
+        Dim second = JObject.Parse(AdminSignIn.StandIn("POST", $"graph.windows.net/{Tenant}/users", $"{{""userPrincipalName"":""{hp}2@rv.local"",""displayName"":""U2""}}"))
+        AdminSignIn.StandIn("PUT", Rg & $"applicationGroups/{hp}-DAG/providers/Microsoft.Authorization/roleAssignments/{Guid.NewGuid()}", $"{{""properties"":{{""roleDefinitionId"":""/providers/Microsoft.Authorization/roleDefinitions/1d18fff3-a72a-46b5-b4a9-0b38a3cd7e63"",""principalId"":""{second("objectId")}""}}}}")
+        host = JObject.Parse(Api.Text(Api.Send("PUT", pool & $"/sessionhosts/assigneduser?sessionHostName=vm1.rv.local&assignedUser={hp}2@rv.local", "", headers)))
+        Assert.Equal(hp & "2@rv.local", CStr(host("properties")("assignedUser")))
     End Sub
 
     <Fact>
@@ -128,6 +139,12 @@ Public Class WVDv2Tests
         Dim changed = JObject.Parse(Api.Text(Api.Send("PUT", pool & $"/applicationgroups/{hp}-RAG", "{""properties"":{""friendlyName"":""Apps2""},""members"":{""Users"":[],""Groups"":[]},""remoteApplications"":[]}", headers)))
         Assert.Equal("Apps2", CStr(changed("properties")("friendlyName")))
         Assert.Empty(changed("members")("Users"))
+
+        ' A user made through the API for rvcl is named with its login identifier, and can be a member.
+        Assert.Equal(HttpStatusCode.Created, Api.Send("POST", "User/CloudWorkspace/rvcl", $"[{{""FirstName"":""F{hp}"",""LastName"":""L"",""UserName"":""{hp}"",""CreatedBy"":""tests""}}]", headers).StatusCode)
+        AdminSignIn.StandIn("POST", $"graph.windows.net/{Tenant}/users", $"{{""userPrincipalName"":""{hp}@rvcl.local""}}")
+        changed = JObject.Parse(Api.Text(Api.Send("PUT", pool & $"/applicationgroups/{hp}-RAG", $"{{""properties"":{{""friendlyName"":""Apps2""}},""members"":{{""Users"":[""{hp}@rvcl.local""],""Groups"":[]}},""remoteApplications"":[]}}", headers)))
+        Assert.Equal(hp & "@rvcl.local", CStr(changed("members")("Users").Single()))
     End Sub
 
     <Fact>
