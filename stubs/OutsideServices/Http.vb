@@ -16,11 +16,7 @@ Public Class Request
 
     ''' <summary>A query-string value, unescaped; "" when it is absent.</summary>
     Public Function QueryValue(name As String) As String
-        For Each pair In If(Query, "").TrimStart("?"c).Split("&"c)
-            Dim eq = pair.IndexOf("="c)
-            If eq > 0 AndAlso Uri.UnescapeDataString(pair.Substring(0, eq)).Equals(name, StringComparison.OrdinalIgnoreCase) Then Return Uri.UnescapeDataString(pair.Substring(eq + 1).Replace("+", " "))
-        Next
-        Return ""
+        Return If(New Request With {.Body = If(Query, "").TrimStart("?"c)}.Form()(name), "")
     End Function
 
     ''' <summary>Reads one request (head and body); Nothing when the client has closed the connection.</summary>
