@@ -2,7 +2,7 @@
 -- Load with: mysql ralmevan < seed.sql
 --   master partner  rvm (ID 1, MasterPartner 0), sub-partner rvs (ID 2) of it
 --   data centre     dc1 (DataCenterId 1, one default site), configured for both partners
---   client          rvcl of partner rvm, with one user
+--   client          rvcl of partner rvm, with one user, classic WVD initialised (WVDInitialized 1)
 --   API user        apiuser / RalmeVan-Api-2024!  (role PartnerAPIUser, partner rvm)
 --                   APIKey 981407bf55c08d4cf58e601c0b9eb50d
 USE `ralmevan`;
@@ -66,10 +66,10 @@ VALUES
 INSERT IGNORE INTO `dradario_ResellerClients`
   (`ID`, `ResellerID`, `CompanyName`, `ClientCode`, `Address1`, `City`, `State`, `Zip`, `Country`, `Phone`,
    `ClientLoginIdentifier`, `Deleted`, `CreatedBy`, `CreatedDateTime`, `TimeZone`, `AccountCreated`, `PendingDelete`,
-   `PendingUpdate`, `DataCenter`, `NewClientType`, `MFAEnabled`)
+   `PendingUpdate`, `DataCenter`, `NewClientType`, `MFAEnabled`, `WVDInitialized`)
 VALUES
   (1, 1, 'RalmeVan Demo Client', 'rvcl', '3 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0102',
-   '@rvcl.local', 0, 'seed', UTC_TIMESTAMP(), 'UTC', 1, 0, 0, 'dc1', 1, 0);
+   '@rvcl.local', 0, 'seed', UTC_TIMESTAMP(), 'UTC', 1, 0, 0, 'dc1', 1, 0, 1);
 
 INSERT IGNORE INTO `dradario_ClientUsers`
   (`ID`, `ClientID`, `FirstName`, `LastName`, `UserName`, `Deleted`, `CreatedBy`, `CreatedDateTime`, `AccountCreated`,

@@ -5,9 +5,11 @@
 ' *Result true (so CommandSuccessful is true), the strings the request sent echoed back where the
 ' reply has a member of the same name (other strings: the member's name and 1, or 08:00 for a *Time;
 ' none for SetProfileSharePath and ApplyNewRegistrationToken, whose text is an error message),
-' lists with one item, a token for CWAuthenticateUser, and for GetCompanyCode a new code that it
-' registers in the CompanyCode table under the data centre whose QuadaRixWebServiceAddress the call
-' came to (each seeded data centre has its own path here, https://127.0.0.1:8443/{dc}/QuadaRix.asmx).
+' lists with one item (for GetSecurityGroups, the members CreateSecurityGroup was given for that
+' company code and group, kept in memory; none for a group it was never given), a token for
+' CWAuthenticateUser, and for GetCompanyCode a new code that it registers in the CompanyCode table
+' under the data centre whose QuadaRixWebServiceAddress the call came to (each seeded data centre
+' has its own path here, https://127.0.0.1:8443/{dc}/QuadaRix.asmx).
 ' It is not a WCF ServiceHost: Mono cannot host a contract whose Async twins share an Action.
 ' Like a data centre's agent it stamps HeartBeatTimeUTC of the data centres whose
 ' QuadaRixWebServiceAddress points at it, every minute.
@@ -28,6 +30,7 @@ Module Program
 
     Const SoapNs As String = "http://schemas.xmlsoap.org/soap/envelope/"
     ReadOnly Operations As New Dictionary(Of String, MethodInfo)
+    ReadOnly GroupMembers As New Concurrent.ConcurrentDictionary(Of String, String())(StringComparer.OrdinalIgnoreCase)
     Dim Address As String
     Dim HeartBeat As Threading.Timer
     <ThreadStatic> Dim RequestPath As String
@@ -146,6 +149,7 @@ Module Program
         End Using
         Console.WriteLine(op.Name & " " & String.Join(", ", sent.Select(Function(kv) kv.Key & "=" & kv.Value)))
         If op.Name = "ApplyNewRegistrationToken" Then Reregister(sent)
+        If op.Name = "CreateSecurityGroup" Then GroupMembers(sent("ClientCompanyCode") & "/" & sent("SecurityGroup")) = If(sent.ContainsKey("Members"), sent("Members").Split({","c}, StringSplitOptions.RemoveEmptyEntries), {})
 
         Dim mc = op.ReturnType.GetCustomAttribute(Of MessageContractAttribute)()
         Dim ms As New MemoryStream
@@ -245,6 +249,13 @@ Module Program
             Return list
         End If
         Dim value = Activator.CreateInstance(t)
+        If name = "GetSecurityGroupsResult" Then
+            Dim given As String() = Nothing
+            For Each m In If(GroupMembers.TryGetValue(sent("CompanyCode") & "/" & sent("GroupName"), given), given, {})
+                CType(value, IList).Add(m)
+            Next
+            Return value
+        End If
         If TypeOf value Is IList AndAlso (t.IsGenericType OrElse t.BaseType.IsGenericType) Then ' List(Of T) or a class deriving from it (ArrayOfString)
             CType(value, IList).Add(Make(If(t.IsGenericType, t, t.BaseType).GetGenericArguments()(0), name, sent, depth + 1))
             Return value

@@ -10,26 +10,20 @@ Public Class GroupTests
 
     <Fact>
     Public Sub GroupIsCreatedAndShown()
-        Assert.Equal(HttpStatusCode.Created, Send("POST", "Group/rv9cw?Group=sales&RequestedBy=tests", "[{""Name"":""a@rv9cw.local""}]").StatusCode)
+        Dim names = {"g" & Guid.NewGuid().ToString("N").Substring(0, 8), "g" & Guid.NewGuid().ToString("N").Substring(0, 8)}
+        For i = 0 To 1
+            Assert.Equal(HttpStatusCode.Created, Send("POST", "User/CloudWorkspace/rv9cw", $"[{{""FirstName"":""F{names(i)}"",""LastName"":""L"",""UserName"":""{names(i)}"",""CreatedBy"":""tests"",""LocalDriveAccessEnabled"":{(i = 0).ToString().ToLower()}}}]").StatusCode)
+        Next
+        Dim group = "sales" & names(0)
+        Assert.Equal(HttpStatusCode.Created, Send("POST", $"Group/rv9cw?Group={group}&RequestedBy=tests", $"[{{""Name"":""{names(0)}@rv9cw.local""}},{{""Name"":""{names(1)}@rv9cw.local""}}]").StatusCode)
         Assert.Equal(HttpStatusCode.BadRequest, Send("POST", "Group/rv9cw?Group=RV9CW&RequestedBy=tests", "[]").StatusCode)
-        Assert.Equal("sales", JObject.Parse(Api.Text(Send("GET", "Group?CompanyCode=rv9cw&Group=sales")))("Name").ToString())
-        ' The QuadaRix stand-in names the group's one member GetSecurityGroupsResult1; Detailed needs
-        ' that member to be a user of the client, for this call only.
-        Dim member As Data.dradario_ClientUsers
-        Using db = Database.Context()
-            member = New Data.dradario_ClientUsers With {.ClientID = db.dradario_ResellerClients.Single(Function(c) c.ClientCode = "rv9cw").ID, .UserName = "GetSecurityGroupsResult1"}
-            db.dradario_ClientUsers.Add(member)
-            db.SaveChanges()
-        End Using
-        Try
-            Assert.Equal("GetSecurityGroupsResult1", JObject.Parse(Api.Text(Send("GET", "Group/Detailed/rv9cw?Group=sales")))("Members")(0)("Name").ToString())
-        Finally
-            Using db = Database.Context()
-                db.dradario_ClientUsers.Remove(db.dradario_ClientUsers.Single(Function(u) u.ID = member.ID))
-                db.SaveChanges()
-            End Using
-        End Try
+        Dim shown = JObject.Parse(Api.Text(Send("GET", $"Group?CompanyCode=rv9cw&Group={group}")))
+        Assert.Equal(group, shown("Name").ToString())
+        Assert.Equal({names(0) & "@rv9cw.local", names(1) & "@rv9cw.local"}, shown("Members").Select(Function(m) m("Name").ToString()).ToArray())
+        Dim detailed = JObject.Parse(Api.Text(Send("GET", $"Group/Detailed/rv9cw?Group={group}")))("Members")
+        Assert.Equal({names(0) & "@rv9cw.local:True", names(1) & "@rv9cw.local:False"}, detailed.Select(Function(m) m("Name").ToString() & ":" & m("LocalDriveAccessEnabled").ToString()).ToArray())
         Assert.Equal(HttpStatusCode.NotFound, Send("GET", "Group?CompanyCode=nosuchclient&Group=sales").StatusCode)
+        Assert.Equal(HttpStatusCode.NotFound, Send("GET", "Group/Detailed/nosuchclient?Group=sales").StatusCode)
     End Sub
 
     <Fact>

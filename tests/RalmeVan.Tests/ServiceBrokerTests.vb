@@ -30,7 +30,6 @@ Public Class ServiceBrokerTests
     Public Sub WakeOnDemandOfVirtualDesktops()
         Using db = Database.Context()
             db.dradario_DataCenters.Single(Function(d) d.DataCenterCode = "dc1").WVDEnabled = True
-            db.dradario_ResellerClients.Single(Function(c) c.ClientCode = "rvcl").WVDInitialized = True
             db.SaveChanges()
         End Using
         Dim hp = "wod" & Guid.NewGuid().ToString("N").Substring(0, 6)
@@ -52,6 +51,9 @@ Public Class ServiceBrokerTests
         AdminSignIn.StandIn("POST", Broker & hp & "/HostPools/hp1/AppGroups/Desktop%20Application%20Group/AssignedUsers/" & hp & "@rv.local", "{}")
         Dim wvd = JObject.Parse(Api.Text(Api.Send("GET", $"ServiceBroker/WakeOnDemand/WVD?CompanyCode=rvcl&Username={hp}@rv.local", headers:=WakeKey)))
         Assert.Contains(hp, wvd.ToString())
+        Assert.True(CBool(JObject.Parse(Api.Text(Api.Send("GET", $"ServiceBroker/WakeOnDemand/WVD/{hp}/hp1?CompanyCode=rvcl&Username={hp}@rv.local", headers:=WakeKey)))("isOnline")))
+        Assert.Equal(HttpStatusCode.BadRequest, Api.Send("GET", "ServiceBroker/WakeOnDemand/WVD?CompanyCode=rv9ns&Username=x", headers:=WakeKey).StatusCode)
+        Assert.Equal(HttpStatusCode.BadRequest, Api.Send("PUT", $"ServiceBroker/WakeOnDemand/WVD?CompanyCode=rv9ns&RequestedBy={hp}@rv.local&WaitForStart=false&TenantName={hp}&HostPoolName=hp1", "", WakeKey).StatusCode)
         Assert.Equal(HttpStatusCode.OK, Api.Send("PUT", $"ServiceBroker/WakeOnDemand/WVD?CompanyCode=rvcl&RequestedBy={hp}@rv.local&WaitForStart=false&TenantName={hp}&HostPoolName=hp1", "", WakeKey).StatusCode)
     End Sub
 

@@ -994,7 +994,7 @@ Namespace Controllers
 								Throw New HttpResponseException(Request.CreateErrorResponse(Net.HttpStatusCode.NotFound, "CompanyCode does not exist."))
 							Else
 								'--- does this company have WVD initialized?...
-								If Not resellerClient.WVDInitialized Then
+								If Not resellerClient.WVDInitialized.GetValueOrDefault(False) Then
 									Throw New HttpResponseException(Request.CreateErrorResponse(Net.HttpStatusCode.BadRequest, "The company does not have WVD initialized."))
 								Else
 									'--- beginning WOD...
