@@ -144,7 +144,7 @@ Public Class ActivityHistories
         ' A missing record writes nothing and opens no database context.
         If Activity Is Nothing Then Exit Sub
 
-        ' Any exception from the count, the mapping or SaveChanges is caught and discarded. The
+        ' Any exception from the count, the mapping or SaveChanges is caught and traced. The
         ' caller gets no sign that the entry was not written.
         Try
 
@@ -232,7 +232,7 @@ Public Class ActivityHistories
             End Using
 
         Catch ex As Exception
-
+            System.Diagnostics.Trace.TraceError("Activity history entry was not written: " & ex.ToString())
         End Try
 
     End Sub
