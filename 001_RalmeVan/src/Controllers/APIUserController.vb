@@ -40,6 +40,8 @@ Namespace Controllers
 
             Dim _entity As New IdentityDbContext()
             Dim _manager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(_entity))
+            Request.RegisterForDispose(_entity)
+            Request.RegisterForDispose(_manager)
             _manager.UserLockoutEnabledByDefault = True
             Dim _user As New IdentityUser
 
@@ -109,6 +111,8 @@ Namespace Controllers
 
             Dim _entity As New IdentityDbContext()
             Dim _manager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(_entity))
+            Request.RegisterForDispose(_entity)
+            Request.RegisterForDispose(_manager)
             Dim _user As IdentityUser = _manager.FindByName(Username)
             If Not _user Is Nothing Then
                 'Generate password and API key
@@ -148,6 +152,8 @@ Namespace Controllers
 
             Dim _entity As New IdentityDbContext()
             Dim _manager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(_entity))
+            Request.RegisterForDispose(_entity)
+            Request.RegisterForDispose(_manager)
             Dim _response As New List(Of APIUser.APIUserInfo)
             Using _context As New RalmeVanDbContext
                 For Each user As Object In (From t In _context.APIUsers Join
