@@ -252,6 +252,7 @@ Namespace Controllers
 
                     Return lEvents.ToList
                 Else
+                    quadaRix.Close()
                     Return New List(Of ASAPActivityEvent)
                 End If
 
