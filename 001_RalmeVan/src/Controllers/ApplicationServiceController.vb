@@ -246,14 +246,16 @@ Namespace Controllers
 						If AppService.DynamicSecurity = True Then
 							' Per-application members are checked here; the service-level lists
 							' are checked after the loop instead.
-							Dim tUserValidation = isValidApplicationServiceUserList(partnerId, application.Members.AppServiceUsers, "", AppService.DataCenter)
-							If Not String.IsNullOrWhiteSpace(tUserValidation) Then
-								Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError(tUserValidation))
-							End If
-							'Validate the groups
-							Dim tGroupValidation = isValidApplicationServiceGroupList(partnerId, "", application.Members.AppServiceGroups, AppService.DataCenter)
-							If Not String.IsNullOrWhiteSpace(tGroupValidation) Then
-								Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError(tGroupValidation))
+							If application.Members IsNot Nothing Then
+								Dim tUserValidation = isValidApplicationServiceUserList(partnerId, application.Members.AppServiceUsers, "", AppService.DataCenter)
+								If Not String.IsNullOrWhiteSpace(tUserValidation) Then
+									Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError(tUserValidation))
+								End If
+								'Validate the groups
+								Dim tGroupValidation = isValidApplicationServiceGroupList(partnerId, "", application.Members.AppServiceGroups, AppService.DataCenter)
+								If Not String.IsNullOrWhiteSpace(tGroupValidation) Then
+									Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError(tGroupValidation))
+								End If
 							End If
 						End If
 
@@ -321,7 +323,9 @@ Namespace Controllers
 						' Codes are kept lower case so later case-insensitive lookups and the
 						' stored value agree. Any exception from the remote call becomes a 400.
 						tAppService.ApplicationServiceCode = CWManager.GetCompanyCode(authToken).ToLower
+						CWManager.Close()
 					Catch ex As Exception
+						CWManager.Abort()
 						Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("Unable to obtain new application service code."))
 					End Try
 				Else
@@ -466,7 +470,10 @@ Namespace Controllers
 					End If
 
 					'Add the licenses to the application when applicable
-					Dim tApp As NewAppServiceApplication = AppService.Applications.Find(Function(f) f.ApplicationId = tAdd.ApplicationID And f.Version.Equals(tAdd.ApplicationVersion, StringComparison.InvariantCultureIgnoreCase))
+					Dim tApp As NewAppServiceApplication = Nothing
+					If AppService.Applications IsNot Nothing Then
+						tApp = AppService.Applications.Find(Function(f) f.ApplicationId = tAdd.ApplicationID And f.Version.Equals(tAdd.ApplicationVersion, StringComparison.InvariantCultureIgnoreCase))
+					End If
 
 					' Template rows usually have no matching requested application, so licences
 					' are attached only where a requested application has the same id and version.
@@ -927,9 +934,15 @@ Namespace Controllers
 
 			Dim CWManager = QuadaRixWS.CWManager(ApplicationServiceCode)
 
-			Dim results = CWManager.GETAppMonitoringReportData(QuadaRixWS.GetAuthToken(ApplicationServiceCode), ApplicationServiceCode, ApplicationServiceApplicationId, StartDateUTC, EndDateUTC)
+			Dim getResults = Function()
+								 Try
+									 Return CWManager.GETAppMonitoringReportData(QuadaRixWS.GetAuthToken(ApplicationServiceCode), ApplicationServiceCode, ApplicationServiceApplicationId, StartDateUTC, EndDateUTC)
+								 Finally
+									 CWManager.Close()
+								 End Try
+							 End Function
 
-			CWManager.Close()
+			Dim results = getResults()
 
 			'Format the data for the consumer
 			If results Is Nothing Then
@@ -943,11 +956,11 @@ Namespace Controllers
 				For Each result In results
 					Dim tDetail As New ApplicationMonitoring.ApplicationReportDataDetails
 					tDetail.EndedDateUTC = result.EndedDateUTC
-					' Only the Hours and Minutes components are used, so whole days are dropped
-					' and seconds are ignored: 93784 seconds is 1 day 2 h 3 min 4 s and is shown
-					' as "2 hours 3mins".
+					' Whole hours, including those of whole days, and minutes are used, and
+					' seconds are ignored: 93784 seconds is 1 day 2 h 3 min 4 s and is shown
+					' as "26 hours 3mins".
 					Dim tTimespan = TimeSpan.FromSeconds(result.RunningTime)
-					tDetail.RunningTime = tTimespan.Hours & " hours " & tTimespan.Minutes & "mins"
+					tDetail.RunningTime = CLng(Math.Floor(tTimespan.TotalHours)) & " hours " & tTimespan.Minutes & "mins"
 					tDetail.StartDateUTC = result.StartDateUTC
 					tDetail.Username = result.Username
 					tReport.ApplicationReportDataDetails.Add(tDetail)
@@ -1108,11 +1121,13 @@ Namespace Controllers
 
 				Dim CWManager = QuadaRixWS.CWManager(ApplicationServiceCode)
 
-				Dim result = CWManager.GetClientInfo(QuadaRixWS.GetAuthToken(ApplicationServiceCode), ApplicationServiceCode)
+				Try
+					Dim result = CWManager.GetClientInfo(QuadaRixWS.GetAuthToken(ApplicationServiceCode), ApplicationServiceCode)
 
-				CWManager.Close()
-
-				Return result.DeleteDelayMinutes
+					Return result.DeleteDelayMinutes
+				Finally
+					CWManager.Close()
+				End Try
 			Catch ex As Exception
 				' Any failure, including the connection or the token call, returns -1, so callers
 				' cannot tell causes apart.
