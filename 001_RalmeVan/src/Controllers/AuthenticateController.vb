@@ -34,12 +34,17 @@ Namespace Controllers
                 Dim basicAuthenticationIdentity = TryCast(Thread.CurrentPrincipal.Identity, BasicAuthenticationIdentity)
                 If Not basicAuthenticationIdentity Is Nothing Then
                     Dim fuserID As String = basicAuthenticationIdentity.UserId
-                    Dim userStore = New UserStore(Of IdentityUser)(New IdentityDbContext())
-                    Dim manager = New UserManager(Of IdentityUser)(userStore) With {
-                        .DefaultAccountLockoutTimeSpan = TimeSpan.FromMinutes(30),
-                        .MaxFailedAccessAttemptsBeforeLockout = 5
-                    }
-                    Dim roleList As IList(Of String) = manager.GetRoles(fuserID)
+                    Dim roleList As IList(Of String)
+                    Using identityContext As New IdentityDbContext()
+                        Using userStore = New UserStore(Of IdentityUser)(identityContext)
+                            Using manager = New UserManager(Of IdentityUser)(userStore) With {
+                                .DefaultAccountLockoutTimeSpan = TimeSpan.FromMinutes(30),
+                                .MaxFailedAccessAttemptsBeforeLockout = 5
+                            }
+                                roleList = manager.GetRoles(fuserID)
+                            End Using
+                        End Using
+                    End Using
                     Using entityContext As RalmeVanDbContext = New RalmeVanDbContext
                         Dim reseller As dradario_Reseller
                         Dim DistributorId As Integer
@@ -147,9 +152,15 @@ Namespace Controllers
                                     End If
                                 End If
                             Else 'partnercode is empty
-                                ' A PartnerCode header that is present but blank skips the role
-                                ' check above. Any authenticated caller then gets a token with no
+                                ' A PartnerCode header that is present but blank still needs a
+                                ' valid role. Such a caller then gets a token with no
                                 ' partner code.
+                                If roleList.Contains("Admin") = False AndAlso roleList.Contains("PartnerAPIUser") = False _
+                                    AndAlso roleList.Contains("Distributor") = False AndAlso roleList.Contains("DataCenterProvisioning") = False Then
+                                    Throw New HttpResponseException(Me.Request.CreateErrorResponse(
+                                                                        HttpStatusCode.Unauthorized,
+                                                                        "The user is not a member of a valid role to access the API."))
+                                End If
                                 Return GetAuthToken(fuserID, "")
                             End If
                         Else 'partner code was not specified in the header
