@@ -94,7 +94,7 @@ Namespace Controllers
             Dim dcObject As RalmeVan.Models.DataCenters.DataCenter = RalmeVan.Helpers.DataCenter.GetDataCenter(NewCloudWorkspaceClient.DataCenter)
             If dcObject.PAMClientAuthorization = True Then
                 ' Only one AAD client is prevalent.  Verify that no companies currently exist.
-                If RalmeVan.Helpers.DataCenter.GetDataCenterActiveCompanyCodes(NewCloudWorkspaceClient.DataCenter).Count > 1 Then
+                If RalmeVan.Helpers.DataCenter.GetDataCenterActiveCompanyCodes(NewCloudWorkspaceClient.DataCenter).Count > 0 Then
                     Return Request.CreateResponse(System.Net.HttpStatusCode.BadRequest, New HttpError("Privledged access management client authorization is enabled for this deployment, only one workspace can exist."))
                 End If
             End If
@@ -137,7 +137,7 @@ Namespace Controllers
             If NewCloudWorkspaceClient.NetAppFiles = True Then
                 ' The empty Case branches accept the value. Matching ignores case, but the value
                 ' is stored later with its original casing.
-                Select Case NewCloudWorkspaceClient.NetAppFilesStorageType.ToLower()
+                Select Case If(NewCloudWorkspaceClient.NetAppFilesStorageType, "").ToLower()
                     Case "standard"
                     Case "premium"
                     Case "ultra"
