@@ -157,7 +157,7 @@ Public Class ClientTests
     Public Sub AccountLockoutNotificationsAreReadAndSet()
         Dim token = SignIn.Token()
         Dim settings = New With {.Enabled = True, .Recipients = {"a@example.com", "b@example.com"}}
-        Assert.Equal(HttpStatusCode.NotFound, Put(token, "Client/AccountLockoutNotifications/rvcl?RequestedBy=", settings).StatusCode)
+        Assert.Equal(HttpStatusCode.BadRequest, Put(token, "Client/AccountLockoutNotifications/rvcl?RequestedBy=", settings).StatusCode)
         Dim response = Put(token, "Client/AccountLockoutNotifications/rvcl?RequestedBy=tests", settings)
         Assert.Equal(HttpStatusCode.OK, response.StatusCode)
         Assert.Equal(2, JToken.Parse(Api.Text(response))("Recipients").Count())

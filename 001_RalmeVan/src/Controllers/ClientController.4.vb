@@ -126,6 +126,7 @@ Namespace Controllers
             Dim token = QuadaRixWS.GetAuthToken(CompanyCode)
 
             If (String.IsNullOrWhiteSpace(token)) Then
+                cwms.Close()
                 Return Settings
             End If
 
@@ -161,7 +162,11 @@ Namespace Controllers
             End If
 
             If (String.IsNullOrWhiteSpace(RequestedBy)) Then
-                Throw New HttpResponseException(Request.CreateErrorResponse(Net.HttpStatusCode.NotFound, "RequestedBy is required."))
+                Throw New HttpResponseException(Request.CreateErrorResponse(Net.HttpStatusCode.BadRequest, "RequestedBy is required."))
+            End If
+
+            If (AccountLockoutNotificationSettings Is Nothing) Then
+                Throw New HttpResponseException(Request.CreateErrorResponse(Net.HttpStatusCode.BadRequest, "Account lockout notification settings are required."))
             End If
 
             Dim newRecipientList As New QuadaRix.ArrayOfString
