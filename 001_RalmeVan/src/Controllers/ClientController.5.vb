@@ -144,10 +144,14 @@ Partial Public Class ClientController
 
                     'Validate the Icon Path for CWMS
                     Dim cwms = QuadaRixWS.CWManager(CompanyCode)
-                    Dim isValidPath = cwms.ValidateApplicationIconPath(QuadaRixWS.GetAuthToken(CompanyCode), UpdatedApplication.Path, CompanyCode)
-                    ' The service is closed before its result is checked, so the rejection below
-                    ' does not leave it open.
-                    cwms.Close()
+                    Dim isValidPath As Boolean
+                    Try
+                        isValidPath = cwms.ValidateApplicationIconPath(QuadaRixWS.GetAuthToken(CompanyCode), UpdatedApplication.Path, CompanyCode)
+                    Finally
+                        ' The service is closed before its result is checked, so the rejection below
+                        ' does not leave it open.
+                        cwms.Close()
+                    End Try
                     If Not isValidPath Then
                         Return Request.CreateResponse _
                                         (HttpStatusCode.BadRequest, _
@@ -181,7 +185,7 @@ Partial Public Class ClientController
 
 
             'Update the version.
-            If (Not UpdatedApplication.Version.Equals(Application.Single().t.ApplicationVersion, StringComparison.InvariantCultureIgnoreCase)) Then
+            If UpdatedApplication.Version IsNot Nothing AndAlso (Not UpdatedApplication.Version.Equals(Application.Single().t.ApplicationVersion, StringComparison.InvariantCultureIgnoreCase)) Then
 
                 If Application.Single().t.InstallationStatus.Equals("Installed", StringComparison.CurrentCultureIgnoreCase) Then
                     'Application is pending version upgrade. cw-auto will handle installing current version and updating
