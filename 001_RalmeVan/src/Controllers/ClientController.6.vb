@@ -52,10 +52,9 @@ Namespace Controllers
 
             'Pull the report data
             Dim client = QuadaRixWS.CWManager(CompanyCode)
-            Dim appMonitoring = client.GETAppMonitoringReportData(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode, ClientApplicationId,
+            Dim appMonitoring = InvokeAndCloseClient(Function() client.GETAppMonitoringReportData(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode, ClientApplicationId,
                                                               StartDateUTC,
-                                                              EndDateUTC)
-            client.Close()
+                                                              EndDateUTC), Sub() client.Close())
 
             If Not appMonitoring Is Nothing Then
                 Dim report As New ApplicationMonitoring.ApplicationReportData
@@ -66,7 +65,7 @@ Namespace Controllers
                     Dim newRDD As New ApplicationMonitoring.ApplicationReportDataDetails
                     newRDD.EndedDateUTC = mRDD.EndedDateUTC
                     Dim ts As TimeSpan = TimeSpan.FromSeconds(mRDD.RunningTime)
-                    newRDD.RunningTime = ts.Hours & " hours " & ts.Minutes & "mins"
+                    newRDD.RunningTime = CLng(Math.Floor(ts.TotalHours)) & " hours " & ts.Minutes & "mins"
                     newRDD.StartDateUTC = mRDD.StartDateUTC
                     newRDD.Username = mRDD.Username
                     report.ApplicationReportDataDetails.Add(newRDD)
@@ -104,9 +103,8 @@ Namespace Controllers
 
             'Pull the real paths from the server
             Dim client = QuadaRixWS.CWManager(CompanyCode)
-            Dim lockerPaths = client.ListAppLockerAppPaths(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode,
-                                                          Utilities.GetClientId(CompanyCode), ClientApplicationId)
-            client.Close()
+            Dim lockerPaths = InvokeAndCloseClient(Function() client.ListAppLockerAppPaths(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode,
+                                                          Utilities.GetClientId(CompanyCode), ClientApplicationId), Sub() client.Close())
 
 
             For Each p In lockerPaths
@@ -179,8 +177,7 @@ Namespace Controllers
 
             Try
                 Dim client = QuadaRixWS.CWManager(CompanyCode)
-                Dim clientInfo = client.GetClientInfo(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode)
-                client.Close()
+                Dim clientInfo = InvokeAndCloseClient(Function() client.GetClientInfo(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode), Sub() client.Close())
                 Return clientInfo.Imported
             Catch ex As Exception
                 Return False
@@ -232,6 +229,13 @@ Namespace Controllers
 
 #End Region
 
+        Private Shared Function InvokeAndCloseClient(Of T)(fn As Func(Of T), closeClient As Action) As T
+            Try
+                Return fn()
+            Finally
+                closeClient()
+            End Try
+        End Function
 
     End Class
 End Namespace
