@@ -49,7 +49,7 @@ Partial Public Class ClientController
             'get accounts 'belonging' to this partner
             Dim Query = From c In db.dradario_ResellerClients
                         Join cc In db.CompanyCodes On c.ClientCode Equals cc.CompanyCode1
-                        Where c.ResellerID = partnerid And cc.ClientType <= CInt(ClientTypes.ClientType.CloudWorkspace)
+                        Where c.ResellerID = partnerid And cc.ClientType <= CInt(ClientTypes.ClientType.CloudWorkspace) And (c.Deleted = 0 Or ShowDeleted)
                         Select c.ClientCode
 
             ' ToList runs the query fully before the awaited per-company calls, which then run one
