@@ -84,7 +84,7 @@ Namespace Controllers
             Using ctx As New RalmeVanDbContext()
 
                 ' Check if the role name exist
-                Dim rolelist = (From t In ctx.CustomAuthenticationRoles Where t.RoleName.Trim().Equals(Role, StringComparison.InvariantCultureIgnoreCase))
+                Dim rolelist = (From t In ctx.CustomAuthenticationRoles Where t.RoleName.Trim().Equals(Role.Trim(), StringComparison.InvariantCultureIgnoreCase))
                 ' Names are compared case-insensitively against the trimmed stored name, so
                 ' "Sales" and " sales " count as the same role. This keeps role names unique for
                 ' the Single and SingleOrDefault lookups elsewhere.
@@ -183,7 +183,7 @@ Namespace Controllers
                 ctx.CustomAuthenticationUserRoles.RemoveRange(customAuthenticationUserRoles)
                 ctx.SaveChanges()
                 'remove childRole
-                Dim CustomAuthenticationChildRoles = (From t In ctx.CustomAuthenticationChildRoles Where t.RoleName.Trim().Equals(Role, StringComparison.InvariantCultureIgnoreCase) And t.CustomAuthenticationRoleId = RoleFound.CustomAuthenticationRoleId)
+                Dim CustomAuthenticationChildRoles = (From t In ctx.CustomAuthenticationChildRoles Where t.CustomAuthenticationRoleId = RoleFound.CustomAuthenticationRoleId)
                 If CustomAuthenticationChildRoles.Count > 0 Then
                     ctx.CustomAuthenticationChildRoles.RemoveRange(CustomAuthenticationChildRoles)
                     ctx.SaveChanges()
