@@ -27,9 +27,9 @@ Namespace Controllers
         <RalmeVan.WebApi.ActionFilters.ReadWriteAccess()>
         <Route("Authenticate")>
         Public Function Authenticate(<FromBody()> authUser As AuthenticateUser) As Object
-            Dim identityDB As New IdentityDbContext
-            Dim userManager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(identityDB))
-            Dim roleManager = New RoleManager(Of IdentityRole)(New RoleStore(Of IdentityRole)(identityDB))
+            Using identityDB As New IdentityDbContext,
+                userManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(identityDB)),
+                roleManager As New RoleManager(Of IdentityRole)(New RoleStore(Of IdentityRole)(identityDB))
             ' Lockout is only counted in the identity-user branch. With these settings the fifth
             ' consecutive failed password locks the account for 30 minutes from that failure.
             userManager.DefaultAccountLockoutTimeSpan = TimeSpan.FromMinutes(30)
@@ -155,8 +155,14 @@ Namespace Controllers
                         ' Client passwords are checked by the remote service for the client's data
                         ' center, not by ASP.NET Identity. No failure count or lockout applies in
                         ' this branch.
-                        Dim _authenticate As Boolean = _cwManager.AuthenticateUser(QuadaRixWS.GetAuthToken2(_dradario_ClientUsersAndResellerClients.Single.tClient.DataCenter), authUser.Username, authUser.Password)
-                        _cwManager.Close()
+                        Dim _authenticate As Boolean
+                        Try
+                            _authenticate = _cwManager.AuthenticateUser(QuadaRixWS.GetAuthToken2(_dradario_ClientUsersAndResellerClients.Single.tClient.DataCenter), authUser.Username, authUser.Password)
+                            _cwManager.Close()
+                        Catch
+                            _cwManager.Abort()
+                            Throw
+                        End Try
                         If _authenticate Then
                             'Once the user identity is confirmed, we create a new token for them to use while this session is active
                             Dim _userDetail As New CustomAuthentication.CAUserDetails
@@ -199,6 +205,7 @@ Namespace Controllers
                     End If
                 End Using
             End If
+            End Using
         End Function
 
     End Class
