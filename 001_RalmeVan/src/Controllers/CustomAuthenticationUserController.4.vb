@@ -17,6 +17,8 @@ Partial Public Class CustomAuthenticationUserController
         Dim icontext = New IdentityDbContext
         Dim usrManager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(icontext))
         Dim usr As IdentityUser = usrManager.FindByName(Username)
+        usrManager.Dispose()
+        icontext.Dispose()
 
         Dim cID As String = ""
 
@@ -89,6 +91,8 @@ Partial Public Class CustomAuthenticationUserController
         Dim icontext = New IdentityDbContext
         Dim usrManager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(icontext))
         Dim usr As IdentityUser = usrManager.FindByName(Username)
+        usrManager.Dispose()
+        icontext.Dispose()
 
         Dim cID As String = ""
 
@@ -127,6 +131,8 @@ Partial Public Class CustomAuthenticationUserController
             Dim icontext = New IdentityDbContext
             Dim usrManager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(icontext))
             Dim usr As IdentityUser = usrManager.FindByName(Username)
+            usrManager.Dispose()
+            icontext.Dispose()
 
             Dim cID As String = ""
 
