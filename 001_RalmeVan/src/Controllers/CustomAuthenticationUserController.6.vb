@@ -74,8 +74,8 @@ Namespace Controllers
                 ' reseller record fails the request.
                 Dim reseller = db.dradario_Reseller.AsNoTracking().Where(Function(t) t.ID = partnerId).Single
 
-                Dim ctx = New IdentityDbContext()
-                Dim UserManager As UserManager(Of IdentityUser) = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(ctx))
+                Using ctx = New IdentityDbContext()
+                Using UserManager As UserManager(Of IdentityUser) = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(ctx))
                 For Each cUser In userList
                     If Not cUser.ActiveDirectoryUser Then
                         Dim user = db.AspNetUsers.AsNoTracking().Where(Function(t) t.Id = cUser.UserId).FirstOrDefault
@@ -148,8 +148,9 @@ Namespace Controllers
                         ' Lock status comes from the remote client service. Any failure there
                         ' leaves AccountLocked unset and the user is still listed, so one
                         ' unreachable client never blocks the listing.
+                        Dim CWManagerWS As QuadaRix.QuadaRixSoapClient = Nothing
                         Try
-                            Dim CWManagerWS As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(clientUser.ClientCode)
+                            CWManagerWS = QuadaRixWS.CWManager(clientUser.ClientCode)
                             Dim sCWManagerToken As String = QuadaRixWS.GetAuthToken(clientUser.ClientCode)
                             ' If no auth token is returned for the client code, the lock lookup is
                             ' skipped.
@@ -168,6 +169,8 @@ Namespace Controllers
                                 End If
                             End If
                         Catch ex As Exception
+                        Finally
+                            If CWManagerWS IsNot Nothing Then CWManagerWS.Abort()
                         End Try
 
                         newUsersList.Add(caUser)
@@ -175,6 +178,8 @@ Namespace Controllers
 
 
                 Next
+                End Using
+                End Using
             End Using
 
             Return newUsersList
