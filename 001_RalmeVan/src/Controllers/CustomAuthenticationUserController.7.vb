@@ -25,8 +25,8 @@ Namespace Controllers
             ' than once, so either fails before any lookup.
             Dim partnerId As Integer = (New authServices.TokenServices).GetPartnerId(Request.Headers.GetValues("Token").Single())
             Dim u As New CustomAuthentication.CAUserDetail
-            Dim db As IdentityDbContext = New IdentityDbContext()
-            Dim s As UserManager(Of IdentityUser) = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(db))
+            Using db As IdentityDbContext = New IdentityDbContext()
+            Using s As UserManager(Of IdentityUser) = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(db))
             ' A non-zero GetUserPartnerId replaces the partner taken from the token for every
             ' scope check below.
             If GetUserPartnerId <> 0 Then
@@ -99,7 +99,7 @@ Namespace Controllers
 
                         ' Get IsLockedOut from CWWS
                         Try
-                            Dim nws As QuadaRixSoapClient = QuadaRixWS.CWManager(res.Single().tClient.ClientCode)
+                            Using nws As QuadaRixSoapClient = QuadaRixWS.CWManager(res.Single().tClient.ClientCode)
                             Dim Token As String = QuadaRixWS.GetAuthToken(res.Single().tClient.ClientCode)
                             If Not String.IsNullOrWhiteSpace(Token) Then
                                 Dim cwu As UserReturnValues = nws.GetUser(Token, res.Single().tClient.ClientCode, res.Single().t.UserName, Nothing)
@@ -108,6 +108,7 @@ Namespace Controllers
                                     u.AccountLocked = cwu.User.isUserAccountLocked
                                 End If
                             End If
+                            End Using
                         Catch ex As Exception
 
                         End Try
@@ -128,6 +129,8 @@ Namespace Controllers
                     ' keep only the first role's child list.
                     If Not u.roles.ContainsKey(role.t2.RoleName.Trim) Then u.roles.Add(role.t2.RoleName.Trim, r)
                 Next
+            End Using
+            End Using
             End Using
             Return u
         End Function
