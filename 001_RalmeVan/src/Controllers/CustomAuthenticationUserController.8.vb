@@ -37,28 +37,30 @@ Partial Public Class CustomAuthenticationUserController
             Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "URL is required."))
         End If
 
-        Dim IdContext As New IdentityDbContext
-        Dim IdManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdContext))
+        Using IdContext As New IdentityDbContext, IdManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdContext))
 
-        Dim cUser As IdentityUser = IdManager.FindByName(Username)
-        If cUser IsNot Nothing Then
-            Dim Provider As New MachineKeyProtectionProvider
-            IdManager.UserTokenProvider = New DataProtectorTokenProvider(Of IdentityUser)(Provider.Create("EmailConfirmation"))
-            Dim Token = IdManager.GeneratePasswordResetToken(cUser.Id)
-            Dim ToSend As String = URL.URL & "?UserId=" & cUser.Id & "&Token=" & HttpUtility.UrlEncode(Token)
-            If String.IsNullOrWhiteSpace(cUser.Email) Then
-                Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "Email address not specified for user account."))
+            Dim cUser As IdentityUser = IdManager.FindByName(Username)
+            If cUser IsNot Nothing Then
+                Dim Provider As New MachineKeyProtectionProvider
+                IdManager.UserTokenProvider = New DataProtectorTokenProvider(Of IdentityUser)(Provider.Create("EmailConfirmation"))
+                Dim Token = IdManager.GeneratePasswordResetToken(cUser.Id)
+                Dim ToSend As String = URL.URL & "?UserId=" & cUser.Id & "&Token=" & HttpUtility.UrlEncode(Token)
+                If String.IsNullOrWhiteSpace(cUser.Email) Then
+                    Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "Email address not specified for user account."))
+                End If
+                Using Message As New System.Net.Mail.MailMessage(New System.Net.Mail.MailAddress(Utilities.Email.GetEmailFromAddress(cUser.Id)), New System.Net.Mail.MailAddress(cUser.Email))
+                    Message.Subject = "Reset Password"
+                    Message.Body = "Please reset your password by clicking here: <a href=""" & HttpUtility.HtmlAttributeEncode(ToSend) & """> Reset</a>"
+                    Message.IsBodyHtml = True
+                    Using Client As New System.Net.Mail.SmtpClient
+                        Client.Send(Message)
+                    End Using
+                End Using
+                Return Request.CreateResponse(HttpStatusCode.OK, "")
+            Else
+                Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "Username not found."))
             End If
-            Dim Message As New System.Net.Mail.MailMessage(New System.Net.Mail.MailAddress(Utilities.Email.GetEmailFromAddress(cUser.Id)), New System.Net.Mail.MailAddress(cUser.Email))
-            Message.Subject = "Reset Password"
-            Message.Body = "Please reset your password by clicking here: <a href=""" & HttpUtility.HtmlAttributeEncode(ToSend) & """> Reset</a>"
-            Message.IsBodyHtml = True
-            Dim Client As New System.Net.Mail.SmtpClient
-            Client.Send(Message)
-            Return Request.CreateResponse(HttpStatusCode.OK, "")
-        Else
-            Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "Username not found."))
-        End If
+        End Using
 
     End Function
 
@@ -119,12 +121,13 @@ Partial Public Class CustomAuthenticationUserController
         End If
         Using CContext As New RalmeVanDbContext
             Dim UserID As String = "", UserPhone As String = "", UserEmail As String = ""
-            Dim IdContext As New IdentityDbContext
-            Dim IdManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdContext))
-            Dim IdUser As IdentityUser = IdManager.FindByName(Username)
+            Dim IdUser As IdentityUser
+            Using IdContext As New IdentityDbContext, IdManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdContext))
+                IdUser = IdManager.FindByName(Username)
+            End Using
             If IdUser IsNot Nothing Then
                 UserID = IdUser.Id
-                UserEmail = Username
+                UserEmail = IdUser.Email
                 UserPhone = IdUser.PhoneNumber
             Else
                 Dim CUser As dradario_ClientUsers = CContext.dradario_ClientUsers.AsNoTracking.FirstOrDefault(Function(tUser) tUser.UserName.Equals(Username, StringComparison.InvariantCultureIgnoreCase) And tUser.Deleted = 0)
