@@ -68,7 +68,7 @@ Namespace Controllers
                 returnDC.Accounts.LocalVMAdminUsername = DC.AccountLocalVMAdminUsername
                 returnDC.Accounts.SQLSAPassword = encryptionHelper.DecryptData(DC.AccountSQLSAPassword)
                 returnDC.Accounts.IsValidSQLSAPassword = DC.AccountIsValidSQLSAPassword.GetValueOrDefault(False)
-                returnDC.Accounts.SQLSAPasswordValidationMessage = DC.AccountLocalVMAccountValidationMessage
+                returnDC.Accounts.SQLSAPasswordValidationMessage = DC.AccountSQLSAPasswordValidationMessage
                 returnDC.AzureInfrastructure = New DataCenterProvisioning.AzureDataCenterProvisioning.AzureInfrastructure
                 returnDC.AzureInfrastructure.IsValid = DC.AzureInfrastructureIsValid.GetValueOrDefault(False)
                 returnDC.AzureInfrastructure.Location = DC.AzureInfrastructureLocation
