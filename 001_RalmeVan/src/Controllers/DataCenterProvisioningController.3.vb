@@ -104,7 +104,7 @@ Partial Public Class DataCenterProvisioningController
                 ProvisionedDataCenter.Accounts.LocalVMAdminUsername = DataCentersFound.AccountLocalVMAdminUsername
                 ProvisionedDataCenter.Accounts.SQLSAPassword = en.DecryptData(DataCentersFound.AccountSQLSAPassword)
                 ProvisionedDataCenter.Accounts.IsValidSQLSAPassword = DataCentersFound.AccountIsValidSQLSAPassword.GetValueOrDefault(False)
-                ProvisionedDataCenter.Accounts.SQLSAPasswordValidationMessage = DataCentersFound.AccountLocalVMAccountValidationMessage
+                ProvisionedDataCenter.Accounts.SQLSAPasswordValidationMessage = DataCentersFound.AccountSQLSAPasswordValidationMessage
                 ProvisionedDataCenter.GCPInfrastructure = New DataCenterProvisioning.GCPDataCenterProvisioning.GCPInfrastructure
                 ProvisionedDataCenter.GCPInfrastructure.IsValid = DataCentersFound.GCPInfrastructureIsValid.GetValueOrDefault(False)
                 ProvisionedDataCenter.GCPInfrastructure.OAuthEmail = DataCentersFound.GCPInfrastructureOAuthEmail
@@ -200,7 +200,7 @@ Partial Public Class DataCenterProvisioningController
                     ProvisionedDataCenter.ProductKeys.Office2010ProfessionalProductKey = dPrductKeys.Office2010ProfessionalProductKey
                     ProvisionedDataCenter.ProductKeys.Office2010StandardProductKey = dPrductKeys.Office2010StandardProductKey
                     ProvisionedDataCenter.ProductKeys.Office2013ProfessionalProductKey = dPrductKeys.Office2013ProfessionalProductKey
-                    ProvisionedDataCenter.ProductKeys.Office2013StandardProductKey = dPrductKeys.Office2016ProfessionalProductKey
+                    ProvisionedDataCenter.ProductKeys.Office2013StandardProductKey = dPrductKeys.Office2013StandardProductKey
                     ProvisionedDataCenter.ProductKeys.Office2016StandardProductKey = dPrductKeys.Office2016StandardProductKey
                     ProvisionedDataCenter.ProductKeys.Office2016ProfessionalProductKey = dPrductKeys.Office2016ProfessionalProductKey
                     ProvisionedDataCenter.ProductKeys.SPLANumber = dPrductKeys.SPLAAgreementNumber
