@@ -59,7 +59,7 @@ Namespace Controllers
                 pdcDetail.Accounts.LocalVMAdminUsername = DataCenterProvisioningDetail.AccountLocalVMAdminUsername
                 pdcDetail.Accounts.SQLSAPassword = encryption.DecryptData(DataCenterProvisioningDetail.AccountSQLSAPassword)
                 pdcDetail.Accounts.IsValidSQLSAPassword = DataCenterProvisioningDetail.AccountIsValidSQLSAPassword.GetValueOrDefault(False)
-                pdcDetail.Accounts.SQLSAPasswordValidationMessage = DataCenterProvisioningDetail.AccountLocalVMAccountValidationMessage
+                pdcDetail.Accounts.SQLSAPasswordValidationMessage = DataCenterProvisioningDetail.AccountSQLSAPasswordValidationMessage
                 pdcDetail.AWSInfrastructure = New AWSDataCenterProvisioning.AWSInfrastructure
                 pdcDetail.AWSInfrastructure.IsValid = DataCenterProvisioningDetail.AWSInfrastructureIsValid.GetValueOrDefault(False)
                 pdcDetail.AWSInfrastructure.AccessKey = encryption.DecryptData(DataCenterProvisioningDetail.AWSInfrastructureAccessKey)
@@ -138,7 +138,7 @@ Namespace Controllers
                     pdcDetail.ProductKeys.Office2010ProfessionalProductKey = DataCenterProvisioningKey.Office2010ProfessionalProductKey
                     pdcDetail.ProductKeys.Office2010StandardProductKey = DataCenterProvisioningKey.Office2010StandardProductKey
                     pdcDetail.ProductKeys.Office2013ProfessionalProductKey = DataCenterProvisioningKey.Office2013ProfessionalProductKey
-                    pdcDetail.ProductKeys.Office2013StandardProductKey = DataCenterProvisioningKey.Office2016ProfessionalProductKey
+                    pdcDetail.ProductKeys.Office2013StandardProductKey = DataCenterProvisioningKey.Office2013StandardProductKey
                     pdcDetail.ProductKeys.Office2016StandardProductKey = DataCenterProvisioningKey.Office2016StandardProductKey
                     pdcDetail.ProductKeys.Office2016ProfessionalProductKey = DataCenterProvisioningKey.Office2016ProfessionalProductKey
                     pdcDetail.ProductKeys.SPLANumber = DataCenterProvisioningKey.SPLAAgreementNumber
