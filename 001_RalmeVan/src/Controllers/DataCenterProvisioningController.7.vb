@@ -465,6 +465,9 @@ Partial Public Class DataCenterProvisioningController
         Dim enc As Helpers.encryptionHelper
         Using _context As New RalmeVanDbContext
             dct = _context.DataCenterProvisionings.AsNoTracking.Where(Function(t) t.PartnerId = PartnerId And t.DataCenterCode.Equals(DataCenterCode, StringComparison.InvariantCultureIgnoreCase)).FirstOrDefault
+            If dct Is Nothing Then
+                Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "The supplied data center code is not valid."))
+            End If
             PrimarySubscriptionId = dct.AzureInfrastructureSubscriptionId
             ds.ClientId = dct.AzureInfrastructureDSApplicationClientId
             enc = New Helpers.encryptionHelper
@@ -496,7 +499,7 @@ Partial Public Class DataCenterProvisioningController
             'this is an orchestration template, so it is a backupdc
             If Template.PrimaryUsage.StartsWith("Orchestration") Then
                 'setting to 1 by default sets to Backup Data Center
-                DeploymentType += 1
+                DeploymentType = 1
             Else
 
                 'this is the primary data center
@@ -588,6 +591,9 @@ Partial Public Class DataCenterProvisioningController
                         content = reader.ReadToEnd()
                     End Using
                 End Using
+            End If
+            If r Is Nothing Then
+                Return Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "The DNS provisioning service could not be reached.")
             End If
             Return Request.CreateErrorResponse(r.StatusCode, content)
         End Try
