@@ -25,6 +25,7 @@ Namespace Controllers
             ' GetValues throws if the Token header is absent, and Single throws unless it holds
             ' exactly one value.
             Dim partnerId As Integer = ts.GetPartnerId(Request.Headers.GetValues("Token").Single)
+            If DataCenter Is Nothing Then Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("Request body is required."))
             If String.IsNullOrWhiteSpace(DataCenter.CreatedBy) = True Then Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("CreatedBy is required."))
             If String.IsNullOrWhiteSpace(DataCenter.Name) = True Then Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("Name is required."))
             Dim encHelper As New RalmeVan.Helpers.encryptionHelper
@@ -45,7 +46,7 @@ Namespace Controllers
                 End If
                 pdc.NetAppFiles = DataCenter.AzureNetAppFiles
                 If DataCenter.AzureNetAppFiles = True Then
-                    Select Case DataCenter.NetAppFilesStorageType.ToLower
+                    Select Case If(DataCenter.NetAppFilesStorageType, "").ToLower
                         Case "standard",
                             "premium",
                             "ultra"
@@ -96,10 +97,12 @@ Namespace Controllers
                     pdc.ExistingADPassword = encHelper.EncryptData(DataCenter.Domain.ExistingADPassword)
                     pdc.ExistingADUsername = DataCenter.Domain.ExistingADUsername
                     pdc.ExistingADNetworkName = DataCenter.Domain.ExistingADNetworkName
-                    pdc.AzureInfrastructureDSApplicationClientId = DataCenter.Domain.AzureActiveDirectoryServices.DirectoryServiceApplicationClientId
-                    pdc.AzureInfrastructureDSApplicationKey = encHelper.EncryptData(DataCenter.Domain.AzureActiveDirectoryServices.DirectoryServiceApplicationKey)
-                    pdc.AzureInfrastructureDSApplicationName = DataCenter.Domain.AzureActiveDirectoryServices.DirectoryServiceApplicationName
-                    pdc.AzureInfrastructureTenantId = DataCenter.Domain.AzureActiveDirectoryServices.TenantId
+                    If DataCenter.Domain.AzureActiveDirectoryServices IsNot Nothing Then
+                        pdc.AzureInfrastructureDSApplicationClientId = DataCenter.Domain.AzureActiveDirectoryServices.DirectoryServiceApplicationClientId
+                        pdc.AzureInfrastructureDSApplicationKey = encHelper.EncryptData(DataCenter.Domain.AzureActiveDirectoryServices.DirectoryServiceApplicationKey)
+                        pdc.AzureInfrastructureDSApplicationName = DataCenter.Domain.AzureActiveDirectoryServices.DirectoryServiceApplicationName
+                        pdc.AzureInfrastructureTenantId = DataCenter.Domain.AzureActiveDirectoryServices.TenantId
+                    End If
                     If DataCenter.Domain.AzureActiveDirectory = False Then
                         If DataCenter.AzureFileServices = True Then
                             Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("Azure File Services can only be enabled when using Azure Active Directory Domain Services."))
