@@ -204,6 +204,7 @@ Public Class FirewallController
         ' listing are compared.
         Dim existingRule = rules.Find(Function(f) f.RuleName.Equals(Rule.Name, StringComparison.CurrentCultureIgnoreCase))
         If existingRule IsNot Nothing Then
+            cw.Close()
             Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("The requested firewall rule already exist. Please choose another name."))
         End If
 
@@ -270,12 +271,18 @@ Public Class FirewallController
         ' body's port and address values are validated.
         Dim existingRule = rules.Find(Function(f) f.RuleName.Equals(RuleName, StringComparison.CurrentCultureIgnoreCase))
         If existingRule Is Nothing Then
+            cw.Close()
             Return Request.CreateResponse(HttpStatusCode.NotFound, New HttpError("The requested firewall rule does not exist."))
+        End If
+        If Not Rule.Name.Equals(RuleName, StringComparison.CurrentCultureIgnoreCase) AndAlso rules.Exists(Function(f) f.RuleName.Equals(Rule.Name, StringComparison.CurrentCultureIgnoreCase)) Then
+            cw.Close()
+            Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("The requested firewall rule already exist. Please choose another name."))
         End If
 
         ' Same protocol, port and address rules as creation, so a replacement cannot hold values a
         ' new rule would be refused.
         If Not Rule.PortType.Equals("Any", StringComparison.CurrentCultureIgnoreCase) AndAlso Not Rule.PortType.Equals("TCP", StringComparison.CurrentCultureIgnoreCase) AndAlso Not Rule.PortType.Equals("UDP", StringComparison.CurrentCultureIgnoreCase) Then
+            cw.Close()
             Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("A valid PortType was not supplied. Valid values are: Any, TCP, UDP."))
         End If
 
@@ -299,10 +306,12 @@ Public Class FirewallController
                 Dim TempIntAllowToPort As Integer
 
                 If Not Integer.TryParse(ap, TempIntAllowToPort) Then
+                    cw.Close()
                     Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("AllowToPort is not a valid value."))
                 End If
 
                 If (TempIntAllowToPort < 1 Or TempIntAllowToPort > 65535) Then
+                    cw.Close()
                     Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("AllowToPort is not a valid value."))
                 End If
 
@@ -326,6 +335,7 @@ Public Class FirewallController
 
                 Dim ipRegex As Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(x, "^(([0-9]|[1-9][0-9]|1[0-9]{2}|2[0-4][0-9]|25[0-5])\.){3}([0-9]|[1-9][0-9]|1[0-9]{2}|2[0-4][0-9]|25[0-5])$")
                 If Not ipRegex.Success Then
+                    cw.Close()
                     Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("AllowFromIP is not a valid IP address."))
                 End If
 
@@ -350,6 +360,7 @@ Public Class FirewallController
 
                 Dim ipRegex As Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(x, "^(([0-9]|[1-9][0-9]|1[0-9]{2}|2[0-4][0-9]|25[0-5])\.){3}([0-9]|[1-9][0-9]|1[0-9]{2}|2[0-4][0-9]|25[0-5])$")
                 If Not ipRegex.Success Then
+                    cw.Close()
                     Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("AllowToIp is not a valid IP address."))
                 End If
 
@@ -357,11 +368,14 @@ Public Class FirewallController
         End If
 
         ' Delete runs before create, so a rule keeping its name can be recreated under that name.
-        ' If the delete succeeds and the create fails, no rule remains under RuleName and the
+        ' If the delete succeeds and the create fails, the original rule is recreated and the
         ' client receives the create error.
         Dim fcrv1 As QuadaRix.GeneralCommandReturnValues = cw.DeleteClientFirewallRule(QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode), CompanyCodeOrApplicationServiceCode, RuleName)
         If fcrv1.CommandSuccessful Then
             Dim fcrv2 As QuadaRix.GeneralCommandReturnValues = cw.CreateClientFirewallRule(pToken, CompanyCodeOrApplicationServiceCode, Rule.Name, Rule.AllowFromIP, Rule.PortType, Rule.Port, Rule.AllowToIP)
+            If Not fcrv2.CommandSuccessful Then
+                cw.CreateClientFirewallRule(pToken, CompanyCodeOrApplicationServiceCode, existingRule.RuleName, existingRule.AllowConnectionsFromAddress, existingRule.PortType, existingRule.AllowPort, existingRule.AllowConnectionsToAddress)
+            End If
             cw.Close()
             If fcrv2.CommandSuccessful Then
                 Return Request.CreateResponse(HttpStatusCode.OK, Rule)
@@ -371,6 +385,7 @@ Public Class FirewallController
 
         Else
             ' Nothing has been created on this path, so the original rule still stands.
+            cw.Close()
             Return Request.CreateResponse(HttpStatusCode.InternalServerError, "There was an error updating the rule.")
         End If
 
