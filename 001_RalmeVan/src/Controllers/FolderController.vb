@@ -1,5 +1,6 @@
 Imports System.Net
 Imports System.Net.Http
+Imports System.ServiceModel
 Imports System.Web.Http
 Imports RalmeVan.QuadaRix
 Imports RalmeVan.Validators
@@ -26,6 +27,7 @@ Namespace Controllers
 			Dim cwx As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCode)
 			Dim list As ClientFolderReturnValues
 
+			Try
 			Dim token As String = QuadaRixWS.GetAuthToken(CompanyCode)
 			' Without a service token the action returns Nothing rather than an error.
 			If String.IsNullOrWhiteSpace(token) Then Return Nothing
@@ -38,6 +40,9 @@ Namespace Controllers
 			End If
 
 			cwx.Close()
+			Finally
+				CloseClient(cwx)
+			End Try
 
 			If list.CommandSuccessful Then
 				Dim folders As New List(Of String)
@@ -67,8 +72,9 @@ Namespace Controllers
 				Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested company code is not valid."))
 			End If
 
+			Dim cwx As QuadaRix.QuadaRixSoapClient = Nothing
 			Try
-				Dim cwx As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCode)
+				cwx = QuadaRixWS.CWManager(CompanyCode)
 				' This call takes FolderPath before CompanyCode, the reverse of the folder listing
 				' calls.
 				Dim results As ClientFolderPermissionsReturnValues = cwx.ListFolderPermissions(QuadaRixWS.GetAuthToken(CompanyCode), FolderPath, CompanyCode)
@@ -101,7 +107,18 @@ Namespace Controllers
 				End If
 			Catch ex As Exception When Not TypeOf ex Is HttpResponseException
 				Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "Error getting folder permissions."))
+			Finally
+				CloseClient(cwx)
 			End Try
 		End Function
+
+		Private Shared Sub CloseClient(cwx As QuadaRix.QuadaRixSoapClient)
+			If cwx Is Nothing Then Return
+			If cwx.State = CommunicationState.Faulted Then
+				cwx.Abort()
+			ElseIf cwx.State <> CommunicationState.Closed Then
+				cwx.Close()
+			End If
+		End Sub
 	End Class
 End Namespace
