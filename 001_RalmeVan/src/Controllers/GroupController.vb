@@ -1,6 +1,7 @@
 Imports System.Data.Entity.Infrastructure
 Imports System.Net
 Imports System.Net.Http
+Imports System.ServiceModel
 Imports System.Web.Http
 Imports System.Web.Http.Description
 Imports RalmeVan.authServices
@@ -72,9 +73,16 @@ Namespace Controllers
 
             Dim cwx As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCode)
 
-            Dim status As Boolean = cwx.CreateSecurityGroup(QuadaRixWS.GetAuthToken(CompanyCode), Group, CompanyCode, newMembers, "", RequestedBy)
-
-            cwx.Close()
+            Dim status As Boolean
+            Try
+                status = cwx.CreateSecurityGroup(QuadaRixWS.GetAuthToken(CompanyCode), Group, CompanyCode, newMembers, "", RequestedBy)
+            Finally
+                If cwx.State = CommunicationState.Faulted Then
+                    cwx.Abort()
+                Else
+                    cwx.Close()
+                End If
+            End Try
 
             ' A false result from the remote service becomes a 400 response rather than an
             ' exception.
@@ -261,7 +269,16 @@ Namespace Controllers
             ' This client and its auth token are keyed by data center, whereas the other actions
             ' key the client by company code.
             Dim cwx As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager2(DataCenter)
-            Dim returnGroups As QuadaRix.ArrayOfString = cwx.GetAllGroups(QuadaRixWS.GetAuthToken2(DataCenter))
+            Dim returnGroups As QuadaRix.ArrayOfString = Nothing
+            Try
+                returnGroups = cwx.GetAllGroups(QuadaRixWS.GetAuthToken2(DataCenter))
+            Finally
+                If cwx.State = CommunicationState.Faulted Then
+                    cwx.Abort()
+                Else
+                    cwx.Close()
+                End If
+            End Try
 
             Dim response As List(Of String) = returnGroups.ToList()
 
