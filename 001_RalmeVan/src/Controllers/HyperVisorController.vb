@@ -61,7 +61,7 @@ Namespace Controllers
             ' This is the same gate as for sizes, since series are offered only by machine-size
             ' centers.
             If Not Utilities.vDCResourceAllocationType(DataCenter).Equals("MachineSize", StringComparison.InvariantCultureIgnoreCase) Then
-                Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested data center does not support MachineSizeTypes."))
+                Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "The requested data center does not support MachineSeries."))
             End If
             Return Hypervisor.GetMachineSeries(DataCenter)
         End Function
