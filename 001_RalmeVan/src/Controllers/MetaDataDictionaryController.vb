@@ -194,11 +194,10 @@ Namespace Controllers
             End If
 
             Using db = New RalmeVanDbContext
-                ' An existing record is one where name, value, context and key all match, ignoring
+                ' An existing record is one where name, context and key all match, ignoring
                 ' case, for this partner.
                 Dim dbResults = (From t In db.MetaDataDictionaries
                                  Where t.AttributeName.Equals(MetaDataItem.AttributeName, StringComparison.InvariantCultureIgnoreCase) _
-                                 And t.AttributeValue.Equals(MetaDataItem.AttributeValue, StringComparison.InvariantCultureIgnoreCase) _
                                  And t.Context.Equals(MetaDataItem.Context, StringComparison.InvariantCultureIgnoreCase) _
                                  And t.Key.Equals(MetaDataItem.Key, StringComparison.InvariantCultureIgnoreCase) _
                                  And t.PartnerId = PartnerId).ToList
@@ -216,10 +215,10 @@ Namespace Controllers
                     db.MetaDataDictionaries.Add(data)
                     db.SaveChanges()
                 Else
-                    Return HttpStatusCode.Conflict
+                    Return Request.CreateResponse(HttpStatusCode.Conflict, HttpStatusCode.Conflict)
                 End If
 
-                Return HttpStatusCode.Created
+                Return Request.CreateResponse(HttpStatusCode.Created, HttpStatusCode.Created)
             End Using
         End Function
 
