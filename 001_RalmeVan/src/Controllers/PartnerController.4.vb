@@ -44,6 +44,7 @@ Namespace Controllers
             End If
 
             Dim dcManagerService = QuadaRixWS.CWManager2(DataCenter)
+            Try
             Dim authToken = QuadaRixWS.GetAuthToken2(DataCenter)
 
             Dim clientGroups = dcManagerService.GetAllClientGroups(authToken)
@@ -83,6 +84,10 @@ Namespace Controllers
             End Using
 
             Return groups
+            Catch
+                dcManagerService.Abort()
+                Throw
+            End Try
         End Function
 
     End Class
