@@ -92,8 +92,7 @@ Namespace Controllers
                     Return Request.CreateResponse(HttpStatusCode.BadRequest, errorResponseObj)
                 End If
 
-                Dim IdentityContext As New IdentityDbContext
-                Dim UserManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdentityContext))
+                Using IdentityContext As New IdentityDbContext, UserManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdentityContext))
                 UserManager.UserValidator = New UserValidator(Of IdentityUser)(UserManager) With {
                     .AllowOnlyAlphanumericUserNames = False,
                     .RequireUniqueEmail = True
@@ -102,6 +101,11 @@ Namespace Controllers
                 If UserManager.FindByName(newPartner.CWMSUsername) IsNot Nothing Then
                     Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("The specified VDS Username is already in use."))
                 End If
+                Dim userCheck = UserManager.UserValidator.ValidateAsync(New IdentityUser With {.UserName = newPartner.CWMSUsername, .Email = newPartner.CWMSUsername}).Result
+                If Not userCheck.Succeeded Then
+                    Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError(String.Join(" ", userCheck.Errors)))
+                End If
+                End Using
             End If
 
             ' Check that the supplied data centers are actual data centers
@@ -200,8 +204,7 @@ Namespace Controllers
 
                 If Not String.IsNullOrWhiteSpace(newPartner.CWMSUsername) Then
                     Dim newUser As New IdentityUser
-                    Dim IdentityContext As New IdentityDbContext
-                    Dim UserManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdentityContext))
+                    Using IdentityContext As New IdentityDbContext, UserManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdentityContext))
                     UserManager.UserValidator = New UserValidator(Of IdentityUser)(UserManager) With {.AllowOnlyAlphanumericUserNames = False, .RequireUniqueEmail = True}
                     newUser.UserName = newPartner.CWMSUsername
                     newUser.LockoutEnabled = True
@@ -212,8 +215,15 @@ Namespace Controllers
                         ' AddPassword only succeeds when the user has no password hash, so any
                         ' hash is cleared first.
                         UserManager.RemovePassword(newUser.Id)
-                        UserManager.AddPassword(newUser.Id, newPartner.CWMSPassword)
-                        UserManager.AddToRole(newUser.Id, "CustomAuthenticationUser")
+                        creationOperationResult = UserManager.AddPassword(newUser.Id, newPartner.CWMSPassword)
+                        If creationOperationResult.Succeeded Then
+                            creationOperationResult = UserManager.AddToRole(newUser.Id, "CustomAuthenticationUser")
+                        End If
+                    End If
+                    If Not creationOperationResult.Succeeded Then
+                        Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError(String.Join(" ", creationOperationResult.Errors)))
+                    End If
+                    If creationOperationResult.Succeeded Then
                         ' Link the new user to the new partner.
                         Dim newuserLink As New CustomAuthenticationUser With {
                                 .ActiveDirectoryUser = False,
@@ -284,6 +294,7 @@ Namespace Controllers
                         ' All role and child-role links are saved together here.
                         ctx.SaveChanges()
                     End If
+                    End Using
                 End If
 
                 ' Just for the sake of logging and such
