@@ -206,10 +206,15 @@ Public Class ProvisioningCollectionController
             ' The client and its auth token are both chosen by the collection's data center.
             Dim client As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager2(pcs.Single.DataCenter)
             Dim GetCredentialsReturnValue As QuadaRix.ClientServerConnectionCredentialsReturnValues
-            GetCredentialsReturnValue = client.GetClientServerConnectionCredentials(QuadaRixWS.GetAuthToken2(pcs.Single.DataCenter), ServerName, RequestedBy, "IIT", RequestedBy)
-            ' The client is closed before the result is read. The values needed are already held
-            ' in GetCredentialsReturnValue.
-            client.Close()
+            Try
+                GetCredentialsReturnValue = client.GetClientServerConnectionCredentials(QuadaRixWS.GetAuthToken2(pcs.Single.DataCenter), ServerName, RequestedBy, "IIT", RequestedBy)
+                ' The client is closed before the result is read. The values needed are already held
+                ' in GetCredentialsReturnValue.
+                client.Close()
+            Catch
+                client.Abort()
+                Throw
+            End Try
 
             If GetCredentialsReturnValue.CommandSuccessful Then
                 ' Single throws unless the data center code matches exactly one row, ignoring
