@@ -45,10 +45,14 @@ Namespace Controllers
             StartDateUTC = New DateTime(StartDateUTC.Year, StartDateUTC.Month, StartDateUTC.Day, 0, 0, 0)
             EndDateUTC = New DateTime(EndDateUTC.Year, EndDateUTC.Month, EndDateUTC.Day, 23, 59, 59)
 
-            Dim results As QuadaRix.FileAuditReportDataReturnValues = CWS.GetFileAuditLoggingReportData(QuadaRixWS.GetAuthToken(CompanyCode), StartDateUTC, EndDateUTC, CompanyCode)
-            ' The client is closed as soon as the call returns. The result values are already in
-            ' memory, so the mapping below needs no open channel.
-            CWS.Close()
+            Dim results As QuadaRix.FileAuditReportDataReturnValues = Nothing
+            Try
+                results = CWS.GetFileAuditLoggingReportData(QuadaRixWS.GetAuthToken(CompanyCode), StartDateUTC, EndDateUTC, CompanyCode)
+            Finally
+                ' The client is closed as soon as the call returns. The result values are already in
+                ' memory, so the mapping below needs no open channel.
+                CWS.Close()
+            End Try
 
             ' When CommandSuccessful is false the caller gets a 400, and no partial list is
             ' returned.
@@ -92,6 +96,7 @@ Namespace Controllers
             ' When no auth token is available for the company, the action returns Nothing instead
             ' of raising an error response.
             If String.IsNullOrWhiteSpace(TempAuthToken) Then
+                CWS.Close()
                 Return Nothing
             End If
             Dim results As QuadaRix.UserActivityReportDataReturnValues = CWS.GetUserActivityReportData(QuadaRixWS.GetAuthToken(CompanyCode), StartDateUTC, EndDateUTC, CompanyCode, ServerAccessUsersOnly)
@@ -458,8 +463,9 @@ Namespace Controllers
             End If
 
             Using db As New Data.RalmeVanDbContext
+                Dim RequestedPartnerId As Integer = Utilities.GetPartnerId(PartnerCode)
                 Dim usersList = (From t In db.CustomAuthenticationUsers.AsNoTracking
-                     Where t.PartnerId = AdminMasterPartnerId).ToList
+                     Where t.PartnerId = RequestedPartnerId).ToList
 
                 For Each user As Data.CustomAuthenticationUser In usersList
                     Dim tempResult As New UserAccessRoles
@@ -608,7 +614,7 @@ Namespace Controllers
                     Using db1 As New Data.RalmeVanDbContext
                         Dim TempResultList = (From t In db1.EntityCounts.AsNoTracking
                                               Where t.ClientId = mc.CompanyId
-                                              Order By t.ReportDate
+                                              Order By t.ReportDate Descending
                                               Select t.ActiveUsers)
                         If TempResultList.Count = 0 Then
                             tempResult.EndUserCount = 0
