@@ -90,8 +90,8 @@ Namespace Controllers
 
 
             Dim ws = QuadaRixWS.CWManager(CompanyCodeOrApplicationServiceCode)
-            Dim ips = ws.GetClientServerIPAddresses(QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode), CompanyCodeOrApplicationServiceCode)
-            ws.Close()
+            Try
+                Dim ips = ws.GetClientServerIPAddresses(QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode), CompanyCodeOrApplicationServiceCode)
 
             Dim retVal As New List(Of Servers.ServerIPAddresses)
 
@@ -103,6 +103,9 @@ Namespace Controllers
                 retVal.Add(svcips)
             Next
             Return retVal
+            Finally
+                ws.Close()
+            End Try
 
         End Function
 
@@ -155,9 +158,13 @@ Namespace Controllers
                     End If
 
                     Dim ws = QuadaRixWS.CWManager(CompanyCodeOrApplicationServiceCode)
-                    Dim ct = QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode)
-                    Dim retVal As QuadaRix.ClientServerConnectionCredentialsReturnValues = ws.GetClientServerConnectionCredentials(ct, ServerName, RequestedBy, CompanyCodeOrApplicationServiceCode, RequestedBy)
-                    ws.Close()
+                    Dim retVal As QuadaRix.ClientServerConnectionCredentialsReturnValues
+                    Try
+                        Dim ct = QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode)
+                        retVal = ws.GetClientServerConnectionCredentials(ct, ServerName, RequestedBy, CompanyCodeOrApplicationServiceCode, RequestedBy)
+                    Finally
+                        ws.Close()
+                    End Try
                     If retVal.CommandSuccessful = True Then
                         Using db As New RalmeVanDbContext
 
@@ -229,9 +236,9 @@ Namespace Controllers
             End If
 
             Dim ws = QuadaRixWS.CWManager(CompanyCodeOrApplicationServiceCode)
+            Try
             Dim ct = QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode)
             Dim retVal = ws.GETServerBackupSchedule(ct, CompanyCodeOrApplicationServiceCode, ServerName)
-            ws.Close()
 
             ' When the service returns no schedule, Nothing is passed straight through rather than
             ' an empty schedule.
@@ -259,6 +266,9 @@ Namespace Controllers
                 Return bkSchedule
 
             End If
+            Finally
+                ws.Close()
+            End Try
 
         End Function
 
@@ -284,9 +294,9 @@ Namespace Controllers
             End If
 
             Dim ws = QuadaRixWS.CWManager(CompanyCodeOrApplicationServiceCode)
+            Try
             Dim ct = QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode)
             Dim retVal = ws.GETServerBackupList(ct, ServerName)
-            ws.Close()
 
             ' When the service returns no backup list, the response is Nothing rather than an
             ' empty list.
@@ -308,6 +318,9 @@ Namespace Controllers
                 Return bkList
 
             End If
+            Finally
+                ws.Close()
+            End Try
 
         End Function
 
@@ -336,9 +349,9 @@ Namespace Controllers
             End If
 
             Dim ws = QuadaRixWS.CWManager(CompanyCodeOrApplicationServiceCode)
+            Try
             Dim ct = QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode)
             Dim retVal = ws.GETBackupDiskForServer(ct, ServerName)
-            ws.Close()
 
             If retVal Is Nothing Then
                 Return Nothing
@@ -353,6 +366,9 @@ Namespace Controllers
                 Return sbDisks
 
             End If
+            Finally
+                ws.Close()
+            End Try
 
 
         End Function
@@ -379,10 +395,10 @@ Namespace Controllers
             End If
 
             Dim ws = QuadaRixWS.CWManager(CompanyCodeOrApplicationServiceCode)
+            Try
             Dim ct = QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode)
             ' StartDate and EndDate are forwarded unchanged, with no range or ordering check here.
             Dim retVal = ws.GETServerBackupLogs(ct, CompanyCodeOrApplicationServiceCode, ServerName, StartDate, EndDate)
-            ws.Close()
 
             Dim retLogs As New List(Of Logs.Log)
             For Each apLog In retVal
@@ -406,6 +422,9 @@ Namespace Controllers
             Next
 
             Return retLogs
+            Finally
+                ws.Close()
+            End Try
         End Function
 
 
