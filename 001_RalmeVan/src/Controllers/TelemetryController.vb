@@ -20,13 +20,13 @@ Namespace Controllers
             Using ctx As New RalmeVanDbContext
                 ' Both bounds pass through a short date string and CDate, so any time of day is
                 ' dropped. The start becomes 00:00 of its day, and the end becomes 00:00 of the
-                ' end day, not that day's last moment. Both conversions use the current culture.
+                ' day after the end day, which is excluded. Both conversions use the current culture.
                 Dim StartDate = StartDateUTC.ToShortDateString
-                Dim EndDate = EndDateUTC.ToShortDateString
+                Dim EndDate = EndDateUTC.AddDays(1).ToShortDateString
                 ' ToList finishes reading before the per-row lookups below reuse this context.
                 ' Iterating the query lazily would keep its reader open during those lookups.
                 Dim CWClientTelemetries = (From t In ctx.CWClientTelemetries.AsNoTracking
-                                           Where (t.TelemetryDate >= CDate(StartDate) And t.TelemetryDate <= CDate(EndDate))
+                                           Where (t.TelemetryDate >= CDate(StartDate) And t.TelemetryDate < CDate(EndDate))
                                            Select t.City, t.ClientId, t.Country, t.CPUClockSpeed, t.CPUCoreCount, t.CPUManufacturer,
                                                t.CPUName, t.CWClientOperatingTime, t.CWClientTelemetryId, t.CWClientTelemetryTraceRoutes,
                                                t.CWClientVersion, t.IPAddress, t.Latitude, t.Longitude, t.OperatingSystem,
@@ -126,13 +126,12 @@ Namespace Controllers
             Dim ReportData As New List(Of CWClientDetail)
             Using ctx As New RalmeVanDbContext
                 Dim StartDate = StartDateUTC.ToShortDateString
-                Dim EndDate = EndDateUTC.ToShortDateString
-                ' Rows with a null ClientId never equal this value in SQL. Telemetry that only
-                ' links to the company through its user is therefore left out here, although the
-                ' all-clients report includes it.
+                Dim EndDate = EndDateUTC.AddDays(1).ToShortDateString
+                ' Rows with a null ClientId are matched through the client their user belongs
+                ' to, as in the all-clients report.
                 Dim ClientId As Integer = Utilities.GetClientId(CompanyCode)
                 Dim CWClientTelemetries = (From t In ctx.CWClientTelemetries.AsNoTracking
-                                           Where (t.TelemetryDate >= CDate(StartDate) And t.TelemetryDate <= CDate(EndDate)) And t.ClientId = ClientId
+                                           Where (t.TelemetryDate >= CDate(StartDate) And t.TelemetryDate < CDate(EndDate)) And (t.ClientId = ClientId Or (Not t.ClientId.HasValue And (From u In ctx.dradario_ClientUsers Where u.ID = t.UserId And u.ClientID = ClientId).Any))
                                            Select t.City, t.Country, t.CPUClockSpeed, t.CPUCoreCount, t.CPUManufacturer,
                                                t.CPUName, t.CWClientOperatingTime, t.CWClientTelemetryId, t.CWClientTelemetryTraceRoutes,
                                                t.CWClientVersion, t.IPAddress, t.Latitude, t.Longitude, t.OperatingSystem,
@@ -212,7 +211,7 @@ Namespace Controllers
             Dim ReportData As New List(Of CWClientDetail)
             Using ctx As New RalmeVanDbContext
                 Dim StartDate = StartDateUTC.ToShortDateString
-                Dim EndDate = EndDateUTC.ToShortDateString
+                Dim EndDate = EndDateUTC.AddDays(1).ToShortDateString
                 Dim ClientId As Integer = Utilities.GetClientId(CompanyCode)
                 ' The user is resolved by name alone. Membership in the company is enforced only
                 ' by the ClientId filter on the telemetry rows.
@@ -223,9 +222,9 @@ Namespace Controllers
                 If UserId = 0 Then Return Nothing
 
                 ' UserId is not projected because every row has the requested user. Rows with a
-                ' null ClientId are excluded, as in the company report.
+                ' null ClientId are excluded.
                 Dim CWClientTelemetries = (From t In ctx.CWClientTelemetries.AsNoTracking
-                                           Where (t.TelemetryDate >= CDate(StartDate) And t.TelemetryDate <= CDate(EndDate)) And t.ClientId = ClientId And t.UserId = UserId
+                                           Where (t.TelemetryDate >= CDate(StartDate) And t.TelemetryDate < CDate(EndDate)) And t.ClientId = ClientId And t.UserId = UserId
                                            Select t.City, t.Country, t.CPUClockSpeed, t.CPUCoreCount, t.CPUManufacturer,
                                                t.CPUName, t.CWClientOperatingTime, t.CWClientTelemetryId, t.CWClientTelemetryTraceRoutes,
                                                t.CWClientVersion, t.IPAddress, t.Latitude, t.Longitude, t.OperatingSystem,
