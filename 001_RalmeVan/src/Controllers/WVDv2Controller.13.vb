@@ -43,8 +43,8 @@ Partial Public Class WVDv2Controller
         If myHostPoolList Is Nothing Then
             throw new HttpResponseException(request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested host pool is not found."))
         End If
-        ' Zero servers are rejected before any template or size checks.
-        If vmTemplate.Quantity = 0 Then
+        ' Zero or negative server counts are rejected before any template or size checks.
+        If vmTemplate.Quantity <= 0 Then
             throw new HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "There must be at least one session host server."))
         End If
         Dim templates As List(Of Hypervisors.Template) = Hypervisor.GetTemplates(azureDc)
@@ -82,6 +82,9 @@ Partial Public Class WVDv2Controller
         End If
 
         Dim ws As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(companyCode)
+        Dim serverRole As String = ""
+        Dim vmRequest As QuadaRix.GeneralCommandReturnValues = Nothing
+        Try
         Dim authenticatedToken As String = QuadaRixWS.GetAuthToken(companyCode)
         'ServerLimit is required in case user creates multiple session host servers at once
         Dim concurrentSessionHostLimit As Integer = 99999
@@ -92,17 +95,18 @@ Partial Public Class WVDv2Controller
                 concurrentSessionHostLimit = liveScalingSettings.MaxSharedUsersPerServer.Value
             End If
         End If
-        Dim serverRole As String = ""
         If myHostPoolList.First.properties.hostPoolType = "Pooled" Then
             serverRole = "ts"
         Else
             serverRole = "ts"
         End If
-        Dim vmRequest As QuadaRix.GeneralCommandReturnValues = ws.RequestVirtualMachineAction(authenticatedToken, companyCode, "Allocating", vmTemplate.TemplateName, vmTemplate.StorageType, serverRole,
+        vmRequest = ws.RequestVirtualMachineAction(authenticatedToken, companyCode, "Allocating", vmTemplate.TemplateName, vmTemplate.StorageType, serverRole,
                                                                vmTemplate.MachineSize, "Create", "WVD Host Pool", False, 0, Nothing, hostPoolName, "", vmTemplate.Quantity, vmTemplate.EphemeralDisk,
                                                                site.name, vmTemplate.SpotInstance, vmTemplate.maxSpotCostPercent)
-        ' The service client is closed once the request is made; nothing after this line uses it.
+        Finally
+        ' The service client is closed once the request is made or fails; nothing after this line uses it.
         ws.Close()
+        End Try
         If vmRequest.CommandSuccessful Then
             Dim ac As New ActivityHistories.ActivityHistoryRecord With {
         .ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.CreateServerRequest,
@@ -126,9 +130,10 @@ Partial Public Class WVDv2Controller
             For i = 0 To vmTemplate.Quantity - 1
                 ActivityHistories.WriteActivityHistory(ac)
             Next
+        Else
+            Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "The session host server request failed."))
         End If
-        ' The session host list is returned whether or not the server request succeeded; a failed
-        ' request raises no error here.
+        ' The session host list is returned only when the server request succeeded.
         Return Await wvdHelper.getSessionHosts(accessToken, companyCode, site, hostPoolName, "")
     End Function
 
