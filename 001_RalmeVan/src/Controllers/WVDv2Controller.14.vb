@@ -99,7 +99,7 @@ Partial Public Class WVDv2Controller
                 Function(f As String)
                     ' Direct user assignments are checked first. The group lookup further down
                     ' costs one membership call per group.
-                    Return (f = assignedUser)
+                    Return String.Equals(f, assignedUser, StringComparison.InvariantCultureIgnoreCase)
                 End Function) IsNot Nothing Then
 
                 foundUser = True
@@ -112,7 +112,7 @@ Partial Public Class WVDv2Controller
                 For Each appGroupId As String In desktopApplicationGroups.First.members.Groups
                     Dim userGroupMembers As List(Of String) = Utilities.GetGroupMembers(companyCode, appGroupId)
                     If userGroupMembers.Find(Function(f As String)
-                                                 Return (f = assignedUser)
+                                                 Return String.Equals(f, assignedUser, StringComparison.InvariantCultureIgnoreCase)
                                              End Function) IsNot Nothing Then
                         foundUser = True
                         Exit For
