@@ -146,6 +146,7 @@ Namespace Controllers
 
                 'Throw an exception in the event that set registration info fails
                 If Not String.IsNullOrWhiteSpace(migrateResponse) Then
+                    v1Commander.Close()
                     Throw New HttpResponseException(Me.Request.CreateErrorResponse(HttpStatusCode.InternalServerError, migrateResponse))
                 End If
 
@@ -159,7 +160,7 @@ Namespace Controllers
                     Thread.Sleep(5000)
                     Dim sessionHosts As List(Of sessionHost) = Await wvd.getSessionHosts(mgmtAccessToken, CompanyCode, site, hostPoolNameV2, "")
                     If sessionHosts IsNot Nothing Then
-                        If sessionHosts.FindAll(Function(f) f.properties.isRegistered = True) IsNot Nothing Then
+                        If sessionHosts.FindAll(Function(f) f.properties.isRegistered = True).Count >= vmList.Count Then
                             sessionHostOnline = True
                             Exit While
                         End If
@@ -169,6 +170,7 @@ Namespace Controllers
                 End While
 
                 If sessionHostOnline = False Then
+                    v1Commander.Close()
                     Throw New HttpResponseException(Me.Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "There was an error re-registering the session host."))
                 End If
             End If
@@ -219,6 +221,7 @@ Namespace Controllers
                             ' A non-empty reply is treated as an error message and returned to the
                             ' caller.
                             If Not String.IsNullOrWhiteSpace(appResponse) Then
+                                v1Commander.Close()
                                 Throw New HttpResponseException(Me.Request.CreateErrorResponse(HttpStatusCode.NotFound, appResponse))
                             End If
                         End If
