@@ -105,8 +105,12 @@ Namespace Controllers
                     ' A new client and token are obtained for each VM, and the client is closed
                     ' straight after the call.
                     Dim cwtoken = QuadaRixWS.GetAuthToken(companyCode) '- WS
-                    Dim pwr As Boolean = cwsvc.PowerOFFVM(cwtoken, companyCode, sessionHostVM.properties.VMName)
-                    cwsvc.Close()
+                    Dim pwr As Boolean
+                    Try
+                        pwr = cwsvc.PowerOFFVM(cwtoken, companyCode, sessionHostVM.properties.VMName)
+                    Finally
+                        cwsvc.Close()
+                    End Try
 
                     ' The VM is deleted only if power-off reported success. Otherwise the VM is
                     ' kept, even though its session host is already removed, and the loop moves on
@@ -115,8 +119,11 @@ Namespace Controllers
                         'Delete BradeZa Underlaying VM
                         cwsvc = QuadaRixWS.CWManager(companyCode) '- WS
                         cwtoken = QuadaRixWS.GetAuthToken(companyCode) '- WS
-                        Dim notifemail As Boolean = cwsvc.DeleteVM(cwtoken, companyCode, sessionHostVM.properties.VMName)
-                        cwsvc.Close()
+                        Try
+                            Dim notifemail As Boolean = cwsvc.DeleteVM(cwtoken, companyCode, sessionHostVM.properties.VMName)
+                        Finally
+                            cwsvc.Close()
+                        End Try
                     End If
 
                 Next
@@ -206,8 +213,12 @@ Namespace Controllers
             If (Not String.IsNullOrWhiteSpace(hostPool.properties.ProfileSharePath)) Then
                 Dim cwsvc = QuadaRixWS.CWManager(companyCode) '- WS
                 Dim cwtoken = QuadaRixWS.GetAuthToken(companyCode) '- WS
-                Dim res As String = cwsvc.SetProfileSharePath(cwtoken, companyCode, hostPoolName, hostPool.properties.ProfileSharePath)
-                cwsvc.Close()
+                Dim res As String
+                Try
+                    res = cwsvc.SetProfileSharePath(cwtoken, companyCode, hostPoolName, hostPool.properties.ProfileSharePath)
+                Finally
+                    cwsvc.Close()
+                End Try
                 ' Any non-blank text returned by SetProfileSharePath is treated as an error and
                 ' sent back as a 400. In that case the pool settings are not patched.
                 If (Not String.IsNullOrWhiteSpace(res)) Then Throw (New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, res)))
