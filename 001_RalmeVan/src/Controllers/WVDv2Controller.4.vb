@@ -102,12 +102,6 @@ Namespace Controllers
 
             ' getWorkspaces also returns Nothing for a missing workspace. An existing workspace is
             ' reused as is, and the new desktop group is added to it further down.
-            If workspaces Is Nothing Then
-                ' The requested workspace does not exist, create it.
-                Dim newWksp As New newWorkspace
-                Await wvdF.postWorkspace(accessToken, requestedSite, companyCode, workspaceName, newWksp)
-            End If
-
             ' Additional hostPool.vmTemplate.* validations
             If hostPool.vmTemplate.Quantity < 1 Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "There must be at least one session host server."))
@@ -153,7 +147,14 @@ Namespace Controllers
                 End If
             End If
 
+            If workspaces Is Nothing Then
+                ' The requested workspace does not exist, create it.
+                Dim newWksp As New newWorkspace
+                Await wvdF.postWorkspace(accessToken, requestedSite, companyCode, workspaceName, newWksp)
+            End If
+
             Dim cwMgrSvc As QuadaRixSoapClient = QuadaRixWS.CWManager(companyCode)
+            Try
             Dim authToken As String = QuadaRixWS.GetAuthToken(companyCode)
 
             ' Check if LiveScaling is enabled for Pooled WVD Host Pools
@@ -258,6 +259,13 @@ Namespace Controllers
             newHp.properties.registrationInfo = regInfo
 
             Return newHp
+            Finally
+                If cwMgrSvc.State = System.ServiceModel.CommunicationState.Faulted Then
+                    cwMgrSvc.Abort()
+                Else
+                    cwMgrSvc.Close()
+                End If
+            End Try
         End Function
     End Class
 End Namespace
