@@ -59,8 +59,8 @@ Namespace Controllers
                         Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested host pool is not found."))
                     Else
                         Dim filteredUserSessions As List(Of userSession) = Await wvdHelper.getUserSessions(accessToken, site, hostPoolName)
-                        ' An empty id list deletes nothing and just returns the current sessions.
-                        For Each sessionId In sessionIds
+                        ' An empty or missing id list deletes nothing and just returns the current sessions.
+                        For Each sessionId In If(sessionIds, New List(Of String))
                             ' Ids are matched against the snapshot read before the loop, by the id
                             ' taken from each session's link and ignoring case; ids not in this
                             ' host pool are skipped without error.
