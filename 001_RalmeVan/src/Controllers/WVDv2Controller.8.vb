@@ -72,15 +72,6 @@ Namespace Controllers
             'get the requested workspace
             Dim workspaces As List(Of workspace) = Await wvd.getWorkspaces(accessToken, companyCode, wvdSite, workspaceName)
 
-            'create the workspace if not exist
-            If workspaces Is Nothing Then
-                ' The workspace is created with default properties only when the lookup returns
-                ' Nothing.
-                Dim workspace As New newWorkspace
-
-                Await wvd.postWorkspace(accessToken, wvdSite, companyCode, workspaceName, workspace)
-            End If
-
             'check application group type
             If Not WVDv2.getApplicationGroupTypes().Contains(applicationGroup.properties.applicationGroupType) Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "The requested applicationGroupType is not valid."))
@@ -95,9 +86,10 @@ Namespace Controllers
 
             'check if there is already a desktop application group if ag type is desktop
             If applicationGroup.properties.applicationGroupType = "Desktop" Then
-                ' Only one Desktop-type group is allowed among the groups fetched above, so a
+                ' Only one Desktop-type group is allowed among this host pool's groups, so a
                 ' second one is rejected before anything is created.
-                If applicationGroups.Find(Function(f) f.properties.applicationGroupType = "Desktop") IsNot Nothing Then
+                Dim hostPoolAppGroups As List(Of applicationGroup) = Await wvd.getApplicationGroups(accessToken, appGroupGraphToken, companyCode, wvdSite, hostPoolName, "")
+                If hostPoolAppGroups IsNot Nothing AndAlso hostPoolAppGroups.Find(Function(f) f.properties.applicationGroupType = "Desktop") IsNot Nothing Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "The host pool already contains a desktop application group."))
                 End If
             End If
@@ -126,6 +118,15 @@ Namespace Controllers
                         If foundGroup Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "The group " & grp & " is not valid."))
                     Next
                 End If
+            End If
+
+            'create the workspace if not exist
+            If workspaces Is Nothing Then
+                ' The workspace is created with default properties only when the lookup returns
+                ' Nothing.
+                Dim workspace As New newWorkspace
+
+                Await wvd.postWorkspace(accessToken, wvdSite, companyCode, workspaceName, workspace)
             End If
 
             'init Application group object
