@@ -137,7 +137,7 @@ Namespace Controllers
 
                 ' Find returns Nothing when the user is missing from the request, and
                 ' IsNullOrWhiteSpace treats that as "remove". The comparison ignores case.
-                If String.IsNullOrWhiteSpace(applicationGroup.members.Users.Find(Function(f) f.Equals(user, StringComparison.OrdinalIgnoreCase))) Then
+                If applicationGroup.members IsNot Nothing AndAlso applicationGroup.members.Users IsNot Nothing AndAlso String.IsNullOrWhiteSpace(applicationGroup.members.Users.Find(Function(f) f.Equals(user, StringComparison.OrdinalIgnoreCase))) Then
 
                     ' Remove the user from the application group
                     Await objWVDv2.deleteApplicationGroupMember(accessToken, graphWinAccessToken, site, applicationGroupName, user)
@@ -147,9 +147,10 @@ Namespace Controllers
 
                         ' Verify if the user is not a member of a group
                         Dim doNotRemove As Boolean = False
-                        ' The requested group set is checked, not the existing one. A group that
-                        ' is being removed in this same call does not protect its members.
-                        For Each group As String In applicationGroup.members.Groups
+                        ' The requested group set is checked, or the existing one when the request
+                        ' lists no groups. A group that is being removed in this same call does
+                        ' not protect its members.
+                        For Each group As String In If(applicationGroup.members.Groups, applicationGroups.Single.members.Groups)
                             Dim groupMembers As List(Of String) = Utilities.GetGroupMembers(companyCode, group)
                             If String.IsNullOrWhiteSpace(groupMembers.Find(Function(f) f.Equals(user, StringComparison.OrdinalIgnoreCase))) = False Then doNotRemove = True
                         Next
@@ -200,7 +201,7 @@ Namespace Controllers
 
                 ' A group is removed when the request no longer lists it, compared
                 ' case-insensitively.
-                If String.IsNullOrWhiteSpace(applicationGroup.members.Groups.Find(Function(f) f.Equals(group, StringComparison.OrdinalIgnoreCase))) Then
+                If applicationGroup.members IsNot Nothing AndAlso applicationGroup.members.Groups IsNot Nothing AndAlso String.IsNullOrWhiteSpace(applicationGroup.members.Groups.Find(Function(f) f.Equals(group, StringComparison.OrdinalIgnoreCase))) Then
 
                     ' Remove the group from the application group
                     Await objWVDv2.deleteApplicationGroupMember(accessToken, graphWinAccessToken, site, applicationGroupName, group)
@@ -212,14 +213,19 @@ Namespace Controllers
                         ' limits the step to personal desktops.
                         If rmSessionHosts IsNot Nothing Then
 
-                            ' Each member of the removed group loses their personal host. Only a
-                            ' direct user entry in the request protects a member here.
+                            ' Each member of the removed group loses their personal host. A direct
+                            ' user entry or another requested group protects a member here.
                             Dim userAssignedToPersonalHostPool As List(Of String) = Utilities.GetGroupMembers(companyCode, group)
 
                             For Each user As String In userAssignedToPersonalHostPool
 
+                                Dim doNotRemove As Boolean = False
+                                For Each otherGroup As String In applicationGroup.members.Groups
+                                    If String.IsNullOrWhiteSpace(Utilities.GetGroupMembers(companyCode, otherGroup).Find(Function(f) f.Equals(user, StringComparison.OrdinalIgnoreCase))) = False Then doNotRemove = True
+                                Next
+
                                 ' Skip users who are still members of the application group
-                                If String.IsNullOrWhiteSpace(applicationGroup.members.Users.Find(Function(f) f.Equals(user, StringComparison.OrdinalIgnoreCase))) Then
+                                If doNotRemove = False AndAlso String.IsNullOrWhiteSpace(If(applicationGroup.members.Users, applicationGroups.Single.members.Users).Find(Function(f) f.Equals(user, StringComparison.OrdinalIgnoreCase))) Then
 
                                     ' Find the sessions hosts object of user
                                     Dim rst As rmSessionHost = rmSessionHosts.Find(Function(f) f.properties.assignedUser.Equals(user, StringComparison.OrdinalIgnoreCase))
@@ -249,7 +255,7 @@ Namespace Controllers
             '------------------------------------------------------------------------------------------------------------------ 
             ' Process new users to the application group
             '------------------------------------------------------------------------------------------------------------------
-            For Each user As String In applicationGroup.members.Users
+            For Each user As String In If(applicationGroup.members Is Nothing, New List(Of String), If(applicationGroup.members.Users, New List(Of String)))
 
                 'Current
                 If applicationGroups.Single.members.Users.Find(Function(f) f.Equals(user, StringComparison.OrdinalIgnoreCase)) Is Nothing Then
@@ -263,7 +269,7 @@ Namespace Controllers
             '------------------------------------------------------------------------------------------------------------------ 
             ' Process new groups to the application group
             '------------------------------------------------------------------------------------------------------------------
-            For Each group As String In applicationGroup.members.Groups
+            For Each group As String In If(applicationGroup.members Is Nothing, New List(Of String), If(applicationGroup.members.Groups, New List(Of String)))
 
                 'Current
                 If applicationGroups.Single.members.Groups.Find(Function(f) f.Equals(group, StringComparison.OrdinalIgnoreCase)) Is Nothing Then
@@ -277,9 +283,10 @@ Namespace Controllers
             '------------------------------------------------------------------------------------------------------------------ 
             ' Process Remote Application Information, if any.
             '------------------------------------------------------------------------------------------------------------------
-            If applicationGroups.First.properties.applicationGroupType = "RemoteApp" Then
-                ' Remote applications are sent only for RemoteApp groups. Any error message
-                ' becomes a NotFound response, but membership changes made above remain in place.
+            If applicationGroups.First.properties.applicationGroupType = "RemoteApp" AndAlso applicationGroup.remoteApplications IsNot Nothing Then
+                ' Remote applications are sent only for RemoteApp groups, and a missing list
+                ' changes none. Any error message becomes a NotFound response, but membership
+                ' changes made above remain in place.
                 Dim errMsg As String = Await objWVDv2.updateRMRemoteApplications(accessToken, site, applicationGroupName, applicationGroup.remoteApplications)
                 If String.IsNullOrWhiteSpace(errMsg) = False Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, errMsg))
             End If
