@@ -27,11 +27,13 @@ Partial Public Class Utilities
                 ' An Integer tested as a Boolean: any nonzero parsed value takes the ID path,
                 ' while "0" takes neither branch and leaves resellerID at 0.
                 If intval Then
-                    ' Single throws when zero or several rows match, so an unknown ID raises an
-                    ' exception instead of reaching the no-reply address.
+                    ' Single throws when several rows match; an unknown ID or a missing client
+                    ' row returns the no-reply address.
+                    If Not db.dradario_ClientUsers.Any(Function(t) t.ID = intval) Then Return "no-reply@mailer.example"
                     Dim clientID = (From t In db.dradario_ClientUsers Where t.ID = intval Select cuClientID = t.ClientID).Single
 
-                    Dim client = (From t In db.dradario_ResellerClients Where t.ID = clientID Select t.CustomEmailFromAddress, ClientResellerID = t.ResellerID).Single
+                    Dim client = (From t In db.dradario_ResellerClients Where t.ID = clientID Select t.CustomEmailFromAddress, ClientResellerID = t.ResellerID).SingleOrDefault
+                    If client Is Nothing Then Return "no-reply@mailer.example"
 
                     resellerID = client.ClientResellerID
 
@@ -41,6 +43,7 @@ Partial Public Class Utilities
                 End If
 
                 If Not String.IsNullOrWhiteSpace(userName) Then
+                    If Not db.CustomAuthenticationUsers.Any(Function(t) t.UserId = userName) Then Return "no-reply@mailer.example"
                     Dim resellerId_ As Integer = (From t In db.CustomAuthenticationUsers Where t.UserId = userName Select t.PartnerId).Single
                     resellerID = resellerId_
                     Dim resellerCustomEmail = (From t In db.dradario_Reseller Where t.ID = resellerId_ Select t.CustomEmailFromAddress).Single
@@ -48,7 +51,7 @@ Partial Public Class Utilities
                 End If
 
                 'at this point just return the default reseller custom email address
-                Dim resellerEmailAddress As String = (From t In db.dradario_Reseller Where t.ID = resellerID Select t.CustomEmailFromAddress).Single
+                Dim resellerEmailAddress As String = (From t In db.dradario_Reseller Where t.ID = resellerID Select t.CustomEmailFromAddress).SingleOrDefault
                 If Not String.IsNullOrWhiteSpace(resellerEmailAddress) Then Return resellerEmailAddress
             End Using
 
