@@ -31,7 +31,7 @@ Partial Public Class AzureRM
             ' while otherwise every application with this name is deleted and recreated.
             If CSP Then
                 'Check if there is an existing Cloud Workspace API
-                If applications.value.Count <> 0 Then
+                If applications.value.Count <> 0 AndAlso groups.value.Count <> 0 Then
                     ' Get the members of the AdminAgents group
                     Dim groupMembers = Await GetGroupMembers(graphAccessToken, groups.value.Item(0).id, "")
 
