@@ -129,7 +129,12 @@ Public Class Server
             Dim QuadaRixClient As RalmeVan.QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCode)
             Dim sToken As String = QuadaRixWS.GetAuthToken(CompanyCode)
 
-            clientServer = QuadaRixClient.GetServerDetailed(sToken, CompanyCode, ServerName)
+            Try
+                clientServer = QuadaRixClient.GetServerDetailed(sToken, CompanyCode, ServerName)
+            Catch
+                QuadaRixClient.Abort()
+                Throw
+            End Try
             QuadaRixClient.Close()
             serverDetailed.ServerName = clientServer.ServerName
             serverDetailed.Online = clientServer.Online
@@ -191,6 +196,7 @@ Public Class Server
         Dim sToken As String = QuadaRixWS.GetAuthToken(CompanyCode)
 
         If String.IsNullOrWhiteSpace(sToken) Then
+            QuadaRixClient.Close()
             Return serverList
         End If
 
@@ -237,18 +243,23 @@ Public Class Server
                     Continue For
                 End If
                 Dim QuadaRixClient As RalmeVan.QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager2(DataCenterName)
-                Dim retVal = QuadaRixClient.GETServersInStaging(sToken)
-                QuadaRixClient.Close()
+                Try
+                    Dim retVal = QuadaRixClient.GETServersInStaging(sToken)
+                    QuadaRixClient.Close()
 
 
-                For Each staged In retVal
-                    Dim stageServer As New Servers.StagedServer
-                    stageServer.DataCenter = DataCenterName
-                    stageServer.Name = staged.Name
-                    stageServer.CompanyCode = staged.CompanyCode
-                    stageServer.CreatedDate = staged.CreatedDate
-                    stagedServersForPlatforms.Add(stageServer)
-                Next
+                    For Each staged In retVal
+                        Dim stageServer As New Servers.StagedServer
+                        stageServer.DataCenter = DataCenterName
+                        stageServer.Name = staged.Name
+                        stageServer.CompanyCode = staged.CompanyCode
+                        stageServer.CreatedDate = staged.CreatedDate
+                        stagedServersForPlatforms.Add(stageServer)
+                    Next
+                Catch
+                    QuadaRixClient.Abort()
+                    Throw
+                End Try
 
             Catch ex As Exception
 
@@ -265,6 +276,7 @@ Public Class Server
                     stageServer.DataCenter = staged.DataCenter
                     stageServer.Name = staged.Name
                     stageServer.CompanyCode = staged.CompanyCode
+                    stageServer.CreatedDate = staged.CreatedDate
                     stagedServersNOTAssigned.Add(stageServer)
                 End If
             Next
@@ -281,6 +293,7 @@ Public Class Server
         Dim sToken As String = QuadaRixWS.GetAuthToken2(DataCenterCode)
 
         If String.IsNullOrWhiteSpace(sToken) Then
+            QuadaRixClient.Close()
             Return serverList
         End If
 
