@@ -84,6 +84,8 @@ Public Class CommonHelperFunctions
         Catch ex As Exception
             ' log the exception and pass its message on
             GlobalExceptionLogger.LogManual(ex)
+            Dim webEx As WebException = TryCast(ex, WebException)
+            If webEx IsNot Nothing AndAlso webEx.Response IsNot Nothing Then webEx.Response.Close()
             ' Callers get a plain Exception carrying only the message, not the original type or
             ' stack trace.
             Throw New Exception(ex.Message)
