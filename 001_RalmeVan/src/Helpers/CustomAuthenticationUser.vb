@@ -14,6 +14,7 @@ Namespace Helpers
         Public Shared Function Create(user As CANewUser, currentPartnerId As Integer) As CANewUser
             Dim idContext As New IdentityDbContext()
             Dim userManager As UserManager(Of IdentityUser) = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(idContext))
+            Try
 
             ' Non-alphanumeric usernames are allowed, so email-style names with @ and dots pass
             ' validation.
@@ -129,13 +130,14 @@ Namespace Helpers
 
                     ' Failures of the remote service are only logged, so creation continues and
                     ' the user record is still saved. Delete sends False for the same client user.
-                    Dim cwService As QuadaRix.QuadaRixSoapClient
+                    Dim cwService As QuadaRix.QuadaRixSoapClient = Nothing
                     Try
                         cwService = QuadaRixWS.CWManager2(getPartnerAndClientX.Single().DataCenter)
                         cwService.ConfigureCWSAdmin(QuadaRixWS.GetAuthToken2(getPartnerAndClientX.Single().DataCenter), getPartnerAndClientX.Single().ClientCode,
                                             getPartnerAndClientX.Single().UserName, True)
                         cwService.Close()
                     Catch ex As Exception
+                        If cwService IsNot Nothing Then cwService.Abort()
                         GlobalExceptionLogger.LogManual(ex)
                     End Try
                 End If
@@ -167,6 +169,10 @@ Namespace Helpers
             ' This returns the same instance that was passed in. No generated value, such as the
             ' new Id, is written back.
             Return user
+            Finally
+                userManager.Dispose()
+                idContext.Dispose()
+            End Try
         End Function
 
         Public Shared Sub ConfigureUserRoles(roles As IDictionary(Of String, IEnumerable(Of String)), userId As String)
@@ -216,12 +222,13 @@ Namespace Helpers
                 End If
 
                 ' After the requested roles are queued, every role in CustomAuthenticationRoles
-                ' that the user is not yet linked to in the database is added. The user therefore
+                ' that the user is not yet linked to, saved or queued, is added. The user therefore
                 ' always ends up with all primary roles, and the roles argument only decides which
                 ' child roles are assigned.
                 Dim roleX = (From t In idContext.CustomAuthenticationRoles Select t).ToList()
 
                 Dim userRoleX = (From t In idContext.CustomAuthenticationUserRoles Where t.UserId = userId).ToList()
+                userRoleX.AddRange(idContext.CustomAuthenticationUserRoles.Local.Where(Function(f) f.UserId = userId))
 
                 For Each roleItem In roleX
                     If userRoleX.Find(Function(f) f.CustomAuthenticationRoleId = roleItem.CustomAuthenticationRoleId) Is Nothing Then
@@ -285,6 +292,7 @@ Namespace Helpers
                 Dim roleX = (From t In idContext.CustomAuthenticationRoles Select t).ToList()
 
                 Dim userRoleX = (From t In idContext.CustomAuthenticationUserRoles Where t.UserId = userId).ToList()
+                userRoleX.AddRange(idContext.CustomAuthenticationUserRoles.Local.Where(Function(f) f.UserId = userId))
 
                 For Each roleItem In roleX
                     If userRoleX.Find(Function(f) f.CustomAuthenticationRoleId = roleItem.CustomAuthenticationRoleId) Is Nothing Then
@@ -310,6 +318,7 @@ Namespace Helpers
 
             Dim idContext As New IdentityDbContext()
             Dim userManager As UserManager(Of IdentityUser) = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(idContext))
+            Try
 
             Dim userValidator As UserValidator(Of IdentityUser) = New UserValidator(Of IdentityUser)(userManager)
 
@@ -375,13 +384,14 @@ Namespace Helpers
 
                             ' This is called only after the rows are committed. Failures are
                             ' logged, and the function still returns an empty string.
-                            Dim cwService As QuadaRix.QuadaRixSoapClient
+                            Dim cwService As QuadaRix.QuadaRixSoapClient = Nothing
                             Try
                                 cwService = QuadaRixWS.CWManager2(getPartnerAndClientX.Single().tClient.DataCenter)
                                 cwService.ConfigureCWSAdmin(QuadaRixWS.GetAuthToken2(getPartnerAndClientX.Single().tClient.DataCenter), getPartnerAndClientX.Single().tClient.ClientCode,
                                     getPartnerAndClientX.Single().tUser.UserName, False)
                                 cwService.Close()
                             Catch ex As Exception
+                                If cwService IsNot Nothing Then cwService.Abort()
                                 GlobalExceptionLogger.LogManual(ex)
                             End Try
                         End If
@@ -392,6 +402,10 @@ Namespace Helpers
             End If
 
             Return response
+            Finally
+                userManager.Dispose()
+                idContext.Dispose()
+            End Try
         End Function
     End Class
 End Namespace
