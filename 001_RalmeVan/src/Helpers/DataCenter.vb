@@ -68,8 +68,10 @@ Public Class DataCenter
             DataCenterModel.Hypervisor = DataCenter.HyperVisor
             ' A null PAM flag is reported as False.
             DataCenterModel.PAMClientAuthorization = CBool(If(DataCenter.PAMClientAuthRequired, False))
-            Dim DeployedVersion As New Version(DataCenter.DeployedQuadaRixAPIVersion)
-            DataCenterModel.Version = New Version(DeployedVersion.Major, DeployedVersion.Minor).ToString
+            If DataCenter.DeployedQuadaRixAPIVersion IsNot Nothing Then
+                Dim DeployedVersion As New Version(DataCenter.DeployedQuadaRixAPIVersion)
+                DataCenterModel.Version = New Version(DeployedVersion.Major, DeployedVersion.Minor).ToString
+            End If
             '** Check online state
             If isDataCenterOnline(DataCenterCode) Then
                 DataCenterModel.Online = True
@@ -80,6 +82,7 @@ Public Class DataCenter
                     Try
                         Dim DCDetail = Utilities.GetDataCenterDetails(DataCenterModel.DataCenterCode)
                         DataCenterModel.Hypervisor = DCDetail.Hypervisor
+                        db.dradario_DataCenters.Attach(DataCenter)
                         DataCenter.HyperVisor = DCDetail.Hypervisor
                         db.SaveChanges()
                     Catch ex As Exception
@@ -130,8 +133,10 @@ Public Class DataCenter
             End If
             DataCenterModel.Hypervisor = DataCenter.HyperVisor
             DataCenterModel.PAMClientAuthorization = CBool(If(DataCenter.PAMClientAuthRequired, False))
-            Dim Version As New Version(DataCenter.DeployedQuadaRixAPIVersion)
-            DataCenterModel.Version = New Version(Version.Major, Version.Minor).ToString
+            If DataCenter.DeployedQuadaRixAPIVersion IsNot Nothing Then
+                Dim Version As New Version(DataCenter.DeployedQuadaRixAPIVersion)
+                DataCenterModel.Version = New Version(Version.Major, Version.Minor).ToString
+            End If
             '** Check online state
             If isDataCenterOnline(DataCenterCode) Then
                 'Get the timezone and hypervisor reported by the datacenter
@@ -152,6 +157,7 @@ Public Class DataCenter
                 If String.IsNullOrWhiteSpace(DataCenter.HyperVisor) Then
                     Try
                         DataCenterModel.Hypervisor = Hypervisor
+                        db.dradario_DataCenters.Attach(DataCenter)
                         DataCenter.HyperVisor = Hypervisor
                         db.SaveChanges()
                     Catch ex As Exception
