@@ -150,11 +150,19 @@ Namespace Helpers
             Select Case CompanyDirectoryType
                 Case DataCenter.DirectoryType.ActiveDirectory
                     Dim client As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCode)
-                    Dim CraftWorkToken = QuadaRixWS.GetAuthToken(CompanyCode)
-                    ' Without a token the company gets an empty list rather than an error.
-                    If String.IsNullOrWhiteSpace(CraftWorkToken) Then Return New List(Of Groups.Group)
-                    Dim CraftWorkGroups() As QuadaRix.SecurityGroup = client.ListSecurityGroups(CraftWorkToken, CompanyCode)
-                    client.Close()
+                    Dim CraftWorkGroups() As QuadaRix.SecurityGroup
+                    Try
+                        Dim CraftWorkToken = QuadaRixWS.GetAuthToken(CompanyCode)
+                        ' Without a token the company gets an empty list rather than an error.
+                        If String.IsNullOrWhiteSpace(CraftWorkToken) Then Return New List(Of Groups.Group)
+                        CraftWorkGroups = client.ListSecurityGroups(CraftWorkToken, CompanyCode)
+                    Finally
+                        If client.State = System.ServiceModel.CommunicationState.Faulted Then
+                            client.Abort()
+                        Else
+                            client.Close()
+                        End If
+                    End Try
                     For Each craftworkgroup As QuadaRix.SecurityGroup In CraftWorkGroups
                         ' Dictionary.Add throws if the service returns the same group name twice.
                         ' Keys are compared case-sensitively.
