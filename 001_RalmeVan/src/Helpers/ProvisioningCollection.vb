@@ -221,14 +221,22 @@ Public Class ProvisioningCollection
                 db.ProvisioningCollections.Where(Function(t) t.ProvisioningCollectionId = ProvisioningCollectionId).Single
 
             ' Saved before the remote call so the in-progress state is visible while Phase1 runs.
-            ' If Phase1 throws, the status stays "Server Creation In Progress".
+            ' If Phase1 throws, the status is set to "Server Creation Failed" and the error is passed on.
             pc.Status = "Server Creation In Progress"
             db.SaveChanges()
 
             Dim cs As QuadaRixSoapClient = QuadaRixWS.CWManager2(DataCenter)
-            Dim au As String = QuadaRixWS.GetAuthToken2(DataCenter)
-            Dim result As Boolean = cs.Phase1(au, ProvisioningCollectionId)
-            cs.Close()
+            Dim result As Boolean
+            Try
+                Dim au As String = QuadaRixWS.GetAuthToken2(DataCenter)
+                result = cs.Phase1(au, ProvisioningCollectionId)
+                cs.Close()
+            Catch
+                cs.Abort()
+                pc.Status = "Server Creation Failed"
+                db.SaveChanges()
+                Throw
+            End Try
 
             ' Only failure is written here. On success the status is left as set above.
             If Not result Then
@@ -253,9 +261,15 @@ Public Class ProvisioningCollection
             ' No in-progress status is written for this phase. Only a failed result changes the
             ' status.
             Dim cs As QuadaRixSoapClient = QuadaRixWS.CWManager2(DataCenter)
-            Dim au As String = QuadaRixWS.GetAuthToken2(DataCenter)
-            Dim result As Boolean = cs.Phase3(au, ProvisioningCollectionId)
-            cs.Close()
+            Dim result As Boolean
+            Try
+                Dim au As String = QuadaRixWS.GetAuthToken2(DataCenter)
+                result = cs.Phase3(au, ProvisioningCollectionId)
+                cs.Close()
+            Catch
+                cs.Abort()
+                Throw
+            End Try
 
             If Not result Then
                 pc.Status = "Validation Failed"
