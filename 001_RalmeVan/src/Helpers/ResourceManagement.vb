@@ -29,6 +29,7 @@ Namespace Helpers
 
             Dim CWMgr As QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCode)
             Dim models As New List(Of ResourcePool)
+            Try
             If String.IsNullOrWhiteSpace(ResourcPoolName) Then
                 Dim dbpool As ResourcePool() = CWMgr.GetResourcePools(token, CompanyCode)
                 Dim pool As ResourcePool
@@ -40,8 +41,10 @@ Namespace Helpers
                 ' A pool name that is not found yields an empty list, not Nothing.
                 If dbpool IsNot Nothing Then models.Add(dbpool)
             End If
+            Finally
             ' Nothing below uses the SOAP client, so it is closed before the per-pool work.
             CWMgr.Close()
+            End Try
             For Each model In models
 
                 Dim item As New ResourceManagment.ResourcePool
@@ -143,10 +146,10 @@ Namespace Helpers
                                     Dim groupsMemberCounts As SecurityGroupsMemberCount() = Utilities.GetGroupsMemberCounts(applicationServices.Single.DataCenter, applicationServices.Single.ApplicationServiceGroups)
                                     If groupsMemberCounts.Count <> 0 Then
                                         For Each serviceGroup In applicationServices.Single.ApplicationServiceGroups
-                                            ' Each service group must have exactly one count entry
+                                            ' Each service group may have at most one count entry
                                             ' with the same company code and name, compared
-                                            ' without case, or Single throws.
-                                            Dim groupMemberCount As SecurityGroupsMemberCount = groupsMemberCounts.Single(Function(f) f.CompanyCode.Equals(serviceGroup.CompanyCode, StringComparison.InvariantCultureIgnoreCase) And f.Name.Equals(serviceGroup.GroupName, StringComparison.InvariantCultureIgnoreCase))
+                                            ' without case; a group with none is skipped.
+                                            Dim groupMemberCount As SecurityGroupsMemberCount = groupsMemberCounts.SingleOrDefault(Function(f) f.CompanyCode.Equals(serviceGroup.CompanyCode, StringComparison.InvariantCultureIgnoreCase) And f.Name.Equals(serviceGroup.GroupName, StringComparison.InvariantCultureIgnoreCase))
                                             If groupMemberCount IsNot Nothing Then
                                                 item.TotalUsers += groupMemberCount.memberCount
                                             End If
