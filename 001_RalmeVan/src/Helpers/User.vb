@@ -174,10 +174,12 @@ Public Class User
             End If
 
             'Construct User output
+            Dim _companyServiceCount As Integer = _AppServices.Count
             For Each _User In users
 
                 'Check Application Services
                 If Not basicInfo Then
+                    _AppServices.RemoveRange(_companyServiceCount, _AppServices.Count - _companyServiceCount)
                     Dim _UserAppServices = (From t In db.ApplicationServiceUsers.AsNoTracking
                                             Join tAppService In db.ApplicationServices.AsNoTracking On t.ApplicationServiceId Equals tAppService.ApplicationServiceId
                                             Where t.UserId = _User.t.ID).ToList
@@ -223,8 +225,9 @@ Public Class User
                     If Not _Record.Deleted Then
 
                         '--- Build Calculated Values --- 
+                        Dim CWMS As QuadaRix.QuadaRixSoapClient = Nothing
                         Try
-                            Dim CWMS = QuadaRixWS.CWManager(CompanyCode)
+                            CWMS = QuadaRixWS.CWManager(CompanyCode)
                             Dim UserReturn = CWMS.GetUser(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode, _Record.UserName, _AppServices)
                             CWMS.Close()
                             If UserReturn.CommandSuccessful Then
@@ -242,6 +245,7 @@ Public Class User
 
                         Catch ex As Exception
                             'Ignore and continue
+                            If CWMS IsNot Nothing Then CWMS.Abort()
                         End Try
 
                     End If
@@ -371,12 +375,16 @@ Public Class User
                                     Where t.ApplicationService.DataCenter.Equals(_dataCenterCode, StringComparison.InvariantCultureIgnoreCase)).ToList
 
             'Construct User output
+            Dim _companyServiceCount As Integer = _AppServices.Count
             For Each _User In users
 
                 'Check User's Application Services
+                _AppServices.RemoveRange(_companyServiceCount, _AppServices.Count - _companyServiceCount)
                 For Each _UserAppService In _UserAppServices.FindAll(Function(f) f.t.UserId = _User.User.ID)
 
-                    _AppServices.Add(_UserAppService.tAppService.ApplicationServiceCode.ToLower)
+                    If Not _AppServices.Contains(_UserAppService.tAppService.ApplicationServiceCode.ToLower) Then
+                        _AppServices.Add(_UserAppService.tAppService.ApplicationServiceCode.ToLower)
+                    End If
 
                 Next
 
@@ -518,6 +526,7 @@ Public Class User
 
             Next
 
+            Try
             'Add any external users found in the directory that are not yet in the list
             If Not reportDataOnly Then
 
@@ -614,10 +623,12 @@ Public Class User
                 End If
 
             End If
+            Finally
             'Close Web Service
             If CWMS IsNot Nothing Then
                 CWMS.Close()
             End If
+            End Try
 
             Return _userList
 
