@@ -109,11 +109,11 @@ Partial Public Class WVD
             Dim httpResponse As HttpWebResponse = ex.Response
             ' Only 401 and 403 change the flags here; other WebException statuses leave them as
             ' set, and other exception types leave this method.
-            If httpResponse.StatusCode = HttpStatusCode.Unauthorized Or httpResponse.StatusCode = HttpStatusCode.Forbidden Then
+            If httpResponse IsNot Nothing AndAlso (httpResponse.StatusCode = HttpStatusCode.Unauthorized Or httpResponse.StatusCode = HttpStatusCode.Forbidden) Then
                 res.WVDConsentRequired = True
                 res.AppConsentRequired = True
             End If
-            httpResponse.Close()
+            httpResponse?.Close()
         End Try
 
         '--------- Look for initialized indicator
