@@ -78,8 +78,9 @@ Partial Public Class WVD
             hostpoolSessionHosts = JsonConvert.DeserializeObject(Of List(Of HostPoolSessionHost))(responseFromServer)
         End Using
         Dim more As String() = response.Headers.GetValues("next")
+        Dim laterHosts As List(Of HostPoolSessionHost) = Nothing
         If more IsNot Nothing Then
-            hostpoolSessionHosts.AddRange(Await GetHostPoolSessionHosts(wvdAccessToken, "", "", "", "", more(0)))
+            laterHosts = Await GetHostPoolSessionHosts(wvdAccessToken, companyCode, "", "", "", more(0))
         End If
 
         'Add server status info
@@ -111,6 +112,7 @@ Partial Public Class WVD
             End If
 
         Next
+        If laterHosts IsNot Nothing Then hostpoolSessionHosts.AddRange(laterHosts)
         'Add missing session hosts
         For Each hostSRV In hostSrvList
             ' Only managed WVD servers assigned to this pool and absent from the API listing are
