@@ -30,13 +30,12 @@ Namespace Helpers
 
                 Using db As New RalmeVanDbContext
                     Dim companyDataCenter = Utilities.GetCompanyDataCenter(companyCode)
-                    ' Single requires exactly one default site for the company's data center; none
-                    ' or several throws InvalidOperationException, which the WebException handler
-                    ' below does not catch.
+                    ' FirstOrDefault takes the first default site for the company's data center; when
+                    ' there is none it returns Nothing, which is logged below.
                     Dim azureDatancenterInfo = (From t In db.dradario_DataCenters.AsNoTracking()
                                 Join tSite In db.DataCenterSites.AsNoTracking() On t.DataCenterId Equals tSite.DataCenterId
                                 Where t.DataCenterCode.Equals(companyDataCenter, StringComparison.InvariantCultureIgnoreCase) And tSite.IsDefault = True
-                                Select SiteTenantId = tSite.TenantId, t.AzureAD_WVDClientID, t.AzureAD_WVDSecretKeyEncrypted, t.AzureAD_WVDTenantId).Single
+                                Select SiteTenantId = tSite.TenantId, t.AzureAD_WVDClientID, t.AzureAD_WVDSecretKeyEncrypted, t.AzureAD_WVDTenantId).FirstOrDefault
 
                     If azureDatancenterInfo Is Nothing Then
                         GlobalExceptionLogger.LogManual(New Exception($"No DataCenterInfo found for datacenter: {companyDataCenter}"))
@@ -116,6 +115,7 @@ Namespace Helpers
                 Return accToken.access_token
 
             Catch ex As WebException
+                GlobalExceptionLogger.LogManual(ex)
                 ' Callers get an empty string rather than an exception when the token request
                 ' fails, so they must check for it.
                 Return ""
