@@ -57,6 +57,7 @@ Partial Public Class WVDv2
 
         Dim cwMa = QuadaRixWS.CWManager(companyCode)
         Dim cwToken = QuadaRixWS.GetAuthToken(companyCode)
+        Try
 
         For Each hp In rmHostPoolList
             Dim HostPool = New hostpool
@@ -132,7 +133,9 @@ Partial Public Class WVDv2
             hpList.Add(HostPool)
         Next
 
-        cwMa.Close()
+        Finally
+            cwMa.Close()
+        End Try
         Return hpList
     End Function
 
