@@ -165,12 +165,11 @@ Namespace Helpers
 
                 'check if our session host is in our own server list with it's status detail. will reflect deployment state.
                 serverList = serverList.FindAll(Function(f) f.ServerName <> "")
-                ' Matches the first server whose name begins with the host's last name segment,
-                ' ignoring case. This is a prefix match, so host "vm1" also matches a server named
-                ' "vm10". The filter above replaces serverList, which means the loop below never
+                ' Matches the server whose name equals the host's VM name (the first label of its
+                ' last name segment), ignoring case, as the other server lookups do. The filter above replaces serverList, which means the loop below never
                 ' sees servers with empty or Nothing names. When the host list is empty, that
                 ' filter never runs.
-                Dim sessionHostServerDetail = serverList.Find(Function(f) f.ServerName.StartsWith(rmSessionHost.name.Split("/"c).Last(), System.StringComparison.CurrentCultureIgnoreCase))
+                Dim sessionHostServerDetail = serverList.Find(Function(f) String.Equals(f.ServerName, sessionHost.properties.VMName, System.StringComparison.CurrentCultureIgnoreCase))
 
                 If sessionHostServerDetail Is Nothing = False Then
                     sessionHost.properties.statusDetail = sessionHostServerDetail.StatusDetail
@@ -192,9 +191,8 @@ Namespace Helpers
             For Each serverToCheck In serverList
                 If serverToCheck.isWVD Then
                     If serverToCheck.WVDHostPoolName.Equals(hostPoolName, StringComparison.InvariantCultureIgnoreCase) Then
-                        ' This uses the = operator, not the prefix match above. A server that was
-                        ' matched there only by prefix is still added here as a separate entry.
-                        If result.Find(Function(f) f.name = serverToCheck.ServerName) Is Nothing Then
+                        ' This uses the same case-insensitive VM name match as above.
+                        If result.Find(Function(f) String.Equals(f.properties.VMName, serverToCheck.ServerName, System.StringComparison.CurrentCultureIgnoreCase)) Is Nothing Then
                             Dim sessionHost As New sessionHost
                             sessionHost.properties = New sessionHostProperties
                             sessionHost.name = serverToCheck.ServerName
