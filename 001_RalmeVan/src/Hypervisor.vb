@@ -16,8 +16,14 @@ Public Class Hypervisor
         ' A second client is created for the list call. The sign-in used its own client.
         Dim cwmws As QuadaRixSoapClient = QuadaRixWS.CWManager2(Datacenter)
 
-        Dim templates() As HyperVisorTemplate = cwmws.ListHyperVisorTemplates(token)
-        ' Closed before mapping. If the list call throws, Close is not reached and the
+        Dim templates() As HyperVisorTemplate
+        Try
+            templates = cwmws.ListHyperVisorTemplates(token)
+        Catch
+            cwmws.Abort()
+            Throw
+        End Try
+        ' Closed before mapping. If the list call throws, the client is aborted and the
         ' exception propagates.
         cwmws.Close()
 
@@ -52,7 +58,13 @@ Public Class Hypervisor
 
         Dim cwmws As QuadaRixSoapClient = QuadaRixWS.CWManager2(Datacenter)
 
-        Dim machinesizes() As HyperVisorVirtualMachineSizeType = cwmws.ListHyperVisorVirtualMachineSizeTypes(token)
+        Dim machinesizes() As HyperVisorVirtualMachineSizeType
+        Try
+            machinesizes = cwmws.ListHyperVisorVirtualMachineSizeTypes(token)
+        Catch
+            cwmws.Abort()
+            Throw
+        End Try
         cwmws.Close()
         For Each ms As HyperVisorVirtualMachineSizeType In machinesizes
             Dim rtnSize As New Hypervisors.MachineSizeType
@@ -83,7 +95,13 @@ Public Class Hypervisor
 
         Dim cwmws As QuadaRixSoapClient = QuadaRixWS.CWManager2(Datacenter)
 
-        Dim HVMS() As HyperVisorVirtualMachineSeries = cwmws.ListHyperVisorVirtualMachineSeries(token)
+        Dim HVMS() As HyperVisorVirtualMachineSeries
+        Try
+            HVMS = cwmws.ListHyperVisorVirtualMachineSeries(token)
+        Catch
+            cwmws.Abort()
+            Throw
+        End Try
         cwmws.Close()
 
         For Each s As HyperVisorVirtualMachineSeries In HVMS
@@ -135,6 +153,7 @@ Public Class Hypervisor
             If String.IsNullOrWhiteSpace(storageType) = False Then
                 If ms.StorageTypes.Find(Function(f) f = storageType) Is Nothing Then Return "The provided StorageType is not valid."
             End If
+            If size Is Nothing AndAlso (EphemeralDisk = True OrElse SpotInstance = True) Then Return "The provided MachineSize is not valid."
             If EphemeralDisk = True Then
                 If size.EphemeralOSDiskSupported = False Then Return "Ephemeral disk is not supported for this machine size."
                 ' The cached disk must hold the whole template. For example, 64 GB cached with
