@@ -70,7 +70,7 @@ Namespace Models
             Public Property customerProfileId As String
             Public Property email As String
             Public Property paymentProfiles As List(Of PaymentProfileData)
-            Public Property shipToList As ShippingData
+            Public Property shipToList As List(Of ShippingData)
             Public Property profileType As String
         End Class
 
@@ -117,8 +117,8 @@ Namespace Models
 
         Public Class BankAccountData
             Public Property accountType As String
-            Public Property routingNumber As Integer
-            Public Property accountNumber As Integer
+            Public Property routingNumber As String
+            Public Property accountNumber As String
             Public Property nameOnAccount As String
             Public Property echeckType As String
             Public Property bankName As String
