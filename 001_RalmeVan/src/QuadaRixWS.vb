@@ -50,8 +50,12 @@ Public Class QuadaRixWS
             End If
 
             Dim QuadaRixWebService = CWManager(companyCode)
-            Dim CWToken As String = QuadaRixWebService.CWAuthenticateUser("RalmeVan", "YOUR_CW_MANAGER_PASSWORD", "YOUR_CW_MANAGER_API_KEY")
-            Return CWToken
+            Try
+                Dim CWToken As String = QuadaRixWebService.CWAuthenticateUser("RalmeVan", "YOUR_CW_MANAGER_PASSWORD", "YOUR_CW_MANAGER_API_KEY")
+                Return CWToken
+            Finally
+                If QuadaRixWebService IsNot Nothing Then QuadaRixWebService.Abort()
+            End Try
         Catch ex As Exception
             Return ""
         End Try
@@ -96,14 +100,18 @@ Public Class QuadaRixWS
             End If
 
             Dim QuadaRixWebService = CWManager2(DataCenter)
-            Return QuadaRixWebService.CWAuthenticateUser("RalmeVan", "YOUR_CW_MANAGER_PASSWORD", "YOUR_CW_MANAGER_API_KEY")
+            Try
+                Return QuadaRixWebService.CWAuthenticateUser("RalmeVan", "YOUR_CW_MANAGER_PASSWORD", "YOUR_CW_MANAGER_API_KEY")
+            Finally
+                QuadaRixWebService.Abort()
+            End Try
         Catch ex As Exception
             Return ""
         End Try
     End Function
 
     Public Shared Function GetCWManagerAPIConnectionAddress(ByVal DataCenter As String) As String
-        Dim dbc As New Data.RalmeVanDbContext
+        Using dbc As New Data.RalmeVanDbContext
 
         Dim addresses As List(Of String)
 
@@ -115,6 +123,7 @@ Public Class QuadaRixWS
         If addresses.Count() = 0 Then Throw New Exception("CW Manager API Address is not defined for vDC " & DataCenter)
 
         Return addresses.Single
+        End Using
 
     End Function
 End Class
