@@ -42,12 +42,14 @@ Public Class TwoFactorAuth
                     If dbUser.TwoFactorUseEmail Then
 
                         'send email to user
-                        Dim message = New Mail.MailMessage(New Mail.MailAddress(Utilities.Email.GetEmailFromAddress(UserId)), New Mail.MailAddress(dbUser.TwoFactorEmail))
+                        Using message = New Mail.MailMessage(New Mail.MailAddress(Utilities.Email.GetEmailFromAddress(UserId)), New Mail.MailAddress(dbUser.TwoFactorEmail))
                         message.Subject = "login security code"
                         message.Body = "Your requested VDS two factor authentication code is " & thecode & " </br>This code will expire in 15 minutes. </br> </br> If you did not request a login at this time, someone may be attempting unauthorized access, you should contact your virtual desktop administrator."
                         message.IsBodyHtml = True
-                        Dim smtp = New Mail.SmtpClient
+                        Using smtp = New Mail.SmtpClient
                         smtp.Send(message)
+                        End Using
+                        End Using
 
                     End If
 
@@ -70,8 +72,10 @@ Public Class TwoFactorAuth
                 ' Response is Nothing when no HTTP reply arrived, so the body is only read when
                 ' there is one.
                 If ex.Response IsNot Nothing Then
-                    Dim sendError As String = New StreamReader(ex.Response.GetResponseStream()).ReadToEnd()
+                    Using sendReader As New StreamReader(ex.Response.GetResponseStream())
+                    Dim sendError As String = sendReader.ReadToEnd()
                     GlobalExceptionLogger.LogManual(New Exception(sendError))
+                    End Using
                 End If
                 httpResponse?.Close()
                 response = "There was an error sending the two factor code, please try again. Error: " & ex.Message
