@@ -59,10 +59,10 @@ Partial Public Class Utilities
                 ' Applications with no association (id 0) keep the value set when the row was
                 ' created.
                 If Not Application.AssociatedApplicationID = 0 Then
-                    ' Single throws unless exactly one row matches this client and application,
-                    ' for example when the collection lists the same application twice or the
-                    ' client already had it.
-                    dbContext.dradario_ClientApplicationVersions.Where(Function(t) t.ClientID = ClientId And t.ApplicationID = Application.ApplicationID).Single.AssociatedClientAppID = Application.AssociatedApplicationID
+                    ' The row is found by the id saved for it above, so exactly one row matches
+                    ' even when the collection lists the same application twice or the client
+                    ' already had it.
+                    dbContext.dradario_ClientApplicationVersions.Where(Function(t) t.id = Application.ClientApplicationId).Single.AssociatedClientAppID = Application.AssociatedApplicationID
                 End If
             Next
 
@@ -197,13 +197,15 @@ Partial Public Class Utilities
             quadaRixSecurityGroups.Add(cwmXGroup)
         Next
 
+        Dim QuadaRixSoapClient As QuadaRix.QuadaRixSoapClient = Nothing
         Try
             ' A new client is created for the given data center on every call.
-            Dim QuadaRixSoapClient As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager2(dataCenter)
+            QuadaRixSoapClient = QuadaRixWS.CWManager2(dataCenter)
             Dim ret As QuadaRix.SecurityGroupsMemberCount() = QuadaRixSoapClient.GetSecurityGroupsMemberCount(QuadaRixWS.GetAuthToken2(dataCenter), quadaRixSecurityGroups.ToArray)
             QuadaRixSoapClient.Close()
             Return ret
         Catch ex As Exception
+            If QuadaRixSoapClient IsNot Nothing Then QuadaRixSoapClient.Abort()
             Return Nothing
         End Try
 
@@ -222,12 +224,14 @@ Partial Public Class Utilities
             quadaRixSecurityGroups.Add(cwmXGroup)
         Next
 
+        Dim QuadaRixSoapClient As QuadaRix.QuadaRixSoapClient = Nothing
         Try
-            Dim QuadaRixSoapClient As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager2(dataCenter)
+            QuadaRixSoapClient = QuadaRixWS.CWManager2(dataCenter)
             Dim ret As QuadaRix.SecurityGroupsMemberCount() = QuadaRixSoapClient.GetSecurityGroupsMemberCount(QuadaRixWS.GetAuthToken2(dataCenter), quadaRixSecurityGroups.ToArray)
             QuadaRixSoapClient.Close()
             Return ret
         Catch ex As Exception
+            If QuadaRixSoapClient IsNot Nothing Then QuadaRixSoapClient.Abort()
             Return Nothing
         End Try
 
@@ -246,12 +250,14 @@ Partial Public Class Utilities
             quadaRixSecurityGroups.Add(cwmXGroup)
         Next
 
+        Dim QuadaRixSoapClient As QuadaRix.QuadaRixSoapClient = Nothing
         Try
-            Dim QuadaRixSoapClient As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager2(dataCenter)
+            QuadaRixSoapClient = QuadaRixWS.CWManager2(dataCenter)
             Dim ret As QuadaRix.SecurityGroupsMemberCount() = QuadaRixSoapClient.GetSecurityGroupsMemberCount(QuadaRixWS.GetAuthToken2(dataCenter), quadaRixSecurityGroups.ToArray)
             QuadaRixSoapClient.Close()
             Return ret
         Catch ex As Exception
+            If QuadaRixSoapClient IsNot Nothing Then QuadaRixSoapClient.Abort()
             Return Nothing
         End Try
 
