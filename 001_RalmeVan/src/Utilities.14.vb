@@ -32,13 +32,19 @@ Partial Public Class Utilities
                 Try  'decided for now to not go ahead and kill app if this fails...
 
                     Dim apiver = GetQuadaRixAPIVersionForDataCenter(db, dataCenter, False)
-                    ' Only the first character of the version is parsed, so "5.2" gives 5 and
+                    ' Only the part before the first dot is parsed, so "5.2" gives 5 and
                     ' qualifies. A non-digit makes Parse throw, which the catch below absorbs.
-                    If Not apiver Is Nothing AndAlso Integer.Parse(Left(apiver, 1)) >= 5 Then
+                    If Not apiver Is Nothing AndAlso Integer.Parse(apiver.Split("."c)(0)) >= 5 Then
                         'Pull live data abount resource usage...not supported api versions 4 and under as of 12/12/22...
                         Dim apiclient = QuadaRixWS.CWManager(applicationServiceCode)
-                        Dim returnVals As QuadaRix.ClientResourceDataReturnValues = apiclient.ClientResourceData(QuadaRixWS.GetAuthToken(applicationServiceCode), applicationServiceCode)
-                        apiclient.Close()
+                        Dim returnVals As QuadaRix.ClientResourceDataReturnValues
+                        Try
+                            returnVals = apiclient.ClientResourceData(QuadaRixWS.GetAuthToken(applicationServiceCode), applicationServiceCode)
+                            apiclient.Close()
+                        Catch
+                            apiclient.Abort()
+                            Throw
+                        End Try
 
                         entcount.TSDServers = returnVals.TSDServers
                         entcount.PowerUserServers = returnVals.PowerUserServers
