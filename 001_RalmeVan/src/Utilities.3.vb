@@ -110,14 +110,19 @@ Partial Public Class Utilities
                 If MfaUsers.Count > 0 Then
                     '=======================================================
                     Dim proxy As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCode)
-                    ' Single throws unless exactly one company code matches, case-insensitively;
-                    ' that error is caught below.
-                    Dim Client = (From t In db.dradario_ResellerClients
-                                  Join tCompCode In db.CompanyCodes On t.ClientCode.ToLower Equals tCompCode.CompanyCode1.ToLower
-                                  Where t.ID = ClientId).Single
-                    '=======================================================
-                    proxy.UpdateUserMFA(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode, MfaUsers.ToArray, Client.tCompCode.ClientType.Value, Client.t.RemoteAppAccessEnabled.GetValueOrDefault(False), newClient)
-                    proxy.Close()
+                    Try
+                        ' Single throws unless exactly one company code matches, case-insensitively;
+                        ' that error is caught below.
+                        Dim Client = (From t In db.dradario_ResellerClients
+                                      Join tCompCode In db.CompanyCodes On t.ClientCode.ToLower Equals tCompCode.CompanyCode1.ToLower
+                                      Where t.ID = ClientId).Single
+                        '=======================================================
+                        proxy.UpdateUserMFA(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode, MfaUsers.ToArray, Client.tCompCode.ClientType.Value, Client.t.RemoteAppAccessEnabled.GetValueOrDefault(False), newClient)
+                        proxy.Close()
+                    Catch
+                        proxy.Abort()
+                        Throw
+                    End Try
                 End If
             Catch ex As Exception
                 GlobalExceptionLogger.LogManual(ex)
