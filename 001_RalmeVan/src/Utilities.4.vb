@@ -99,8 +99,11 @@ Partial Public Class Utilities
                         ' still stays created.
                         Try
                             Dim cwm = QuadaRixWS.CWManager(CompanyCode)
-                            Dim cwmResp = cwm.ForceUserPasswordChange(QuadaRixWS.GetAuthToken(CompanyCode), newUser.UserName, CompanyCode, newUser.CreatedBy)
-                            cwm.Close()
+                            Try
+                                Dim cwmResp = cwm.ForceUserPasswordChange(QuadaRixWS.GetAuthToken(CompanyCode), newUser.UserName, CompanyCode, newUser.CreatedBy)
+                            Finally
+                                cwm.Close()
+                            End Try
 
                         Catch ex As Exception
                             GlobalExceptionLogger.LogManual(ex)
@@ -180,9 +183,12 @@ Partial Public Class Utilities
                         ' Single throws when the client has no matching company code row or more
                         ' than one, and ClientType.Value throws when it is null. Either way the
                         ' catch below logs it and MFA is applied to none of the batch.
-                        Dim newMFAClients = (From t In db.dradario_ResellerClients.AsNoTracking Join tCompCode In db.CompanyCodes.AsNoTracking On t.ClientCode.ToLower Equals tCompCode.CompanyCode1.ToLower Where t.ID = ClientId Select tCompCode.ClientType, t.RemoteAppAccessEnabled).Single
-                        cwm.UpdateUserMFA(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode, MFAUsers.ToArray, newMFAClients.ClientType.Value, newMFAClients.RemoteAppAccessEnabled.GetValueOrDefault(False), newClient)
-                        cwm.Close()
+                        Try
+                            Dim newMFAClients = (From t In db.dradario_ResellerClients.AsNoTracking Join tCompCode In db.CompanyCodes.AsNoTracking On t.ClientCode.ToLower Equals tCompCode.CompanyCode1.ToLower Where t.ID = ClientId Select tCompCode.ClientType, t.RemoteAppAccessEnabled).Single
+                            cwm.UpdateUserMFA(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode, MFAUsers.ToArray, newMFAClients.ClientType.Value, newMFAClients.RemoteAppAccessEnabled.GetValueOrDefault(False), newClient)
+                        Finally
+                            cwm.Close()
+                        End Try
                     End If
                 Catch ex As Exception
                     GlobalExceptionLogger.LogManual(ex)
