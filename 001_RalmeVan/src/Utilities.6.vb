@@ -36,6 +36,7 @@ Partial Public Class Utilities
                 ua.InheritedFromGroup = False
 
                 Dim groups = tGroups.FindAll(Function(x) {x.ClientApplicationId}.Contains(ua.ClientApplicationId))
+                Dim appCached As Boolean = appGroupMembers.Keys.Contains(ua.ClientApplicationId)
 
                 For Each clientSecurityGroup In groups
                     ' A group named "<CompanyCode>-all users" grants the application without a
@@ -46,9 +47,9 @@ Partial Public Class Utilities
                     Else
                         Dim appUsers As List(Of String) = Nothing
 
-                        ' The cache is keyed by application, not group name, so an
-                        ' application's cached list is reused for its later groups.
-                        If appGroupMembers.Keys.Contains(ua.ClientApplicationId) = False Then
+                        ' The cache is keyed by application, not group name, and holds the
+                        ' members of all of the application's groups once it is filled.
+                        If appCached = False Then
                             appUsers = GetGroupMembers(CompanyCode, clientSecurityGroup.Name)
                         Else
                             appUsers = appGroupMembers.Single(Function(x) x.Key = ua.ClientApplicationId).Value
@@ -60,7 +61,9 @@ Partial Public Class Utilities
                             ua.OnDesktop = (app.t.IsOnDesktop.Value <> 0)
                         End If
                         If appGroupMembers.Keys.Contains(ua.ClientApplicationId) = False Then
-                            appGroupMembers.Add(ua.ClientApplicationId, appUsers)
+                            appGroupMembers.Add(ua.ClientApplicationId, New List(Of String)(appUsers))
+                        ElseIf appCached = False Then
+                            appGroupMembers(ua.ClientApplicationId).AddRange(appUsers)
                         End If
 
                     End If
@@ -109,14 +112,19 @@ Partial Public Class Utilities
         wsCWM = QuadaRixWS.CWManager2(DataCenter)
 
         ' Limits the wait for a reply to five seconds.
-        wsCWM.Endpoint.Binding.ReceiveTimeout = New TimeSpan(0, 0, 5)
+        wsCWM.Endpoint.Binding.SendTimeout = New TimeSpan(0, 0, 5)
 
         Dim AuthToken As String
         Dim DataCenterDetails As QuadaRix.DataCenterDetails
         ' A new token is fetched on every call.
         AuthToken = QuadaRixWS.GetAuthToken2(DataCenter)
-        DataCenterDetails = wsCWM.GetDataCenterDetails(AuthToken)
-        wsCWM.Close()
+        Try
+            DataCenterDetails = wsCWM.GetDataCenterDetails(AuthToken)
+            wsCWM.Close()
+        Catch
+            wsCWM.Abort()
+            Throw
+        End Try
 
         Return DataCenterDetails
     End Function
@@ -132,8 +140,13 @@ Partial Public Class Utilities
         Dim AuthToken As String
         Dim ActiveDirectoryType As QuadaRix.directoryServiceType
         AuthToken = QuadaRixWS.GetAuthToken2(DataCenter)
-        ActiveDirectoryType = wsCWM.GetActiveDirectoryType(AuthToken)
-        wsCWM.Close()
+        Try
+            ActiveDirectoryType = wsCWM.GetActiveDirectoryType(AuthToken)
+            wsCWM.Close()
+        Catch
+            wsCWM.Abort()
+            Throw
+        End Try
 
         Return ActiveDirectoryType
 
