@@ -48,9 +48,8 @@ Partial Public Class Utilities
     Shared Function GetCompanyPartnerId(ByVal CompanyCode As String) As Integer
         Using db As New RalmeVanDbContext
             Dim PartnerId = (From t In db.dradario_ResellerClients.AsNoTracking Where t.ClientCode.Equals(CompanyCode, StringComparison.InvariantCultureIgnoreCase) Select t.ResellerID).FirstOrDefault
-            ' FirstOrDefault yields Nothing for an unknown company, so .Value throws instead of
-            ' returning 0.
-            Return PartnerId.Value
+            ' FirstOrDefault yields Nothing for an unknown company, which is returned as 0.
+            Return PartnerId.GetValueOrDefault
         End Using
     End Function
 
@@ -66,7 +65,7 @@ Partial Public Class Utilities
             Dim apiSupportInfo As New APISupportInfo
             ' Only the highest deployed version among the partner's configured data centers
             ' matters. The join lowercases the reseller-side code only.
-            Dim DeployedQuadaRixAPIVersions = (From t In db.cwbradeza_ResellerConfiguredDataCenter.AsNoTracking Join tDataCenter In db.dradario_DataCenters.AsNoTracking On t.DataCenterCode.ToLower Equals tDataCenter.DataCenterCode Where t.ResellerID = PartnerId Select DeployedQuadaRixAPIVersion = tDataCenter.DeployedQuadaRixAPIVersion Order By DeployedQuadaRixAPIVersion Descending).ToList
+            Dim DeployedQuadaRixAPIVersions = (From t In db.cwbradeza_ResellerConfiguredDataCenter.AsNoTracking Join tDataCenter In db.dradario_DataCenters.AsNoTracking On t.DataCenterCode.ToLower Equals tDataCenter.DataCenterCode Where t.ResellerID = PartnerId Select DeployedQuadaRixAPIVersion = tDataCenter.DeployedQuadaRixAPIVersion Order By DeployedQuadaRixAPIVersion Descending).ToList.OrderByDescending(Function(v) If(v Is Nothing, New Version(), New Version(v))).ToList
             Dim APIVersionApplication = New Version(My.Application.Info.Version.Major, My.Application.Info.Version.Minor)
             If DeployedQuadaRixAPIVersions.Count > 0 Then
                 Dim supportedAPIVersionWithBuildAndRevision As New Version(DeployedQuadaRixAPIVersions.First)
