@@ -56,8 +56,7 @@ Partial Public Class Utilities
             Dim thisReseller = db.dradario_Reseller.Single(Function(t) t.ID.Equals(PartnerId))
 
             ' Delete Partner's users
-            Dim appContext As New IdentityDbContext
-            Dim manager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(appContext))
+            Using appContext As New IdentityDbContext, manager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(appContext))
 
 
             ' Only this partner's own accounts are removed; accounts of partners under it are left
@@ -118,6 +117,7 @@ Partial Public Class Utilities
                 db.SaveChanges()
 
             Next
+            End Using
 
             ' The partner row is kept and only flagged, and this happens after all its users are
             ' gone. The time is recorded in UTC.
