@@ -8,6 +8,10 @@ Partial Public Class Utilities
     Public Shared Sub PostGroups(ClientId As Integer, CompanyCode As String, Groups As List(Of Group), Users As List(Of newUser))
 
         Using db As New RalmeVan.Data.RalmeVanDbContext
+            ' The retrying execution strategy refuses transactions that the code opens itself.
+            RalmeVanDbConfiguration.SuspendExecutionStrategy = True
+            Try
+            Using tx = db.Database.BeginTransaction()
             If Groups IsNot Nothing Then
                 For Each group In Groups
                     ' Groups with blank names are skipped and no pending row is created for them.
@@ -17,8 +21,8 @@ Partial Public Class Utilities
                     newGroup.Name = CompanyCode & " " & group.Name
                     db.PendingClientGroups.Add(newGroup)
                     ' Saving here makes Entity Framework fill in PendingClientGroupId, which every
-                    ' member row below uses as its foreign key. Each save stands alone, so a
-                    ' failure partway leaves the groups and members saved before it in place.
+                    ' member row below uses as its foreign key. All saves share one transaction,
+                    ' so a failure partway keeps none of the groups and members saved before it.
                     db.SaveChanges()
                     If group.Members IsNot Nothing Then
                         For Each member In group.Members
@@ -40,6 +44,11 @@ Partial Public Class Utilities
                     End If
                 Next
             End If
+            tx.Commit()
+            End Using
+            Finally
+                RalmeVanDbConfiguration.SuspendExecutionStrategy = False
+            End Try
         End Using
     End Sub
 
@@ -80,6 +89,7 @@ Partial Public Class Utilities
 
     Public Shared Function GetGroupMembers(CompanyCode As String, [Group] As String) As List(Of String)
         Dim CWM As QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCode)
+        Try
         Dim authToken As String
         authToken = QuadaRixWS.GetAuthToken(CompanyCode)
         'Get Group Members
@@ -94,10 +104,14 @@ Partial Public Class Utilities
             Return aos.ToList
         End If
         Return New List(Of String)
+        Finally
+            If CWM IsNot Nothing AndAlso CWM.State = System.ServiceModel.CommunicationState.Faulted Then CWM.Abort() Else CWM?.Close()
+        End Try
     End Function
 
     Public Shared Function GetGroupMembersDetailed(CompanyCode As String, [Group] As String) As List(Of MemberDetailed)
         Dim CWM As QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCode)
+        Try
         Dim authToken As String
         authToken = QuadaRixWS.GetAuthToken(CompanyCode)
         Dim groups As New List(Of SecurityGroupValidator)
@@ -135,6 +149,9 @@ Partial Public Class Utilities
             Next
         End Using
         Return result
+        Finally
+            If CWM IsNot Nothing AndAlso CWM.State = System.ServiceModel.CommunicationState.Faulted Then CWM.Abort() Else CWM?.Close()
+        End Try
     End Function
 
     Public Shared Function GetUserId(username As String) As Integer
