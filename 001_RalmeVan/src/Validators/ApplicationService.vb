@@ -74,11 +74,15 @@ Public Class ApplicationService
 
             If Not Validators.User.isUserActive(t.UserName) Then Return t.UserName & " has not yet been created."
 
+            If Not Client.isValidPartnerCompany(PartnerId, t.CompanyCode, False) Then Return "An invalid company was supplied for application service user " & t.UserName & "."
+
             'V5.4
             Using DBContext As New RalmeVanDbContext
-                ' Single needs exactly one client row for the company code; none or several raise
-                ' an exception instead of a message.
-                Dim item = (From t2 In DBContext.dradario_ResellerClients Where t2.ClientCode.Equals(t.CompanyCode, StringComparison.InvariantCultureIgnoreCase)).Single
+                ' No client row for the company code returns a message; several raise an
+                ' exception instead of a message.
+                Dim item = (From t2 In DBContext.dradario_ResellerClients Where t2.ClientCode.Equals(t.CompanyCode, StringComparison.InvariantCultureIgnoreCase)).SingleOrDefault
+
+                If item Is Nothing Then Return "An invalid company was supplied for application service user " & t.UserName & "."
 
                 If item.NewClientType = 1 Then
                     Return "The users (" & t.UserName & ") company is currently adding Cloud Workspace services and cannot yet be added to the application service."
@@ -173,8 +177,11 @@ Public Class ApplicationService
             ' The web service and its auth token are both chosen by the application service code.
             Dim wsSecurityGroups = QuadaRixWS.CWManager(ApplicationServiceCode)
             Dim auth = QuadaRixWS.GetAuthToken(ApplicationServiceCode)
-            If wsSecurityGroups.isValidSecurityGroups(auth, Checks.ToArray) = False Then Return "An invalid security group was supplied for application service."
-            wsSecurityGroups.Close()
+            Try
+                If wsSecurityGroups.isValidSecurityGroups(auth, Checks.ToArray) = False Then Return "An invalid security group was supplied for application service."
+            Finally
+                wsSecurityGroups.Close()
+            End Try
         End If
 
         ' Reached only when every group passed the local checks and, if queued, the remote check.
