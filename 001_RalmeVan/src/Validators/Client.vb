@@ -127,11 +127,13 @@ Public Class Client
 
                         Dim wsAPI = QuadaRixWS.CWManager(companyCode)
 
-                        Dim client = wsAPI.GetClientInfo(QuadaRixWS.GetAuthToken(companyCode), companyCode)
+                        Try
+                            Dim client = wsAPI.GetClientInfo(QuadaRixWS.GetAuthToken(companyCode), companyCode)
 
-                        wsAPI.Close()
-
-                        importStatus = client.Imported
+                            importStatus = client.Imported
+                        Finally
+                            wsAPI.Close()
+                        End Try
 
                     Catch ex As Exception
                         importStatus = False
