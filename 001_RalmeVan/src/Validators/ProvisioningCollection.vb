@@ -55,15 +55,15 @@ Namespace Validators
                     ' Role rules: more than one TSData is rejected. Exactly one TSData needs
                     ' nothing else. With none, at least one Data and one TS server are required,
                     ' e.g. roles {TS, Data} pass and {TS, TS} fail.
-                    If Servers.FindAll(Function(f) f.Role.Equals("TSData", StringComparison.CurrentCultureIgnoreCase)).Count > 1 Then
+                    If Servers.FindAll(Function(f) String.Equals(f.Role, "TSData", StringComparison.CurrentCultureIgnoreCase)).Count > 1 Then
                         Return "Only one server role of TSData may be configured for the Workspace Template."
-                    ElseIf Servers.FindAll(Function(f) f.Role.Equals("TSData", StringComparison.CurrentCultureIgnoreCase)).Count = 0 Then
+                    ElseIf Servers.FindAll(Function(f) String.Equals(f.Role, "TSData", StringComparison.CurrentCultureIgnoreCase)).Count = 0 Then
 
                         'A tsdata server need not be present.  If not present then a data server must be present.
-                        If Servers.FindAll(Function(f) f.Role.Equals("Data", StringComparison.CurrentCultureIgnoreCase)).Count = 0 Then
+                        If Servers.FindAll(Function(f) String.Equals(f.Role, "Data", StringComparison.CurrentCultureIgnoreCase)).Count = 0 Then
                             Return "The template does not contain a TSData server. If no TSData server is present then at least one Data server must be added."
                         End If
-                        If Servers.FindAll(Function(f) f.Role.Equals("TS", StringComparison.CurrentCultureIgnoreCase)).Count = 0 Then
+                        If Servers.FindAll(Function(f) String.Equals(f.Role, "TS", StringComparison.CurrentCultureIgnoreCase)).Count = 0 Then
                             Return "The template does not contain a TSData server. If no TSData server is present then at least one TS server must be added."
                         End If
                     End If
