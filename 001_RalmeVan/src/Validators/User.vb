@@ -35,8 +35,8 @@ Public Class User
     Public Shared Function isValidPartnerAPIUser(ByVal partnerId as int32, ByVal username as string) As Boolean
 
         Using db = new RalmeVan.Data.RalmeVanDbContext
-            Dim IdentityDB = New IdentityDbContext
-            Dim manager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdentityDB))
+            Using IdentityDB = New IdentityDbContext
+            Using manager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdentityDB))
 
             ' The username is resolved through ASP.NET Identity, and that Id must be linked in
             ' APIUsers to the partner or to a partner it is master of.
@@ -53,6 +53,9 @@ Public Class User
             Else
                 Return False
             End If
+
+            End Using
+            End Using
 
         End Using
 
@@ -111,8 +114,8 @@ Public Class User
 
                 ' Each user matches itself once, so a count above 1 means another entry in the
                 ' same batch clashes.
-                If Users.FindAll(Function(x) x.FirstName.Equals(User.FirstName, StringComparison.InvariantCultureIgnoreCase) And x.LastName.Equals(User.LastName, StringComparison.InvariantCultureIgnoreCase)).Count > 1 Then Return "Duplicate First/Last names found in users."
-                If Users.FindAll(Function(x) x.UserName.Equals(User.UserName, StringComparison.InvariantCultureIgnoreCase)).Count > 1 Then Return "Duplicate username found in users."
+                If Users.FindAll(Function(x) String.Equals(x.FirstName, User.FirstName, StringComparison.InvariantCultureIgnoreCase) And String.Equals(x.LastName, User.LastName, StringComparison.InvariantCultureIgnoreCase)).Count > 1 Then Return "Duplicate First/Last names found in users."
+                If Users.FindAll(Function(x) String.Equals(x.UserName, User.UserName, StringComparison.InvariantCultureIgnoreCase)).Count > 1 Then Return "Duplicate username found in users."
 
                 ' These compare against users already stored for the company, not against the rest
                 ' of the batch.
@@ -192,10 +195,10 @@ Public Class User
 
                 ' A count above 1 means another entry in the batch shares the name, since each
                 ' user matches itself.
-                If Users.FindAll(Function(x) x.FirstName.Equals(User.FirstName, StringComparison.InvariantCultureIgnoreCase) And x.LastName.Equals(User.LastName, StringComparison.InvariantCultureIgnoreCase)).Count > 1 Then Return "Duplicate First/Last names found in users."
+                If Users.FindAll(Function(x) String.Equals(x.FirstName, User.FirstName, StringComparison.InvariantCultureIgnoreCase) And String.Equals(x.LastName, User.LastName, StringComparison.InvariantCultureIgnoreCase)).Count > 1 Then Return "Duplicate First/Last names found in users."
                 If Utilities.UsernameExist(User.UserName.Trim, CompanyCode) Then Return "User already exist."
                 If Utilities.UserFirstLastNameExist(User.FirstName.Trim, User.LastName.Trim, CompanyCode) Then Return "Duplicate First/Last names found in users."
-                If Users.FindAll(Function(x) x.UserName.Equals(User.UserName, StringComparison.InvariantCultureIgnoreCase)).Count > 1 Then Return "Duplicate UserName found in users."
+                If Users.FindAll(Function(x) String.Equals(x.UserName, User.UserName, StringComparison.InvariantCultureIgnoreCase)).Count > 1 Then Return "Duplicate UserName found in users."
                 If Not Regex.IsMatch(User.UserName, "^[ a-zA-Z0-9''-'\._s-]{1,40}$") Then Return "An invalid character was detected in the Username: " & User.UserName
                 If User.UserName.Contains(" ") Then Return "User Name cannot contain spaces."
                 If User.UserName.Length > 256 Then Return "User Name length cannot exceed 256 characters."
