@@ -153,8 +153,8 @@ Namespace authServices
         Public Function isDistributorRole(tokenId As String) As Boolean
             Dim userId As String = GetUserID(tokenId)
 
-            Dim dbContext As New IdentityDbContext()
-            Dim userManager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(dbContext))
+            Using dbContext As New IdentityDbContext()
+            Using userManager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(dbContext))
             Dim user = userManager.FindById(userId)
             ' True only when the user exists and holds the "Distributor" role.
             If Not user Is Nothing Then
@@ -164,6 +164,8 @@ Namespace authServices
             Else
                 Return False
             End If
+            End Using
+            End Using
             Return False
         End Function
 
