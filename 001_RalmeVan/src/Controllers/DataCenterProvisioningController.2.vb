@@ -180,6 +180,7 @@ Namespace Controllers
             Dim PartnerId = tokenServices.GetPartnerId(accessToken)
             ' These required fields are checked before any database work, so a rejected request
             ' writes nothing.
+            If DataCenter Is Nothing Then Return Request.CreateResponse(HttpStatusCode.BadRequest, New Web.Http.HttpError("Request body is required."))
             If String.IsNullOrWhiteSpace(DataCenter.CreatedBy) Then Return Request.CreateResponse(HttpStatusCode.BadRequest, New Web.Http.HttpError("CreatedBy is required."))
             If String.IsNullOrWhiteSpace(DataCenter.Name) Then Return Request.CreateResponse(HttpStatusCode.BadRequest, New Web.Http.HttpError("Name is required."))
             Dim encryptionHelper = New encryptionHelper
@@ -220,17 +221,18 @@ Namespace Controllers
                 NewDC.FTPExternalDNSAddress = DataCenter.FTPExternalDNSAddress
                 'domain
                 If DataCenter.Domain IsNot Nothing Then
-                    ' A missing AzureActiveDirectory value counts as False. When it is True,
-                    ' Domain.AzureActiveDirectoryServices must be present, because its fields are
-                    ' read without a null check.
+                    ' A missing AzureActiveDirectory value counts as False. When it is True, the
+                    ' Domain.AzureActiveDirectoryServices fields are taken when they are present.
                     If DataCenter.Domain.AzureActiveDirectory.GetValueOrDefault(False) = False Then
                         NewDC.DomainAzureActiveDirectory = False
                     Else
                         NewDC.DomainAzureActiveDirectory = DataCenter.Domain.AzureActiveDirectory
+                        If DataCenter.Domain.AzureActiveDirectoryServices IsNot Nothing Then
                         NewDC.AzureInfrastructureDSApplicationClientId = DataCenter.Domain.AzureActiveDirectoryServices.DirectoryServiceApplicationClientId
                         NewDC.AzureInfrastructureDSApplicationKey = encryptionHelper.EncryptData(DataCenter.Domain.AzureActiveDirectoryServices.DirectoryServiceApplicationKey)
                         NewDC.AzureInfrastructureDSApplicationName = DataCenter.Domain.AzureActiveDirectoryServices.DirectoryServiceApplicationName
                         NewDC.AzureInfrastructureTenantId = DataCenter.Domain.AzureActiveDirectoryServices.TenantId
+                        End If
                     End If
                     NewDC.DomainFQDN = DataCenter.Domain.DomainFQDN
                     NewDC.DomainServerConnectionDNSAddress = DataCenter.Domain.ServerConnectionDNSAddress

@@ -27,6 +27,7 @@ Namespace Controllers
 
             ' These checks run before any database work, so a rejected request creates no code or
             ' row.
+            If DataCenter Is Nothing Then Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("Request body is required."))
             If String.IsNullOrWhiteSpace(DataCenter.CreatedBy) Then Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("CreatedBy is required."))
             If String.IsNullOrWhiteSpace(DataCenter.Name) Then Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("Name is required."))
 
