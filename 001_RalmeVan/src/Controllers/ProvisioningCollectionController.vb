@@ -183,7 +183,7 @@ Public Class ProvisioningCollectionController
 
         ' The check runs before any database or remote call is made.
         If String.IsNullOrWhiteSpace(RequestedBy) Then
-            Throw New HttpResponseException(Request.CreateErrorResponse(Net.HttpStatusCode.NotFound, "RequestedBy is required."))
+            Throw New HttpResponseException(Request.CreateErrorResponse(Net.HttpStatusCode.BadRequest, "RequestedBy is required."))
         End If
 
         Using ctx As New Data.RalmeVanDbContext

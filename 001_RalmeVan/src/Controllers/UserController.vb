@@ -307,7 +307,7 @@ Namespace Controllers
             End If
 
             If String.IsNullOrWhiteSpace(Username) Then
-                Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "Username is required."))
+                Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Username is required."))
             End If
 
             If UsernameExist(Username, CompanyCode) = False Then
@@ -703,7 +703,7 @@ Namespace Controllers
             End If
 
             If String.IsNullOrWhiteSpace(Username) Then
-                Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "Username is required."))
+                Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Username is required."))
             End If
 
             Dim cwUsers As QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCode)
@@ -746,7 +746,7 @@ Namespace Controllers
             End If
 
             If String.IsNullOrWhiteSpace(RequestedBy) Then
-                Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "RequestedBy is required."))
+                Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "RequestedBy is required."))
             End If
 
             Dim cwUsers As QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCode)
