@@ -76,14 +76,6 @@ Namespace Controllers
             '2. Get information /create WVD workspace
             Dim workspaces = Await wvd.getWorkspaces(mgmtAccessToken, CompanyCode, site, workspaceName)
 
-            ' An existing workspace with this name is reused as is. Only a Nothing result creates
-            ' one.
-            If workspaces Is Nothing Then
-                'create workspace
-                Dim newWorkspace As New newWorkspace
-                Await wvd.postWorkspace(mgmtAccessToken, site, CompanyCode, workspaceName, newWorkspace)
-            End If
-
             '3. Get information /create WVD hostpool
             Dim hostPoolNameV2 As String = v1Hostpool.HostPoolName & "-v2"
 
@@ -92,6 +84,14 @@ Namespace Controllers
             ' twice.
             If hp IsNot Nothing Then
                 Throw New HttpResponseException(Me.Request.CreateErrorResponse(HttpStatusCode.Conflict, "The requested host pool has already been migrated."))
+            End If
+
+            ' An existing workspace with this name is reused as is. Only a Nothing result creates
+            ' one.
+            If workspaces Is Nothing Then
+                'create workspace
+                Dim newWorkspace As New newWorkspace
+                Await wvd.postWorkspace(mgmtAccessToken, site, CompanyCode, workspaceName, newWorkspace)
             End If
 
             'create host pool
