@@ -167,7 +167,7 @@ Partial Public Class WVDv2Controller
         Dim mySessionHostList As List(Of sessionHost) = Await wvdHelper.getSessionHosts(accessToken, companyCode, site, hostPoolName, "")
         ' Each name is checked and then patched in turn, so an unknown name returns 404 only after
         ' earlier names in the list have already been patched. Blank entries are skipped.
-        For Each s As String In sessionHosts
+        For Each s As String In If(sessionHosts, New List(Of String))
             If Not String.IsNullOrWhiteSpace(s) Then
                 'If valid, s contains hostPool name too
                 If mySessionHostList.Find(Function(f) f.name.Equals(s, StringComparison.InvariantCultureIgnoreCase)) Is Nothing Then
