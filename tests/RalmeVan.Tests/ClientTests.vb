@@ -124,6 +124,13 @@ Public Class ClientTests
                      apps.Single()("Users").Select(Function(u) u.ToString()).OrderBy(Function(u) u))
         Assert.Equal("Editors", apps.Single()("Groups").Single().ToString())
         Assert.Equal(8, GetJson(token, "Client/ProvisioningStatus/" & code).Count())
+
+        Using db = Database.Context()
+            db.dradario_ResellerClients.Single(Function(t) t.ClientCode = code).Deleted = 1
+            db.SaveChanges()
+        End Using
+        Assert.DoesNotContain(GetJson(token, "Client/CloudWorkspace/Detail?ShowDeleted=false"), Function(c) c("CompanyCode").ToString() = code)
+        Assert.Contains(GetJson(token, "Client/CloudWorkspace/Detail?ShowDeleted=true"), Function(c) c("CompanyCode").ToString() = code)
     End Sub
 
     <Fact>
@@ -131,6 +138,7 @@ Public Class ClientTests
         Dim token = SignIn.Token()
         Dim body = NewClient("Put Client")
         body("Address2") = "Suite 1"
+        body("Groups") = {New With {.Name = "Staff"}}
         Dim code = JToken.Parse(Api.Text(Post(token, "Client", body))).ToString()
         body.Remove("CreatedBy") : body.Remove("DataCenter")
         body("UpdatedBy") = "tests"
@@ -148,6 +156,7 @@ Public Class ClientTests
             Assert.Equal("2 Road", client.Address1)
             Assert.Equal(1, client.ForcePasswordComplexity)
             Assert.Equal(103, db.CompanyCodes.Single(Function(t) t.CompanyCode1 = code).State)
+            Assert.True(db.PendingClientGroups.Any(Function(g) g.Name = code & " Staff"))
             Dim history = db.ActivityHistories.Single(Function(h) h.ClientID = client.ID AndAlso h.PreviousAddress2 IsNot Nothing)
             Assert.Equal({"1 Road", "Suite 1"}, {history.PreviousAddress1, history.PreviousAddress2})
         End Using

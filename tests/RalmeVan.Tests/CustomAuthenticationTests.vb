@@ -115,6 +115,11 @@ Public Class CustomAuthenticationTests
     Public Sub UsersAreCreatedListedShownUpdatedAndDeleted()
         Dim adm = Admin()
         Dim name = NewUser(adm, ",""roles"":{""Admin"":[""RemoteTechnicianWriteAccess""]}")
+        Using db = Database.Context()
+            Dim id = db.AspNetUsers.Single(Function(u) u.UserName = name).Id
+            Dim roleIds = db.CustomAuthenticationUserRoles.Where(Function(r) r.UserId = id).Select(Function(r) r.CustomAuthenticationRoleId).ToList()
+            Assert.Equal(roleIds.Distinct().Count(), roleIds.Count)
+        End Using
         Assert.Equal(HttpStatusCode.Conflict, Api.Send("POST", Route, "{""Username"":""" & name & """,""Firstname"":""A"",""Lastname"":""B"",""Password"":""Secret-Pass-1""}", adm).StatusCode)
         Assert.Equal(HttpStatusCode.BadRequest, Api.Send("POST", Route, "{""Username"":""x" & name & """,""Firstname"":""A"",""Lastname"":""B"",""Password"":""short""}", adm).StatusCode)
         Assert.Contains(JArray.Parse(Api.Text(Api.Send("GET", Route, headers:=adm))), Function(u) u("Username").ToString() = name)

@@ -24,11 +24,20 @@ Public Class DataCenterProvisioningTests
         Dim gcp = JToken.Parse(Api.Text(Dc("GCP", "POST", "{""CreatedBy"":""tests"",""Name"":""GCP DC"",""Accounts"":{""LocalVMAdminUsername"":""gcpadmin"",""LocalVMAdminPassword"":""P@ss12345678"",""SQLSAPassword"":""P@ss12345678""}}"))).ToString()
         For Each kind In {"Azure", "AWS", "GCP"}
             Assert.Equal(HttpStatusCode.BadRequest, Dc(kind, "POST", "{""Name"":""No creator""}").StatusCode)
+            Assert.Equal(HttpStatusCode.BadRequest, Dc(kind, "POST", "null").StatusCode)
         Next
 
         Assert.Equal("Pending", CStr(JObject.Parse(Api.Text(Dc("Azure/" & azure)))("Status")))
         Assert.Equal("AWS DC", CStr(JObject.Parse(Api.Text(Dc("AWS/" & aws)))("Name")))
-        Assert.Equal("gcpadmin", CStr(JObject.Parse(Api.Text(Dc("GCP/" & gcp)))("Accounts")("LocalVMAdminUsername")))
+        Using db = Database.Context()
+            Dim row = db.DataCenterProvisionings.Single(Function(d) d.DataCenterCode = gcp)
+            row.AccountSQLSAPasswordValidationMessage = "sql message"
+            row.AccountLocalVMAccountValidationMessage = "vm message"
+            db.SaveChanges()
+        End Using
+        Dim gcpAccounts = JObject.Parse(Api.Text(Dc("GCP/" & gcp)))("Accounts")
+        Assert.Equal("gcpadmin", CStr(gcpAccounts("LocalVMAdminUsername")))
+        Assert.Equal("sql message", CStr(gcpAccounts("SQLSAPasswordValidationMessage")))
         Assert.Contains(JArray.Parse(Api.Text(Dc("Azure"))), Function(d) CStr(d("DataCenterCode")) = azure)
         Assert.Contains(JArray.Parse(Api.Text(Dc("AWS"))), Function(d) CStr(d("DataCenterCode")) = aws)
         Assert.Contains(JArray.Parse(Api.Text(Dc("GCP"))), Function(d) CStr(d("DataCenterCode")) = gcp)

@@ -14,6 +14,7 @@ Public Class MetaDataDictionaryTests
         Dim item = "{""Context"":""" & context & """,""Key"":""k"",""AttributeName"":""color"",""AttributeValue"":""blue""}"
         Assert.Equal("201", Api.Text(Send("POST", "MetaDataDictionary", item)))
         Assert.Equal("409", Api.Text(Send("POST", "MetaDataDictionary", item)))
+        Assert.Equal(HttpStatusCode.Conflict, Send("POST", "MetaDataDictionary", item.Replace("blue", "green")).StatusCode)
         Assert.Equal(HttpStatusCode.BadRequest, Send("POST", "MetaDataDictionary", "{""Context"":""" & context & """,""Key"":""k"",""AttributeName"":""color""}").StatusCode)
         Assert.Equal("blue", JObject.Parse(Api.Text(Send("GET", "MetaDataDictionary/" & context & "/k")))("AttributeValue").ToString())
         Assert.Equal(HttpStatusCode.OK, Send("PUT", "MetaDataDictionary/" & context & "/k/color", "{""AttributeValue"":""red""}").StatusCode)

@@ -64,6 +64,7 @@ Public Class PartnerTests
         Dim user = "sub-" & Guid.NewGuid().ToString("N") & "@example.com"
         Dim response = Api.Send("POST", "Partner/SubPartner", Body("CWMSUsername", user, "CWMSPassword", Password), SignIn.WithToken(token))
         Assert.Equal(HttpStatusCode.Created, response.StatusCode)
+        Assert.Equal(HttpStatusCode.BadRequest, Api.Send("POST", "Partner/SubPartner", Body("CWMSUsername", "not-an-email", "CWMSPassword", Password), SignIn.WithToken(token)).StatusCode)
         Dim code = JToken.Parse(Api.Text(response)).ToString()
         Using db = Database.Context()
             Assert.True(db.AspNetUsers.Any(Function(t) t.UserName = user))

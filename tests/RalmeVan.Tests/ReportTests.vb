@@ -62,10 +62,18 @@ Public Class ReportTests
         Assert.True(CBool(admin("ActiveDirectoryUser")))
         Assert.Equal("Report", CStr(admin("Firstname")))
         Assert.Equal({"View Reports"}, admin("roles")("Reports").Select(Function(r) CStr(r)).ToArray())
+        Assert.DoesNotContain(GetJson("Report/AdminAccessRoles/rvs"), Function(u) CStr(u("Username")) = name)
     End Sub
 
     <Fact>
     Public Sub MasterClientListsSubPartnerClientsThroughTheSqlServerStandIn()
+        ' An older count than the seeded one of 1 March: the latest count is reported.
+        Using db = Database.Context()
+            If Not db.EntityCounts.Any(Function(t) t.ClientId = 1100 AndAlso t.ActiveUsers = 7) Then
+                db.EntityCounts.Add(New Data.EntityCount With {.ClientId = 1100, .ActiveUsers = 7, .ReportDate = New Date(2024, 2, 1)})
+                db.SaveChanges()
+            End If
+        End Using
         Dim clients = GetJson("Report/MasterClient?CompanyCode=rvsc")
         Dim rvsc = clients.Single()
         Assert.Equal("RVSC", CStr(rvsc("CompanyCode")))

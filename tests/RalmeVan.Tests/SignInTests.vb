@@ -70,6 +70,12 @@ Public Class SignInTests
         Dim readOnlyToken = SignIn.Token(name, second("Password").ToString(), second("APIKey").ToString())
         Assert.Equal(HttpStatusCode.OK, Api.Send("GET", "APIUser", headers:=SignIn.WithToken(readOnlyToken)).StatusCode)
         Assert.Equal(HttpStatusCode.Forbidden, Api.Send("PUT", "APIUser/" & name & "?UpdatedBy=tests", "", SignIn.WithToken(readOnlyToken)).StatusCode)
+
+        ' Without a role the user gets no token, also with a blank PartnerCode header.
+        Using db = Database.Context()
+            db.Database.ExecuteSqlCommand("DELETE r FROM AspNetUserRoles r JOIN AspNetUsers u ON u.Id = r.UserId WHERE u.UserName = @p0", name)
+        End Using
+        Assert.Equal(HttpStatusCode.Unauthorized, SignIn.Authenticate(name, second("Password").ToString(), second("APIKey").ToString(), partnerCode:="").StatusCode)
     End Sub
 
     <Fact>
