@@ -81,8 +81,8 @@ Namespace Controllers
             End If
 
             ' With privileged access client authorization on, the request is refused once the data
-            ' center already has more than one active company code.
-            If DataCenter.GetDataCenter(Client.DataCenter).PAMClientAuthorization AndAlso DataCenter.GetDataCenterActiveCompanyCodes(Client.DataCenter).Count > 1 Then
+            ' center already has an active company code.
+            If DataCenter.GetDataCenter(Client.DataCenter).PAMClientAuthorization AndAlso DataCenter.GetDataCenterActiveCompanyCodes(Client.DataCenter).Count > 0 Then
                 Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("Privledged access management client authorization is enabled for this deployment, only one workspace can exist."))
             End If
 
@@ -190,8 +190,14 @@ Namespace Controllers
                 Dim cw As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager2(Client.DataCenter.Trim())
                 ' The company code comes from the data-center service for this data center, before
                 ' anything is saved locally.
-                Dim companyCode = cw.GetCompanyCode(QuadaRixWS.GetAuthToken2(Client.DataCenter.Trim()))
-                cw.Close()
+                Dim companyCode As String
+                Try
+                    companyCode = cw.GetCompanyCode(QuadaRixWS.GetAuthToken2(Client.DataCenter.Trim()))
+                    cw.Close()
+                Catch
+                    cw.Abort()
+                    Throw
+                End Try
 
                 If String.IsNullOrWhiteSpace(companyCode) Then Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("Unable to obtain company code for client."))
 
