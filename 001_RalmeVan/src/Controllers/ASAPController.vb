@@ -281,8 +281,14 @@ Namespace Controllers
 
                 Dim quadaRix = QuadaRixWS.CWManager2(l.Single.DataCenter)
                 Dim AuthToken = QuadaRixWS.GetAuthToken2(l.Single.DataCenter)
-                Dim lEventDetails = quadaRix.GetASAPActivityEventDetails(AuthToken, ASAPActivityEventId)
-                quadaRix.Close()
+                Dim lEventDetails As ASAPActivityEventDetail()
+                Try
+                    lEventDetails = quadaRix.GetASAPActivityEventDetails(AuthToken, ASAPActivityEventId)
+                    quadaRix.Close()
+                Catch
+                    quadaRix.Abort()
+                    Throw
+                End Try
 
                 Return lEventDetails.ToList
 

@@ -264,8 +264,13 @@ Namespace Controllers
                     ' updated.
                     If mfaClients.Count > 0 Then
                         Dim cwClient As QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCode)
-                        cwClient.UpdateUserMFA(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode, mfaClients.ToArray(), cpr.tCompCode.ClientType, cpr.t.RemoteAppAccessEnabled, False)
-                        cwClient.Close()
+                        Try
+                            cwClient.UpdateUserMFA(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode, mfaClients.ToArray(), cpr.tCompCode.ClientType, cpr.t.RemoteAppAccessEnabled, False)
+                            cwClient.Close()
+                        Catch
+                            cwClient?.Abort()
+                            Throw
+                        End Try
                     End If
 
                     cpr.t.MFAEnabled = Client.MFAEnabled

@@ -344,6 +344,7 @@ Namespace Controllers
                         oClient.ClientCode = oClient.ClientCode.ToLower
                     Catch ex As Exception
                         GlobalExceptionLogger.LogManual(ex)
+                        manager.Abort()
                         Return Request.CreateResponse(System.Net.HttpStatusCode.BadRequest, New HttpError("Unable to obtain new company code."))
                     End Try
                 Else
@@ -351,6 +352,7 @@ Namespace Controllers
                     ' applies no ordering.
                     oClient.ClientCode = lstCompanies.First.CompanyCode1.ToLower
                 End If
+                manager.Close()
 
                 ' This also catches a remote call that succeeds but returns an empty or blank
                 ' code.

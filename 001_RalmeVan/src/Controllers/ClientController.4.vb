@@ -181,7 +181,13 @@ Namespace Controllers
 
             Dim cwms = QuadaRixWS.CWManager(CompanyCode)
 
-            Dim commandResult = cwms.ConfigureAccountLockoutNotificationss(QuadaRixWS.GetAuthToken(CompanyCode), AccountLockoutNotificationSettings.Enabled, newRecipientList, CompanyCode, RequestedBy)
+            Dim commandResult As QuadaRix.GeneralCommandReturnValues
+            Try
+                commandResult = cwms.ConfigureAccountLockoutNotificationss(QuadaRixWS.GetAuthToken(CompanyCode), AccountLockoutNotificationSettings.Enabled, newRecipientList, CompanyCode, RequestedBy)
+            Catch
+                cwms?.Abort()
+                Throw
+            End Try
 
             cwms.Close()
 

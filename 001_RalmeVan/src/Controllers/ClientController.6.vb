@@ -196,8 +196,7 @@ Namespace Controllers
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested company code is not valid."))
             Try
                 Dim client = QuadaRixWS.CWManager(CompanyCode)
-                Dim clientInfo = client.GetClientInfo(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode)
-                client.Close()
+                Dim clientInfo = InvokeAndCloseClient(Function() client.GetClientInfo(QuadaRixWS.GetAuthToken(CompanyCode), CompanyCode), Sub() client.Close())
                 Return clientInfo.DeleteDelayMinutes
             Catch ex As Exception
                 Return -1

@@ -91,6 +91,8 @@ Namespace Controllers
 
                 Dim _dbcontext As New IdentityDbContext
                 Dim _manager As UserManager(Of Microsoft.AspNet.Identity.EntityFramework.IdentityUser) = New UserManager(Of Microsoft.AspNet.Identity.EntityFramework.IdentityUser)(New Microsoft.AspNet.Identity.EntityFramework.UserStore(Of Microsoft.AspNet.Identity.EntityFramework.IdentityUser)(_dbcontext))
+                Request.RegisterForDispose(_dbcontext)
+                Request.RegisterForDispose(_manager)
                 Dim UseIdentityUser As Microsoft.AspNet.Identity.EntityFramework.IdentityUser = _manager.FindById(CustomAuthenticationUser.UserId)
 
                 GetUserPartnerId = PartnerId

@@ -51,6 +51,8 @@ Partial Public Class CustomAuthenticationUserController
 
         Dim context = New IdentityDbContext()
         Dim manager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(context))
+        Request.RegisterForDispose(context)
+        Request.RegisterForDispose(manager)
         manager.UserValidator = New UserValidator(Of IdentityUser)(manager) With {
                                 .AllowOnlyAlphanumericUserNames = False,
                                 .RequireUniqueEmail = True}

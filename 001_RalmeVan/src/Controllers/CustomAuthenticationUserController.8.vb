@@ -77,8 +77,7 @@ Partial Public Class CustomAuthenticationUserController
         If String.IsNullOrWhiteSpace(ResetInfo.NewPassword) Then
             Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "NewPassword is required."))
         End If
-        Dim IdContext As New IdentityDbContext
-        Dim IdManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdContext))
+        Using IdContext As New IdentityDbContext, IdManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdContext))
         With IdManager
             .UserValidator = New UserValidator(Of IdentityUser)(IdManager) With {
                 .AllowOnlyAlphanumericUserNames = False,
@@ -106,6 +105,7 @@ Partial Public Class CustomAuthenticationUserController
         Else
             Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "Invalid UserId."))
         End If
+        End Using
     End Function
 
 #End Region
@@ -150,14 +150,16 @@ Partial Public Class CustomAuthenticationUserController
                         Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "There is no email address configured for this user account."))
                     End If
                     Try
-                        Dim Message As New System.Net.Mail.MailMessage
+                        Using Message As New System.Net.Mail.MailMessage
                         Message.From = New System.Net.Mail.MailAddress(Utilities.Email.GetEmailFromAddress(UserID))
                         Message.To.Add(New System.Net.Mail.MailAddress(UserEmail.Trim.Replace(">", "").Replace(";", "").Replace(":", "")))
                         Message.Subject = "VDS Reset Password Code"
                         Message.Body = Code & " is your VDS password reset code."
                         Message.IsBodyHtml = True
-                        Dim SMTPClient As New System.Net.Mail.SmtpClient
+                        Using SMTPClient As New System.Net.Mail.SmtpClient
                         SMTPClient.Send(Message)
+                        End Using
+                        End Using
                     Catch ex As Exception
                         Dim NewException As New Exception("There was an error sending the password reset code to " & UserEmail.Trim)
                         GlobalExceptionLogger.LogManual(NewException)

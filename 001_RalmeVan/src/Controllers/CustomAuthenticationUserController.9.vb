@@ -26,7 +26,7 @@ Namespace Controllers
             If ResetInfo Is Nothing OrElse String.IsNullOrWhiteSpace(ResetInfo.UserName) OrElse String.IsNullOrWhiteSpace(ResetInfo.Code) OrElse String.IsNullOrWhiteSpace(ResetInfo.NewPassword) Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(Net.HttpStatusCode.BadRequest, "UserName, Code and NewPassword are required."))
             End If
-            Dim IdManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(New IdentityDbContext))
+            Using IdContext As New IdentityDbContext, IdManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(IdContext))
             IdManager.UserValidator = New UserValidator(Of IdentityUser)(IdManager) With {.AllowOnlyAlphanumericUserNames = False, .RequireUniqueEmail = True}
             IdManager.UserTokenProvider = New Microsoft.AspNet.Identity.Owin.DataProtectorTokenProvider(Of IdentityUser)(New MachineKeyProtectionProvider().Create("EmailConfirmation"))
             Dim IdUser = IdManager.FindByName(ResetInfo.UserName)
@@ -45,6 +45,7 @@ Namespace Controllers
                 db.SaveChanges()
             End Using
             Return Request.CreateResponse(Net.HttpStatusCode.OK, "")
+            End Using
         End Function
 
     End Class

@@ -34,10 +34,17 @@ Public Class FirewallController
         ' A blank management token ends the call with an empty list before any remote call is
         ' opened.
         If String.IsNullOrWhiteSpace(pToken) Then
+            cw?.Close()
             Return New List(Of Firewall.Rule)
         End If
-        Dim fwrules As QuadaRix.ClientFirewallRuleReturnValues = cw.ListClientFirewallRules(pToken, CompanyCodeOrApplicationServiceCode)
-        cw.Close()
+        Dim fwrules As QuadaRix.ClientFirewallRuleReturnValues
+        Try
+            fwrules = cw.ListClientFirewallRules(pToken, CompanyCodeOrApplicationServiceCode)
+            cw.Close()
+        Catch
+            cw?.Abort()
+            Throw
+        End Try
 
         ' On failure the client gets a generic 500; the remote error detail is not passed on.
         If fwrules.CommandSuccessful Then

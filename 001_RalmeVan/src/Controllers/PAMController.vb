@@ -426,7 +426,7 @@ Namespace Controllers
                                 End If
                             Next
                             If ToList.Count > 0 Then
-                                Dim m = New System.Net.Mail.MailMessage
+                                Using m = New System.Net.Mail.MailMessage
                                 m.From = New System.Net.Mail.MailAddress("info@activation.example", "BradeZa DCS")
                                 For Each t In ToList
                                     m.To.Add(t)
@@ -438,9 +438,11 @@ Namespace Controllers
                                 m.Body = m.Body & "Log on to BradeZa DCS for full details and to process the request."
 
                                 m.IsBodyHtml = True
-                                Dim SMTPClient = New System.Net.Mail.SmtpClient
+                                Using SMTPClient = New System.Net.Mail.SmtpClient
                                 SMTPClient.Send(m)
+                                End Using
                                 MessageHistory.Add(New MessageHistory(PartnerId, m.To.ToString, m.Subject, m.Body))
+                                End Using
                             End If
                         Catch ex As Exception
                             GlobalExceptionLogger.LogManual(ex)
@@ -459,7 +461,7 @@ Namespace Controllers
                 Select Case requestEventType
                     Case Helpers.PAM.RequestEventTypes.VerifiedEmail
                         Try
-                            Dim m = New System.Net.Mail.MailMessage
+                            Using m = New System.Net.Mail.MailMessage
                             Select Case PAMRequest.t.RequestTypeId
                                 Case Helpers.PAM.RequestTypes.CWMS
                                     m.From = New System.Net.Mail.MailAddress("info@activation.example", "Connectwise Management System")
@@ -494,8 +496,10 @@ Namespace Controllers
                                     m.Body = m.Body & "<br>"
                                     m.IsBodyHtml = True
                             End Select
-                            Dim SMTPClient = New System.Net.Mail.SmtpClient
+                            Using SMTPClient = New System.Net.Mail.SmtpClient
                             SMTPClient.Send(m)
+                            End Using
+                            End Using
                         Catch ex As Exception
                             GlobalExceptionLogger.LogManual(ex)
                         End Try
@@ -683,8 +687,8 @@ Namespace Controllers
                 Select Case PAMRequest.t.RequestTypeId
                     Case Helpers.PAM.RequestTypes.CWMS
                         username = PAMRequest.t.RequestorEmail.Split("@"c).First.ToLower & "@" & Utilities.GetPartnerCode(PAMRequest.t.PartnerId.Value).ToLower
-                        Dim cwmsdb As New IdentityDbContext
-                        Dim UserManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(cwmsdb))
+                        Using cwmsdb As New IdentityDbContext
+                        Using UserManager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(cwmsdb))
                         UserManager.UserValidator = New UserValidator(Of IdentityUser)(UserManager) With
                             {
                                 .AllowOnlyAlphanumericUserNames = False, 'Allow special characters
@@ -693,6 +697,8 @@ Namespace Controllers
                         If UserManager.FindByName(username) IsNot Nothing Then
                             username = PAMRequest.t.RequestorEmail.Split("@"c).First.ToLower & "1" & "@" & Utilities.GetPartnerCode(PAMRequest.t.PartnerId.Value).ToLower
                         End If
+                        End Using
+                        End Using
                         Dim cwmsPartner As New Helpers.Partner
                         If Not cwmsPartner.CreateCWMSAdmin(username, RequestActivationInfo.AccountPassword, False, PAMRequest.t.PartnerId.Value) Then
                             Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Unable to activate the request, error creating user account."))
@@ -705,14 +711,16 @@ Namespace Controllers
 
                         Select Case DirectoryType
                             Case "ActiveDirectory"
+                                Dim CWS As QuadaRix.QuadaRixSoapClient = Nothing
                                 Try
-                                    Dim CWS = QuadaRixWS.CWManager2(DC.DataCenterCode)
+                                    CWS = QuadaRixWS.CWManager2(DC.DataCenterCode)
                                     Dim b As Boolean = CWS.PostTechUser(QuadaRixWS.GetAuthToken2(DC.DataCenterCode), username, RequestActivationInfo.AccountPassword)
                                     CWS.Close()
                                     If Not b Then
                                         Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Unable to activate the request, error creating user account."))
                                     End If
                                 Catch ex As Exception
+                                    CWS?.Abort()
                                     GlobalExceptionLogger.LogManual(ex)
                                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Unable to activate the request, error creating user account."))
                                 End Try

@@ -99,8 +99,14 @@ Namespace Controllers
                 CWS.Close()
                 Return Nothing
             End If
-            Dim results As QuadaRix.UserActivityReportDataReturnValues = CWS.GetUserActivityReportData(QuadaRixWS.GetAuthToken(CompanyCode), StartDateUTC, EndDateUTC, CompanyCode, ServerAccessUsersOnly)
-            CWS.Close()
+            Dim results As QuadaRix.UserActivityReportDataReturnValues
+            Try
+                results = CWS.GetUserActivityReportData(QuadaRixWS.GetAuthToken(CompanyCode), StartDateUTC, EndDateUTC, CompanyCode, ServerAccessUsersOnly)
+                CWS.Close()
+            Catch
+                CWS?.Abort()
+                Throw
+            End Try
 
             If results.CommandSuccessful Then
                 Dim newResults As New List(Of UserActivity)

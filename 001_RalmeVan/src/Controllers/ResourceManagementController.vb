@@ -54,8 +54,14 @@ Namespace Controllers
 
             ' A new SOAP client is made per request and closed as soon as its calls return.
             Dim cwmanager As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCodeOrApplicationServiceCode)
-            Dim result = cwmanager.ConfigureResourceScheduling(QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode), CompanyCodeOrApplicationServiceCode, temp)
-            cwmanager.Close()
+            Dim result As Boolean
+            Try
+                result = cwmanager.ConfigureResourceScheduling(QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode), CompanyCodeOrApplicationServiceCode, temp)
+                cwmanager.Close()
+            Catch
+                cwmanager?.Abort()
+                Throw
+            End Try
 
             ' The service answers with a Boolean only. On success the request body is echoed back,
             ' not values read back from the service.
@@ -84,13 +90,22 @@ Namespace Controllers
             Dim cwmanager As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCodeOrApplicationServiceCode)
             Dim authtoken = QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode)
             ' The pool list is fetched only to confirm the named pool exists.
-            Dim resourcepools = cwmanager.GetResourcePools(authtoken, CompanyCodeOrApplicationServiceCode).ToList
+            Dim resourcepools As List(Of QuadaRix.ResourcePool)
+            Try
+                resourcepools = cwmanager.GetResourcePools(authtoken, CompanyCodeOrApplicationServiceCode).ToList
+            Catch
+                cwmanager?.Abort()
+                Throw
+            End Try
             ' Pool names match case-insensitively under the invariant culture. The name passed on
             ' is the one from the URI, not the matched pool's own spelling.
             Dim resourcepool As QuadaRix.ResourcePool = resourcepools.Find(Function(f) f.ResourcePoolName.Equals(ResourcePoolName, StringComparison.InvariantCultureIgnoreCase))
             ' A pool that does not exist returns 404 before any schedule change is sent to the
             ' service.
-            If resourcepool Is Nothing Then Return Request.CreateResponse(HttpStatusCode.NotFound, New HttpError("Resource pool not found."))
+            If resourcepool Is Nothing Then
+                cwmanager.Close()
+                Return Request.CreateResponse(HttpStatusCode.NotFound, New HttpError("Resource pool not found."))
+            End If
 
             ' Unlike the company-wide schedule, the pool schedule also carries UseDefaultConfig.
             Dim temp = New QuadaRix.Schedule
@@ -111,8 +126,14 @@ Namespace Controllers
             temp.WednesdayStartTime = Schedule.WednesdayStartTime.ToString
             temp.WednesdayStopTime = Schedule.WednesdayStopTime.ToString
 
-            Dim result = cwmanager.ConfigureResourcePoolScheduling(QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode), CompanyCodeOrApplicationServiceCode, ResourcePoolName, temp)
-            cwmanager.Close()
+            Dim result As Boolean
+            Try
+                result = cwmanager.ConfigureResourcePoolScheduling(QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode), CompanyCodeOrApplicationServiceCode, ResourcePoolName, temp)
+                cwmanager.Close()
+            Catch
+                cwmanager?.Abort()
+                Throw
+            End Try
 
             ' On success the request body is echoed back, not the stored schedule.
             If result Then

@@ -178,6 +178,8 @@ Namespace Controllers
 						Else
 							Dim appDb As New IdentityDbContext()
 							Dim userManager = New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(appDb))
+							Request.RegisterForDispose(appDb)
+							Request.RegisterForDispose(userManager)
 
 							Dim appUser = userManager.FindByName(Username)
 							Dim UserId As String = ""
@@ -232,7 +234,7 @@ Namespace Controllers
 										'--- sending forgotten password code...
 										Try
 											' The sender address is chosen from the user id.
-											Dim mail As MailMessage = New MailMessage(New MailAddress(Utilities.Email.GetEmailFromAddress(UserId)), New MailAddress(Email))
+											Using mail As MailMessage = New MailMessage(New MailAddress(Utilities.Email.GetEmailFromAddress(UserId)), New MailAddress(Email))
 											mail.Subject = "VDS Reset Password Code"
 											mail.Body = ForgottenPasswordCode & " is your VDS password reset code."
 											mail.IsBodyHtml = True
@@ -240,8 +242,10 @@ Namespace Controllers
 											' With no arguments, SmtpClient takes its host and
 											' credentials from the mail settings in the
 											' application's config file.
-											Dim smtp As New SmtpClient
+											Using smtp As New SmtpClient
 											smtp.Send(mail)
+											End Using
+											End Using
 										Catch ex As Exception
 											' Any send failure, including a malformed address,
 											' ends the request here, before older codes are

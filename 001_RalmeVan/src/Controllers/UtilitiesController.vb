@@ -145,8 +145,9 @@ Namespace Controllers
             ' A failed name lookup is swallowed, so it never stops the disable.
             Try
                 FirstInitialLastName = Await ImportSoapClient.GetADUserFirstNameInitialLastName(QuadaRixWS.GetAuthToken(jUser.CompanyName), Username)
+                ImportSoapClient.Close()
             Catch ex As Exception
-
+                ImportSoapClient?.Abort()
             End Try
 
             Dim tClient = DatabaseHelper.GetClient(jUser.CompanyName)

@@ -67,11 +67,16 @@ Namespace Controllers
 
                 ' The backend receives only the first label of the host name, e.g.
                 ' "host01.corp.local" becomes "host01"; the host pool and site names go with it.
+                Try
                 cwsvc.RequestVirtualMachineAction(cstoken,
                             companyCode,
                             sessionHostName.Split("."c)(0),
                             "", "", vmtype, "", "ImportWVDServer", "WVD Host Pool", False, 0, Nothing, hostPoolName, "", 0, False, siteName, False, 0)
                 cwsvc.Close()
+                Catch
+                    cwsvc?.Abort()
+                    Throw
+                End Try
 
 
             End If

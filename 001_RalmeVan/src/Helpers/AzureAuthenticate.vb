@@ -111,6 +111,7 @@ Public Class AzureAuthenticate
             ' Callers get a plain Exception holding only the message. The original type and stack
             ' trace are not kept, and a missing or duplicate default site from Single surfaces the
             ' same way.
+            webex.Response?.Close()
             Throw New Exception(webex.Message)
 
         Catch ex As Exception

@@ -22,6 +22,7 @@ Partial Public Class AzureRM
         Try
             Return Await SendAzureAsync(Of CWAzureRM.GraphUser)("GET", String.Format("{0}{1}/users/{2}", graphMicrosoftAPIBeta, GetTenantId(graphAccessToken), Uri.EscapeDataString(userPrincipalName)), graphAccessToken)
         Catch ex As WebException When TypeOf ex.Response Is HttpWebResponse AndAlso CType(ex.Response, HttpWebResponse).StatusCode = HttpStatusCode.NotFound
+            ex.Response.Close()
             Return Nothing
         End Try
     End Function

@@ -200,7 +200,13 @@ Public Class Server
             Return serverList
         End If
 
-        Dim retVal As RalmeVan.QuadaRix.ClientServerBasic() = QuadaRixClient.GetClientServersBasic(sToken, CompanyCode)
+        Dim retVal As RalmeVan.QuadaRix.ClientServerBasic()
+        Try
+            retVal = QuadaRixClient.GetClientServersBasic(sToken, CompanyCode)
+        Catch
+            QuadaRixClient?.Abort()
+            Throw
+        End Try
         QuadaRixClient.Close()
 
         For Each basicServer In retVal
@@ -297,7 +303,13 @@ Public Class Server
             Return serverList
         End If
 
-        Dim retVal = QuadaRixClient.GetPlatformServers(sToken)
+        Dim retVal As RalmeVan.QuadaRix.PlatformServer()
+        Try
+            retVal = QuadaRixClient.GetPlatformServers(sToken)
+        Catch
+            QuadaRixClient.Abort()
+            Throw
+        End Try
         QuadaRixClient.Close()
 
         For Each platformServer In retVal

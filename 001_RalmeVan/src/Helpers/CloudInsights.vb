@@ -322,7 +322,10 @@ Namespace Helpers
         Dim result As HttpWebResponse = DirectCast(ex.Response, HttpWebResponse)
         ' The server's error body becomes ErrorMessage, so callers see the service's own error
         ' text.
-        Dim strBadResponse As String = New StreamReader(ex.Response.GetResponseStream()).ReadToEnd()
+        Dim strBadResponse As String
+        Using errorReader As New StreamReader(ex.Response.GetResponseStream())
+            strBadResponse = errorReader.ReadToEnd()
+        End Using
         result.Close()
         newTenantResult.Success = False
         newTenantResult.ErrorMessage = strBadResponse

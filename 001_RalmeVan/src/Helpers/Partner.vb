@@ -124,7 +124,7 @@ Public Class Partner
     ''' </summary>
     Public Function CreateCWMSAdmin(UserName As String, Password As String, PrimaryAdmin As Boolean, PartnerId As Integer) As Boolean
         Using identity As New IdentityDbContext
-            Dim manager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(identity))
+            Using manager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(identity))
             manager.UserValidator = New UserValidator(Of IdentityUser)(manager) With {.AllowOnlyAlphanumericUserNames = False, .RequireUniqueEmail = True}
             Dim user As New IdentityUser With {.UserName = UserName, .Email = UserName, .LockoutEnabled = True}
             If Not manager.Create(user, Password).Succeeded Then Return False
@@ -135,6 +135,7 @@ Public Class Partner
                 db.SaveChanges()
             End Using
             Return True
+            End Using
         End Using
     End Function
 

@@ -74,8 +74,10 @@ Partial Public Class WVD
                 response.Close()
                 GlobalExceptionLogger.LogManual(New Exception($"Tenant Name: {companyCode} already exist. Will alter tenant name and recreate."))
             Else
-                Dim _ErrorMessage As String = (New StreamReader(webEx.Response.GetResponseStream())).ReadToEnd()
+                Using errorReader As New StreamReader(webEx.Response.GetResponseStream())
+                Dim _ErrorMessage As String = errorReader.ReadToEnd()
                 GlobalExceptionLogger.LogManual(New Exception(_ErrorMessage))
+                End Using
                 response.Close()
                 Throw New Exception(webEx.Message)
             End If

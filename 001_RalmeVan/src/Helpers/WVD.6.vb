@@ -173,14 +173,16 @@ Partial Public Class WVD
 
             ' A failed count leaves SessionHostsCount at its default, and the pool is still
             ' returned.
+            Dim crManager As QuadaRix.QuadaRixSoapClient = Nothing
             Try
-                Dim crManager As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(companyCode)
+                crManager = QuadaRixWS.CWManager(companyCode)
                 Dim crAuth As String = QuadaRixWS.GetAuthToken(companyCode)
 
                 myRecord.SessionHostsCount = crManager.GetResourcePoolServerCount(crAuth, companyCode, myRecord.HostPoolName)
 
                 crManager.Close()
             Catch ex As Exception
+                crManager?.Abort()
             End Try
 
             Return myRecord
@@ -190,8 +192,10 @@ Partial Public Class WVD
 
             If httpResponse.StatusCode <> 404 Then
                 GlobalExceptionLogger.LogManual(WebEx)
-                Dim strErr = New StreamReader(WebEx.Response.GetResponseStream()).ReadToEnd()
+                Using errorReader As New StreamReader(WebEx.Response.GetResponseStream())
+                Dim strErr = errorReader.ReadToEnd()
                 GlobalExceptionLogger.LogManual(New Exception(strErr))
+                End Using
             End If
             httpResponse.Close()
             Return Nothing

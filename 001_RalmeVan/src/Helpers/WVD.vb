@@ -118,6 +118,7 @@ Namespace Helpers
                 GlobalExceptionLogger.LogManual(ex)
                 ' Callers get an empty string rather than an exception when the token request
                 ' fails, so they must check for it.
+                ex.Response?.Close()
                 Return ""
             End Try
         End Function

@@ -87,8 +87,13 @@ Partial Public Class WVDv2
 
                 ' delete CW management client
                 Dim cwmService = QuadaRixWS.CWManager(companyCode)
+                Try
                 Dim vmActionReturn = cwmService.RequestVirtualMachineAction(QuadaRixWS.GetAuthToken(companyCode), companyCode, sessionHostName.Split("."c)(0), "", "", "", "", "Delete", "WVD Action", False, 0, "", Nothing, Nothing, 0, False, "", False, 0)
                 cwmService.Close()
+                Catch
+                    cwmService?.Abort()
+                    Throw
+                End Try
 
                 Dim ah = New ActivityHistories.ActivityHistoryRecord
                 ah.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.DeleteServerRequest

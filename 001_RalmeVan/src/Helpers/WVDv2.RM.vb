@@ -35,6 +35,7 @@ Namespace Helpers
                     Return If(String.IsNullOrWhiteSpace(text), Nothing, JsonConvert.DeserializeObject(Of T)(text))
                 End Using
             Catch ex As WebException When notFoundIsNothing AndAlso TypeOf ex.Response Is HttpWebResponse AndAlso CType(ex.Response, HttpWebResponse).StatusCode = HttpStatusCode.NotFound
+                ex.Response.Close()
                 Return Nothing
             End Try
         End Function
@@ -297,8 +298,14 @@ Namespace Helpers
             Await deleteSessionHost(token, companyCode, site, hostPoolName, sessionHostName)
             Dim registration = Await putRegistrationInfo(token, site, hostPoolName)
             Dim client = QuadaRixWS.CWManager(companyCode)
-            Dim result = client.ApplyNewRegistrationToken(QuadaRixWS.GetAuthToken(companyCode), New QuadaRix.ArrayOfString From {sessionHostName.Split("."c).First()}, registration.token)
-            client.Close()
+            Dim result As String
+            Try
+                result = client.ApplyNewRegistrationToken(QuadaRixWS.GetAuthToken(companyCode), New QuadaRix.ArrayOfString From {sessionHostName.Split("."c).First()}, registration.token)
+                client.Close()
+            Catch
+                client?.Abort()
+                Throw
+            End Try
             Return result
         End Function
 

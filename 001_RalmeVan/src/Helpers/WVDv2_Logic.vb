@@ -181,8 +181,10 @@ Namespace Helpers
                     GlobalExceptionLogger.LogManual(e)
                     ' The server's error body is logged as a separate entry so its text is
                     ' recorded next to the exception.
-                    Dim stringResponse As String = New StreamReader(e.Response.GetResponseStream()).ReadToEnd()
+                    Using errorReader As New StreamReader(e.Response.GetResponseStream())
+                    Dim stringResponse As String = errorReader.ReadToEnd()
                     GlobalExceptionLogger.LogManual(New Exception(stringResponse))
+                    End Using
                     httpResponse.Close()
                 End If
             End Try
@@ -224,8 +226,10 @@ Namespace Helpers
                     GlobalExceptionLogger.LogManual(e)
                     ' Once the error body is logged, the delete is treated as finished, whether or
                     ' not the user was removed.
-                    Dim stringResponse As String = New StreamReader(e.Response.GetResponseStream()).ReadToEnd()
+                    Using errorReader As New StreamReader(e.Response.GetResponseStream())
+                    Dim stringResponse As String = errorReader.ReadToEnd()
                     GlobalExceptionLogger.LogManual(New Exception(stringResponse))
+                    End Using
                     httpResponse.Close()
                 End If
             End Try

@@ -43,7 +43,8 @@ Namespace WebApi.Filters
                 Return
             End If
 
-            Dim manager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(New IdentityDbContext())) With {
+            Using identityDB As New IdentityDbContext(),
+                manager As New UserManager(Of IdentityUser)(New UserStore(Of IdentityUser)(identityDB)) With {
                 .DefaultAccountLockoutTimeSpan = TimeSpan.FromMinutes(30),
                 .MaxFailedAccessAttemptsBeforeLockout = 5
             }
@@ -76,6 +77,7 @@ Namespace WebApi.Filters
             Dim principal As New GenericPrincipal(identity, Nothing)
             Thread.CurrentPrincipal = principal
             If Web.HttpContext.Current IsNot Nothing Then Web.HttpContext.Current.User = principal
+            End Using
         End Sub
 
         Private Shared Function ParseAuthorizationHeader(actionContext As HttpActionContext) As BasicAuthenticationIdentity
