@@ -705,7 +705,7 @@ Namespace Controllers
 					Dim rmSessionHosts As List(Of Models.WVDv2.rmSessionHost) = Await wvdh.getRMSessionHosts(managementToken, hostpool.First.site, hostPoolName)
 
 					'-- checking first if the user has a computer assigned to him/her (personal)...
-					Dim rmSessionHost As Models.WVDv2.rmSessionHost = rmSessionHosts.Find(Function(f) f.properties.assignedUser = username)
+					Dim rmSessionHost As Models.WVDv2.rmSessionHost = rmSessionHosts.Find(Function(f) String.Equals(f.properties.assignedUser, username, StringComparison.InvariantCultureIgnoreCase))
 
 					If Not rmSessionHost Is Nothing Then
 						'--- the user has a computer assigned to him/her...
@@ -740,7 +740,7 @@ Namespace Controllers
 							Dim rmSessionHosts2 As List(Of Models.WVDv2.rmSessionHost) = Await wvdh.getRMSessionHosts(managementToken, hostpool.First.site, hostPoolName)
 
 							'-- checking first if the user has a computer assigned to him/her (personal)...
-							Dim rmSessionHost2 As Models.WVDv2.rmSessionHost = rmSessionHosts2.Find(Function(f) f.properties.assignedUser = username)
+							Dim rmSessionHost2 As Models.WVDv2.rmSessionHost = rmSessionHosts2.Find(Function(f) String.Equals(f.properties.assignedUser, username, StringComparison.InvariantCultureIgnoreCase))
 
 							If Not rmSessionHost2 Is Nothing Then
 								'--- the user has a computer assigned to him/her...
