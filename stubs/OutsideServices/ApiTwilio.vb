@@ -1,6 +1,6 @@
 ' Stands in for Twilio's REST API, https://api.twilio.com (TwilioClient.Init and
 ' MessageResource.Create of the Twilio 8.2.0 package in TwoFactorAuth.vb,
-' CustomAuthenticationUserController.8.vb and ServiceBrokerController.vb). A message posted to
+' CustomAuthenticationUserController.ForgottenPassword.vb and ServiceBrokerController.vb). A message posted to
 ' /2010-04-01/Accounts/{AccountSid}/Messages.json with Basic auth of the "twilio" account in
 ' settings.json is kept and answered as Twilio does (201, status "queued"); other credentials get
 ' Twilio's error JSON (code 20003, status 401). Tests read the kept messages, oldest first, from

@@ -1,5 +1,6 @@
 ' Stands in for Microsoft Graph, https://graph.microsoft.com/beta, for the CWAzureRM routes
-' (Helpers/AzureRM.vb, AzureRM.2.vb, AzureRM.DataCenter.vb, AzureRM.Issue12.vb). A bearer token is
+' (Helpers/AzureRM.vb, AzureRM.GroupMembersAndServicePrincipal.vb, AzureRM.DataCenter.vb, AzureRM.DirectoryRoles.vb,
+' AzureRM.Domain.vb, AzureRM.Users.vb). A bearer token is
 ' accepted when it is JWT-shaped and its tid is a tenant listed under "azureTenants" in
 ' settings.json (else 401), and only for that tenant's paths (else 403). It answers the signed-in
 ' user (/me), the tenant's domains, organization, CSP contracts, directory roles and groups from

@@ -1,5 +1,5 @@
 ' Stands in for the mail server that Web.config's system.net/mailSettings names (127.0.0.1:2525),
-' where the New SmtpClient() sites send (TwoFactorAuth.vb, CustomAuthenticationUserController.8.vb,
+' where the New SmtpClient() sites send (TwoFactorAuth.vb, CustomAuthenticationUserController.ForgottenPassword.vb,
 ' ServiceBrokerController.vb, PAMController.vb). Mono's SmtpClient reads no delivery method or
 ' pickup directory from the config and always sends over SMTP, so this plain SMTP server writes each
 ' message as a pickup directory would: stubs/.mail/{UTC time}-{id}.eml, X-Sender and X-Receiver
