@@ -59,10 +59,10 @@ Public Class TwoFactorAuth
                         ' Find your Account Sid and Token at twilio.com/console
                         TwilioClient.Init(System.Configuration.ConfigurationManager.AppSettings("TwilioAccountSID"), System.Configuration.ConfigurationManager.AppSettings("TwilioAuthKey"))
 
-                        Dim phonetoText As New Twilio.Types.PhoneNumber(dbUser.TwoFactorPhone)
+                        Dim toNumber As New Twilio.Types.PhoneNumber(dbUser.TwoFactorPhone)
                         Dim twilioNumber As New Twilio.Types.PhoneNumber("+15555550100")
                         Dim message As String = thecode & " is your VDS two factor authentication code."
-                        Dim smsResponse = Twilio.Rest.Api.V2010.Account.MessageResource.Create(to:=phonetoText, from:=twilioNumber, body:=message)
+                        Dim smsResponse = Twilio.Rest.Api.V2010.Account.MessageResource.Create(to:=toNumber, from:=twilioNumber, body:=message)
                     End If
 
                 End If

@@ -113,8 +113,8 @@ Partial Public Class Utilities
                     ' A missing application id becomes 0, and ApplicationName then stays unset
                     ' unless an application has id 0.
                     ASID.ApplicationId = _ASAPActivity.ApplicationId.GetValueOrDefault(0)
-                    Dim fccpa As List(Of dradario_Applications) = ndc.dradario_Applications.Where(Function(t) t.id = ASID.ApplicationId).ToList
-                    If fccpa.Count > 0 Then ASID.ApplicationName = fccpa.Single.Application
+                    Dim applications As List(Of dradario_Applications) = ndc.dradario_Applications.Where(Function(t) t.id = ASID.ApplicationId).ToList
+                    If applications.Count > 0 Then ASID.ApplicationName = applications.Single.Application
                     ASID.Arguments = _ASAPActivity.Arguments
                     ASID.ApplicationIconPath = _ASAPActivity.IconOrFolderPath
                     ASID.ASAPActivityId = _ASAPActivity.ASAPActivityId

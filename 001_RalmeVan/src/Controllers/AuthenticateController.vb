@@ -28,7 +28,7 @@ Namespace Controllers
         <Route>
         Public Function AcquireToken() As HttpResponseMessage
             Dim partnerCode As String
-            Dim hlValue As IEnumerable(Of String) = Nothing
+            Dim headerValues As IEnumerable(Of String) = Nothing
             Dim DataCenterProvisioningCode As String
             If Not Thread.CurrentPrincipal Is Nothing AndAlso Thread.CurrentPrincipal.Identity.IsAuthenticated Then
                 Dim basicAuthenticationIdentity = TryCast(Thread.CurrentPrincipal.Identity, BasicAuthenticationIdentity)
@@ -50,10 +50,10 @@ Namespace Controllers
                         Dim DistributorId As Integer
                         Dim PartnerId As Integer
                         Dim DataCenterProvisioning As Data.DataCenterProvisioning
-                        If Request.Headers.TryGetValues("PartnerCode", hlValue) Then
+                        If Request.Headers.TryGetValues("PartnerCode", headerValues) Then
                             ' Single expects the header to carry exactly one value. A repeated
                             ' header throws here.
-                            partnerCode = hlValue.Single()
+                            partnerCode = headerValues.Single()
                             If Not String.IsNullOrWhiteSpace(partnerCode) Then
                                 ' Roles are tested in this order, so a user with several roles
                                 ' follows only the first matching branch. Admin wins over
@@ -121,8 +121,8 @@ Namespace Controllers
                                     ElseIf roleList.Contains("DataCenterProvisioning") Then
                                         ' The DataCenterProvisioning role needs a second header.
                                         ' Its absence is answered with 401, not 404.
-                                        If Request.Headers.TryGetValues("DataCenterProvisioningCode", hlValue) Then
-                                            DataCenterProvisioningCode = hlValue.Single()
+                                        If Request.Headers.TryGetValues("DataCenterProvisioningCode", headerValues) Then
+                                            DataCenterProvisioningCode = headerValues.Single()
                                         Else
                                             Throw New HttpResponseException(Me.Request.CreateErrorResponse(
                                                                             HttpStatusCode.Unauthorized,

@@ -379,8 +379,8 @@ Namespace Controllers
             Dim appaccesstoken As String = azure.GetManagementAccessToken(app.appId, app.appSecret, tenantId)
             If Not String.IsNullOrWhiteSpace(appaccesstoken) Then
                 Dim id As Integer = TelbeDorPartnerId ' There is a default ID that is going to be used that is associated with Cloudworkspace directly.
-                Dim tenantAssappAccessToken As Boolean = azure.putAzManagementPartner(appaccesstoken, id)
-                If Not tenantAssappAccessToken Then
+                Dim partnerAssociated As Boolean = azure.putAzManagementPartner(appaccesstoken, id)
+                If Not partnerAssociated Then
                     GlobalExceptionLogger.LogManual(New Exception("Unable to associate TelbeDor partner to Azure tenant id: " & tenantId))
                 End If
             Else

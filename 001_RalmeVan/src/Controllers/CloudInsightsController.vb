@@ -75,11 +75,11 @@ Namespace Controllers
             End If
 
             Dim result As New RalmeVan.Models.CloudInsights.ciPreProvisionResult
-            Dim DRARORO As New Helpers.CloudInsights()
+            Dim insights As New Helpers.CloudInsights()
             ' Replaces the instance created above. The remote tenant is created before anything is
             ' written locally, so if the save below throws, the tenant exists remotely with no
             ' local record.
-            result = Await DRARORO.CreatePreProvisionCITenant(Email, CompanyName, CompanyCode)
+            result = Await insights.CreatePreProvisionCITenant(Email, CompanyName, CompanyCode)
 
             If result.success Then
                 Using db As New Data.RalmeVanDbContext
@@ -151,8 +151,8 @@ Namespace Controllers
             ' Reached only when neither the client nor its data center has a tenant.
             If tenantId Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "No CloudInsights tenant installed."))
 
-            Dim DRARORO As New Helpers.CloudInsights()
-            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await DRARORO.CheckTenantStatus(tenantId)
+            Dim insights As New Helpers.CloudInsights()
+            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await insights.CheckTenantStatus(tenantId)
             ' A failed status check returns 400 with the helper's error message.
             If Not ciStatus.success Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, ciStatus.errorMessage))
@@ -165,7 +165,7 @@ Namespace Controllers
 
             ' The read endpoints ask for a "USER" token. Acquisition-unit, data-collector and
             ' metric endpoints ask for "ADMIN".
-            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await DRARORO.CreateGreenToken(tenantId, "USER")
+            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await insights.CreateGreenToken(tenantId, "USER")
             If greenToken.errorMessage IsNot Nothing Then
                 ' Reuses the helper's HTTP status as the response status. The error and root-cause
                 ' messages are joined by a single space.
@@ -186,7 +186,7 @@ Namespace Controllers
             ' response can therefore hold fewer than limit entries, or none, even when more
             ' matching VMs exist further on. For example, limit 10 may return 10 VMs of which 3
             ' start with the company code, and only those 3 come back.
-            Dim result As List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse) = Await DRARORO.GETciVirtualMachines(accessToken, ciStatus.hostname, fromDate, toDate, limit, sort, offset)
+            Dim result As List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse) = Await insights.GETciVirtualMachines(accessToken, ciStatus.hostname, fromDate, toDate, limit, sort, offset)
 
             For Each virtualmachine In result
                 ' Ownership is decided by name prefix alone, compared in lower case. Any VM whose
@@ -230,13 +230,13 @@ Namespace Controllers
 
             If tenantId Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "No CloudInsights tenant installed."))
 
-            Dim DRARORO As New Helpers.CloudInsights()
-            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await DRARORO.CheckTenantStatus(tenantId)
+            Dim insights As New Helpers.CloudInsights()
+            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await insights.CheckTenantStatus(tenantId)
 
             ' Same rule as elsewhere: only "RUNNING" proceeds, otherwise 500.
             If ciStatus.status <> "RUNNING" Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "Tenant is not running, retry after 120 seconds."))
 
-            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await DRARORO.CreateGreenToken(tenantId, "USER")
+            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await insights.CreateGreenToken(tenantId, "USER")
             Dim accessToken As String = greenToken.token
 
             ' Same end-date default as GetVirtualMachineStats: Long.MaxValue becomes the current
@@ -246,7 +246,7 @@ Namespace Controllers
             ' The name lookup only sees the page chosen by limit, offset and sort. A VM that
             ' exists in the tenant but falls outside that page is reported as not existing. With
             ' limit 100 and offset 0, only the first 100 VMs in sort order are searched.
-            Dim vmList As List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse) = Await DRARORO.GETciVirtualMachines(accessToken, ciStatus.hostname, fromDate, toDate, limit, sort, offset)
+            Dim vmList As List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse) = Await insights.GETciVirtualMachines(accessToken, ciStatus.hostname, fromDate, toDate, limit, sort, offset)
 
             Dim virtualMachineId As String = Nothing
             For Each virtualMachine In vmList
@@ -262,7 +262,7 @@ Namespace Controllers
             ' The stat type string picks which detail the helper fetches. The three detail
             ' endpoints differ only in "performance", "dataStore" and "datasources", passed with
             ' that casing.
-            Return Await DRARORO.GETciVirtualMachinesDetailedStat(virtualMachineId, "performance", accessToken, ciStatus.hostname, fromDate, toDate, sort, limit, offset)
+            Return Await insights.GETciVirtualMachinesDetailedStat(virtualMachineId, "performance", accessToken, ciStatus.hostname, fromDate, toDate, sort, limit, offset)
         End Function
 
         ''' <summary>
@@ -291,12 +291,12 @@ Namespace Controllers
 
             If tenantId Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "No CloudInsights tenant installed."))
 
-            Dim DRARORO As New Helpers.CloudInsights()
-            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await DRARORO.CheckTenantStatus(tenantId)
+            Dim insights As New Helpers.CloudInsights()
+            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await insights.CheckTenantStatus(tenantId)
 
             If ciStatus.status <> "RUNNING" Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "Tenant is not running, retry after 120 seconds."))
 
-            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await DRARORO.CreateGreenToken(tenantId, "USER")
+            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await insights.CreateGreenToken(tenantId, "USER")
             Dim accessToken As String = greenToken.token
 
             ' Same end-date default as GetVirtualMachineStats: Long.MaxValue becomes the current
@@ -305,7 +305,7 @@ Namespace Controllers
 
             ' As in the performance endpoint, only the page chosen by limit, offset and sort is
             ' searched for the name.
-            Dim VMs As List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse) = Await DRARORO.GETciVirtualMachines(accessToken, ciStatus.hostname, fromDate, toDate, limit, sort, offset)
+            Dim VMs As List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse) = Await insights.GETciVirtualMachines(accessToken, ciStatus.hostname, fromDate, toDate, limit, sort, offset)
 
             Dim virtualMachineId As String = Nothing
             For Each virtualMachine In VMs
@@ -318,7 +318,7 @@ Namespace Controllers
 
             If virtualMachineId Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Virtual Machine name doesn't exist."))
 
-            Return Await DRARORO.GETciVirtualMachinesDetailedStat(virtualMachineId, "dataStore", accessToken, ciStatus.hostname, fromDate, toDate, sort, limit, offset)
+            Return Await insights.GETciVirtualMachinesDetailedStat(virtualMachineId, "dataStore", accessToken, ciStatus.hostname, fromDate, toDate, sort, limit, offset)
         End Function
 
         ''' <summary>
@@ -347,12 +347,12 @@ Namespace Controllers
 
             If tenantId Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "No CloudInsights tenant installed."))
 
-            Dim DRARORO As New Helpers.CloudInsights()
-            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await DRARORO.CheckTenantStatus(tenantId)
+            Dim insights As New Helpers.CloudInsights()
+            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await insights.CheckTenantStatus(tenantId)
 
             If ciStatus.status <> "RUNNING" Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "Tenant is not running, retry after 120 seconds."))
 
-            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await DRARORO.CreateGreenToken(tenantId, "USER")
+            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await insights.CreateGreenToken(tenantId, "USER")
             Dim accessToken As String = greenToken.token
 
             ' Same end-date default as GetVirtualMachineStats: Long.MaxValue becomes the current
@@ -361,7 +361,7 @@ Namespace Controllers
 
             ' As in the performance endpoint, only the page chosen by limit, offset and sort is
             ' searched for the name.
-            Dim VMs As List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse) = Await DRARORO.GETciVirtualMachines(accessToken, ciStatus.hostname, fromDate, toDate, limit, sort, offset)
+            Dim VMs As List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse) = Await insights.GETciVirtualMachines(accessToken, ciStatus.hostname, fromDate, toDate, limit, sort, offset)
 
             Dim virtualMachineId As String = Nothing
             For Each virtualMachine In VMs
@@ -374,7 +374,7 @@ Namespace Controllers
 
             If virtualMachineId Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Virtual Machine name doesn't exist."))
 
-            Return Await DRARORO.GETciVirtualMachinesDetailedStat(virtualMachineId, "datasources", accessToken, ciStatus.hostname, fromDate, toDate, sort, limit, offset)
+            Return Await insights.GETciVirtualMachinesDetailedStat(virtualMachineId, "datasources", accessToken, ciStatus.hostname, fromDate, toDate, sort, limit, offset)
         End Function
 
 
@@ -418,18 +418,18 @@ Namespace Controllers
 
             If tenantId Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "No CloudInsights tenant installed."))
 
-            Dim DRARORO As New Helpers.CloudInsights()
-            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await DRARORO.CheckTenantStatus(tenantId)
+            Dim insights As New Helpers.CloudInsights()
+            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await insights.CheckTenantStatus(tenantId)
 
             If ciStatus.status <> "RUNNING" Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "Tenant is not running, retry after 120 seconds."))
 
             ' Issuing an access key needs an ADMIN-role token. The helper's key is returned to the
             ' caller as is.
-            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await DRARORO.CreateGreenToken(tenantId, "ADMIN")
+            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await insights.CreateGreenToken(tenantId, "ADMIN")
 
             Dim accessToken As String = greenToken.token
 
-            Dim result As RalmeVan.Models.CloudInsights.CIAquisitonUnitAccessKey = Await DRARORO.GETCIAUAccessKey(accessToken, ciStatus.hostname)
+            Dim result As RalmeVan.Models.CloudInsights.CIAquisitonUnitAccessKey = Await insights.GETCIAUAccessKey(accessToken, ciStatus.hostname)
 
             Return result
         End Function
@@ -468,17 +468,17 @@ Namespace Controllers
 
             If tenantId Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "No CloudInsights tenant installed."))
 
-            Dim DRARORO As New Helpers.CloudInsights()
-            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await DRARORO.CheckTenantStatus(tenantId)
+            Dim insights As New Helpers.CloudInsights()
+            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await insights.CheckTenantStatus(tenantId)
 
             If ciStatus.status <> "RUNNING" Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "Tenant is not running, retry after 120 seconds."))
 
             ' Listing acquisition units needs an ADMIN-role token.
-            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await DRARORO.CreateGreenToken(tenantId, "ADMIN")
+            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await insights.CreateGreenToken(tenantId, "ADMIN")
 
             Dim accessToken As String = greenToken.token
 
-            Dim result As List(Of RalmeVan.Models.CloudInsights.CIAquisitionUnit) = Await DRARORO.GETCIAU(accessToken, ciStatus.hostname)
+            Dim result As List(Of RalmeVan.Models.CloudInsights.CIAquisitionUnit) = Await insights.GETCIAU(accessToken, ciStatus.hostname)
 
 
             Return result
@@ -551,17 +551,17 @@ Namespace Controllers
 
             If tenantId Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "No CloudInsights tenant installed."))
 
-            Dim DRARORO As New Helpers.CloudInsights()
-            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await DRARORO.CheckTenantStatus(tenantId)
+            Dim insights As New Helpers.CloudInsights()
+            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await insights.CheckTenantStatus(tenantId)
 
 
             If ciStatus.status <> "RUNNING" Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "Tenant is not running, retry after 120 seconds."))
 
-            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await DRARORO.CreateGreenToken(tenantId, "ADMIN")
+            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await insights.CreateGreenToken(tenantId, "ADMIN")
             Dim accessToken As String = greenToken.token
 
             ''retrieve source name and version
-            Dim DataSources As List(Of RalmeVan.Models.CloudInsights.CIDataSourceResponse) = Await DRARORO.GetCIDataSourceInfo(accessToken, ciStatus.hostname)
+            Dim DataSources As List(Of RalmeVan.Models.CloudInsights.CIDataSourceResponse) = Await insights.GetCIDataSourceInfo(accessToken, ciStatus.hostname)
 
             ' Guards the ElementAt(0) calls below, which would otherwise throw on an empty list.
             If DataSources.Count = 0 Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "No data source found"))
@@ -642,7 +642,7 @@ Namespace Controllers
             postRequest.config = Config
 
             ''request API to test a dataCollector
-            Dim result As List(Of RalmeVan.Models.CloudInsights.CITestDataCollectorConfigResponse) = Await DRARORO.POSTCIDataCollectorConfigTest(postRequest, accessToken, ciStatus.hostname)
+            Dim result As List(Of RalmeVan.Models.CloudInsights.CITestDataCollectorConfigResponse) = Await insights.POSTCIDataCollectorConfigTest(postRequest, accessToken, ciStatus.hostname)
 
             Return result
         End Function
@@ -700,16 +700,16 @@ Namespace Controllers
 
             If tenantId Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "No CloudInsights tenant installed."))
 
-            Dim DRARORO As New Helpers.CloudInsights()
-            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await DRARORO.CheckTenantStatus(tenantId)
+            Dim insights As New Helpers.CloudInsights()
+            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await insights.CheckTenantStatus(tenantId)
 
             If ciStatus.status <> "RUNNING" Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "Tenant is not running, retry after 120 seconds."))
 
-            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await DRARORO.CreateGreenToken(tenantId, "ADMIN")
+            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await insights.CreateGreenToken(tenantId, "ADMIN")
             Dim accessToken As String = greenToken.token
 
             ''retrieve source name and version
-            Dim DataSources As List(Of RalmeVan.Models.CloudInsights.CIDataSourceResponse) = Await DRARORO.GetCIDataSourceInfo(accessToken, ciStatus.hostname)
+            Dim DataSources As List(Of RalmeVan.Models.CloudInsights.CIDataSourceResponse) = Await insights.GetCIDataSourceInfo(accessToken, ciStatus.hostname)
 
             ' Guards the ElementAt(0) calls below, which would otherwise throw on an empty list.
             If DataSources.Count = 0 Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "No data source found"))
@@ -778,7 +778,7 @@ Namespace Controllers
             postRequest.config = Config
 
             ''request API to create a dataCollector
-            Return Await DRARORO.POSTCIDataCollectorConfig(postRequest, accessToken, ciStatus.hostname)
+            Return Await insights.POSTCIDataCollectorConfig(postRequest, accessToken, ciStatus.hostname)
         End Function
 
         ''' <summary>
@@ -824,12 +824,12 @@ Namespace Controllers
 
             If tenantId Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "No CloudInsights tenant installed."))
 
-            Dim DRARORO As New Helpers.CloudInsights()
-            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await DRARORO.CheckTenantStatus(tenantId)
+            Dim insights As New Helpers.CloudInsights()
+            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await insights.CheckTenantStatus(tenantId)
 
             If ciStatus.status <> "RUNNING" Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "Tenant is not running, retry after 120 seconds."))
 
-            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await DRARORO.CreateGreenToken(tenantId, "ADMIN")
+            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await insights.CreateGreenToken(tenantId, "ADMIN")
             Dim accessToken As String = greenToken.token
 
             ' Maps the bound enum value to its Description text. For example, CIQuery.win_mem
@@ -838,7 +838,7 @@ Namespace Controllers
             Dim metrics As DescriptionAttribute() = category.GetType().GetField(category.ToString()).GetCustomAttributes(GetType(System.ComponentModel.DescriptionAttribute), False)
 
             ' Index 0 exists only because every CIQuery member carries a Description.
-            Dim result As List(Of String) = Await DRARORO.GETCIQueryMetrics(accessToken, ciStatus.hostname, metrics(0).Description)
+            Dim result As List(Of String) = Await insights.GETCIQueryMetrics(accessToken, ciStatus.hostname, metrics(0).Description)
 
             Return result
         End Function
@@ -890,12 +890,12 @@ Namespace Controllers
 
             If tenantId Is Nothing Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "No CloudInsights tenant installed."))
 
-            Dim DRARORO As New Helpers.CloudInsights()
-            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await DRARORO.CheckTenantStatus(tenantId)
+            Dim insights As New Helpers.CloudInsights()
+            Dim ciStatus As RalmeVan.Models.CloudInsights.ciCheckStatusResult = Await insights.CheckTenantStatus(tenantId)
 
             If ciStatus.status <> "RUNNING" Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "Tenant is not running, retry after 120 seconds."))
 
-            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await DRARORO.CreateGreenToken(tenantId, "ADMIN")
+            Dim greenToken As RalmeVan.Models.CloudInsights.ciCreateGreenTokenResult = Await insights.CreateGreenToken(tenantId, "ADMIN")
             Dim accessToken As String = greenToken.token
 
             ' Same end-date default as GetVirtualMachineStats: Long.MaxValue becomes the current
@@ -904,7 +904,7 @@ Namespace Controllers
 
             ' Uses a fixed page of at most 10 VMs, sorted by processors from offset 0, whatever
             ' the caller passed.
-            Dim VMs As List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse) = Await DRARORO.GETciVirtualMachines(accessToken, ciStatus.hostname, fromDate, toDate, 10, "processors", 0)
+            Dim VMs As List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse) = Await insights.GETciVirtualMachines(accessToken, ciStatus.hostname, fromDate, toDate, 10, "processors", 0)
 
             Dim VMlist As New Dictionary(Of String, String)
 
@@ -919,7 +919,7 @@ Namespace Controllers
 
             Dim result As New List(Of RalmeVan.Models.CloudInsights.CITimeSeriesQueryResponse)
             For Each vm In VMlist
-                result.AddRange(Await DRARORO.GETciTimeSeries(accessToken, ciStatus.hostname, vm.Value, Query, fromDate, toDate))
+                result.AddRange(Await insights.GETciTimeSeries(accessToken, ciStatus.hostname, vm.Value, Query, fromDate, toDate))
             Next
 
             ' One row a series (its id and number of points); the series' points together under the query.

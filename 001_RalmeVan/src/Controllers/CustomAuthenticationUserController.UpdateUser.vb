@@ -199,17 +199,17 @@ Partial Public Class CustomAuthenticationUserController
 
             Using bradeZaContext As New RalmeVanDbContext()
                 'get the users to change
-                Dim uuc = (From tUser In bradeZaContext.dradario_ClientUsers
+                Dim clientUsers = (From tUser In bradeZaContext.dradario_ClientUsers
                         Join tClient In bradeZaContext.dradario_ResellerClients On tUser.ClientID Equals tClient.ID
                         Join tPartner In bradeZaContext.dradario_Reseller On tClient.ResellerID Equals tPartner.ID
                         Where tUser.UserName.Equals(Username, StringComparison.InvariantCultureIgnoreCase) _
                         And tUser.Deleted = 0 And (tPartner.ID = partnerid Or tPartner.MasterPartner = partnerid))
 
 
-                If uuc.Count = 0 Then
+                If clientUsers.Count = 0 Then
                     Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("The requested username does not exist."))
                 End If
-                Dim userid = uuc.Single().tUser.ID.ToString
+                Dim userid = clientUsers.Single().tUser.ID.ToString
 
                 Dim caUser = (From t In bradeZaContext.CustomAuthenticationUsers
                          Where t.UserId = userid
@@ -218,31 +218,31 @@ Partial Public Class CustomAuthenticationUserController
                 If caUser.Count = 0 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.Unauthorized, "Username not valid."))
                 End If
-                uuc.Single().tUser.Phone = userdetails.PhoneNumber
+                clientUsers.Single().tUser.Phone = userdetails.PhoneNumber
                 bradeZaContext.SaveChanges()
 
-                Dim hdtUser = (From t In bradeZaContext.CustomAuthenticationUsers
+                Dim caUserRecord = (From t In bradeZaContext.CustomAuthenticationUsers
                          Where t.UserId = userid
                          Select t).Single
 
-                hdtUser.Firstname = userdetails.Firstname.Trim()
-                hdtUser.Lastname = userdetails.Lastname.Trim()
-                hdtUser.PrimaryAdmin = False
-                hdtUser.ProfileImage = userdetails.ProfileImage
-                hdtUser.ProfileImageMimeType = userdetails.ProfileImageMimeType
+                caUserRecord.Firstname = userdetails.Firstname.Trim()
+                caUserRecord.Lastname = userdetails.Lastname.Trim()
+                caUserRecord.PrimaryAdmin = False
+                caUserRecord.ProfileImage = userdetails.ProfileImage
+                caUserRecord.ProfileImageMimeType = userdetails.ProfileImageMimeType
 
                 If userdetails.DisableTwoFactor Then
-                    hdtUser.TwoFactorEnabled = False
-                    hdtUser.TwoFactorUpdateRequired = False
-                    hdtUser.TwoFactorCode = Nothing
-                    hdtUser.TwoFactorCodeExpiration = Nothing
-                    hdtUser.TwoFactorEmail = Nothing
-                    hdtUser.TwoFactorPhone = Nothing
-                    hdtUser.TwoFactorRequestId = Nothing
-                    hdtUser.TwoFactorUseEmail = False
-                    hdtUser.TwoFactorUseSMS = False
+                    caUserRecord.TwoFactorEnabled = False
+                    caUserRecord.TwoFactorUpdateRequired = False
+                    caUserRecord.TwoFactorCode = Nothing
+                    caUserRecord.TwoFactorCodeExpiration = Nothing
+                    caUserRecord.TwoFactorEmail = Nothing
+                    caUserRecord.TwoFactorPhone = Nothing
+                    caUserRecord.TwoFactorRequestId = Nothing
+                    caUserRecord.TwoFactorUseEmail = False
+                    caUserRecord.TwoFactorUseSMS = False
                 Else
-                    hdtUser.TwoFactorUpdateRequired = userdetails.TwoFactorUpdateRequired
+                    caUserRecord.TwoFactorUpdateRequired = userdetails.TwoFactorUpdateRequired
                 End If
 
                 bradeZaContext.SaveChanges()

@@ -238,56 +238,56 @@ Namespace Controllers
 
                         ' Every role in the table is loaded, so a role added later is granted to
                         ' new sub partner users unless it is excluded below.
-                        Dim causerroleLookup = (From t In ctx.CustomAuthenticationRoles.AsNoTracking).ToList
-                        For Each IIterCar In causerroleLookup
-                            Dim traceLink As New CustomAuthenticationUserRole With {
-                                    .CustomAuthenticationRoleId = IIterCar.CustomAuthenticationRoleId,
+                        Dim allRoles = (From t In ctx.CustomAuthenticationRoles.AsNoTracking).ToList
+                        For Each parentRole In allRoles
+                            Dim userRole As New CustomAuthenticationUserRole With {
+                                    .CustomAuthenticationRoleId = parentRole.CustomAuthenticationRoleId,
                                     .UserId = newUser.Id
                                 }
-                            ctx.CustomAuthenticationUserRoles.Add(traceLink)
+                            ctx.CustomAuthenticationUserRoles.Add(userRole)
                             ' Every top-level role is linked to the new user at the line above.
                             ' Only the child roles are filtered here: the listed parents grant
                             ' none of their children, default_access grants all but four, and any
                             ' other parent grants all of them.
-                            For Each subLinkIterCar In IIterCar.CustomAuthenticationChildRoles
-                                If IIterCar.RoleName.Trim.Equals("ad_roles", StringComparison.InvariantCultureIgnoreCase) Then
+                            For Each childRole In parentRole.CustomAuthenticationChildRoles
+                                If parentRole.RoleName.Trim.Equals("ad_roles", StringComparison.InvariantCultureIgnoreCase) Then
                                     ' Do nothing. Do not add these roles.
-                                ElseIf IIterCar.RoleName.Trim.Equals("service_board", StringComparison.InvariantCultureIgnoreCase) Then
+                                ElseIf parentRole.RoleName.Trim.Equals("service_board", StringComparison.InvariantCultureIgnoreCase) Then
                                     ' Do nothing. Do not add these roles.
-                                ElseIf IIterCar.RoleName.Trim.Equals("data_center", StringComparison.InvariantCultureIgnoreCase) Then
+                                ElseIf parentRole.RoleName.Trim.Equals("data_center", StringComparison.InvariantCultureIgnoreCase) Then
                                     ' Do nothing. Do not add these roles.
-                                ElseIf IIterCar.RoleName.Trim.Equals("scripted_events", StringComparison.InvariantCultureIgnoreCase) Then
+                                ElseIf parentRole.RoleName.Trim.Equals("scripted_events", StringComparison.InvariantCultureIgnoreCase) Then
                                     ' Do nothing. Do not add these roles.
-                                ElseIf IIterCar.RoleName.Trim.Equals("firewall_rules", StringComparison.InvariantCultureIgnoreCase) Then
+                                ElseIf parentRole.RoleName.Trim.Equals("firewall_rules", StringComparison.InvariantCultureIgnoreCase) Then
                                     ' Do nothing. Do not add these roles.
-                                ElseIf IIterCar.RoleName.Trim.Equals("app_services", StringComparison.InvariantCultureIgnoreCase) Then
+                                ElseIf parentRole.RoleName.Trim.Equals("app_services", StringComparison.InvariantCultureIgnoreCase) Then
                                     ' Do nothing. Do not add these roles.
-                                ElseIf IIterCar.RoleName.Trim.Equals("partners", StringComparison.InvariantCultureIgnoreCase) Then
+                                ElseIf parentRole.RoleName.Trim.Equals("partners", StringComparison.InvariantCultureIgnoreCase) Then
                                     ' Do nothing. Do not add these roles.
-                                ElseIf IIterCar.RoleName.Trim.Equals("default_access", StringComparison.InvariantCultureIgnoreCase) Then
+                                ElseIf parentRole.RoleName.Trim.Equals("default_access", StringComparison.InvariantCultureIgnoreCase) Then
                                     ' Names are compared after Trim and ignoring case, so "
                                     ' Primary " is also excluded.
-                                    If subLinkIterCar.RoleName.Trim.Equals("user_support", StringComparison.InvariantCultureIgnoreCase) Then
+                                    If childRole.RoleName.Trim.Equals("user_support", StringComparison.InvariantCultureIgnoreCase) Then
                                         ' Do nothing. Do not add these roles.
-                                    ElseIf subLinkIterCar.RoleName.Trim.Equals("tech_account", StringComparison.InvariantCultureIgnoreCase) Then
+                                    ElseIf childRole.RoleName.Trim.Equals("tech_account", StringComparison.InvariantCultureIgnoreCase) Then
                                         ' Do nothing. Do not add these roles.
-                                    ElseIf subLinkIterCar.RoleName.Trim.Equals("primary", StringComparison.InvariantCultureIgnoreCase) Then
+                                    ElseIf childRole.RoleName.Trim.Equals("primary", StringComparison.InvariantCultureIgnoreCase) Then
                                         ' Do nothing. Do not add these roles.
-                                    ElseIf subLinkIterCar.RoleName.Trim.Equals("master", StringComparison.InvariantCultureIgnoreCase) Then
+                                    ElseIf childRole.RoleName.Trim.Equals("master", StringComparison.InvariantCultureIgnoreCase) Then
                                         ' Do nothing. Do not add these roles.
                                     Else
-                                        Dim traceInternalLink As New CustomAuthenticationUserChildRole With {
-                                            .CustomAuthenticationChildRoleId = subLinkIterCar.CustomAuthenticationChildRoleId,
+                                        Dim userChildRole As New CustomAuthenticationUserChildRole With {
+                                            .CustomAuthenticationChildRoleId = childRole.CustomAuthenticationChildRoleId,
                                             .UserId = newUser.Id
                                         }
-                                        ctx.CustomAuthenticationUserChildRoles.Add(traceInternalLink)
+                                        ctx.CustomAuthenticationUserChildRoles.Add(userChildRole)
                                     End If
                                 Else
-                                    Dim traceInternalLink As New CustomAuthenticationUserChildRole With {
-                                        .CustomAuthenticationChildRoleId = subLinkIterCar.CustomAuthenticationChildRoleId,
+                                    Dim userChildRole As New CustomAuthenticationUserChildRole With {
+                                        .CustomAuthenticationChildRoleId = childRole.CustomAuthenticationChildRoleId,
                                         .UserId = newUser.Id
                                     }
-                                    ctx.CustomAuthenticationUserChildRoles.Add(traceInternalLink)
+                                    ctx.CustomAuthenticationUserChildRoles.Add(userChildRole)
                                 End If
                             Next
                         Next

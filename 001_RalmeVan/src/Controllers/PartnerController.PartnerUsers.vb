@@ -44,7 +44,7 @@ Partial Public Class PartnerController
             ' With ShowDeleted the filters below read "Deleted = 0 Or Deleted = 1", so both active
             ' and deleted rows pass; without it they read "Deleted = 0 Or Deleted = 0", so only
             ' active rows pass.
-            Dim iSD As Integer = IIf(ShowDeleted, 1, 0)
+            Dim deletedFlag As Integer = IIf(ShowDeleted, 1, 0)
 
             ' The reseller itself must never be deleted, even with ShowDeleted; If(..., False)
             ' makes a null comparison count as no match.
@@ -56,7 +56,7 @@ Partial Public Class PartnerController
                                                                 Function(t) t.tClient.ResellerID,
                                                                 Function(tReseller) tReseller.ID,
                                                                 Function(J1, tReseller) New With {.tUser = J1.tUser, .tClient = J1.tClient, .tReseller = tReseller}) _
-                                                                .Where(Function(J1) If(J1.tReseller.Deleted = 0 And (J1.tClient.Deleted = 0 Or J1.tClient.Deleted = iSD) And (J1.tUser.Deleted = 0 Or J1.tUser.Deleted = iSD) And
+                                                                .Where(Function(J1) If(J1.tReseller.Deleted = 0 And (J1.tClient.Deleted = 0 Or J1.tClient.Deleted = deletedFlag) And (J1.tUser.Deleted = 0 Or J1.tUser.Deleted = deletedFlag) And
                                                                        J1.tReseller.ResellerCode.Equals(PartnerCode, StringComparison.InvariantCultureIgnoreCase), False)).ToList
 
             Dim PartnerUsers As New List(Of Models.Partners.PartnerUser)

@@ -137,7 +137,7 @@ Namespace Controllers
 
             Dim returnvalue As New List(Of EntityCounts.EntityCountTotals)
             Dim qry As String
-            Dim qryConcept2 As String
+            Dim appServiceQuery As String
             Dim p As New DynamicParameters()
             ' Both queries match rows of this partner and of partners whose MasterPartner is this
             ' partner.
@@ -156,7 +156,7 @@ Namespace Controllers
 
             ' The second query reaches EntityCounts through ApplicationServiceId instead of
             ' ClientId. Only its server and resource fields are added to the totals below.
-            qryConcept2 = "SELECT EntityCounts.* from EntityCounts WITH (NOLOCK)
+            appServiceQuery = "SELECT EntityCounts.* from EntityCounts WITH (NOLOCK)
                              INNER JOIN ApplicationServices WITH (NOLOCK) ON EntityCounts.ApplicationServiceId = ApplicationServices.ApplicationServiceId 
                              INNER JOIN dradario_Reseller WITH (NOLOCK) ON ApplicationServices.PartnerId = dradario_Reseller.Id 
                              WHERE (dradario_Reseller.Id = @PartnerId OR dradario_Reseller.MasterPartner = @PartnerId) AND 
@@ -164,7 +164,7 @@ Namespace Controllers
 
 
             Dim entitycounts As List(Of RalmeVan.Data.EntityCount)
-            Dim entitycountsC2 As List(Of RalmeVan.Data.EntityCount)
+            Dim appServiceEntityCounts As List(Of RalmeVan.Data.EntityCount)
             ' This list holds every day from StartDate to EndDate inclusive. A range from the 1st
             ' to the 3rd gives three entries, and days with no rows still produce an all-zero
             ' total. When StartDate is after EndDate the list stays empty and an empty result is
@@ -175,7 +175,7 @@ Namespace Controllers
                 ' Dapper opens the closed connection for each query. The two queries run one after
                 ' the other, and .Result blocks until each finishes.
                 entitycounts = (db.QueryAsync(Of RalmeVan.Data.EntityCount)(qry, p)).Result.ToList
-                entitycountsC2 = (db.QueryAsync(Of RalmeVan.Data.EntityCount)(qryConcept2, p)).Result.ToList
+                appServiceEntityCounts = (db.QueryAsync(Of RalmeVan.Data.EntityCount)(appServiceQuery, p)).Result.ToList
 
 
                 'loop thru all dates 
@@ -232,7 +232,7 @@ Namespace Controllers
                     Next
 
                     'now get the concept 2 users
-                    Dim ecc2 = entitycountsC2.FindAll(Function(t) t.ReportDate.Equals(ectemp1))
+                    Dim ecc2 = appServiceEntityCounts.FindAll(Function(t) t.ReportDate.Equals(ectemp1))
                     ' User counts come only from the client rows. Service-linked rows add only to
                     ' the server, CPU, RAM and storage totals.
                     For Each ec As EntityCount In ecc2

@@ -123,47 +123,47 @@ Namespace Controllers
 
             Using dbContext As New RalmeVanDbContext
 
-                Dim uxVar = (From t In dbContext.dradario_ClientUsers
+                Dim userAndClient = (From t In dbContext.dradario_ClientUsers
                              Join t2 In dbContext.dradario_ResellerClients
                              On t.ClientID Equals t2.ID
                              Where t.UserName.Equals(Username, StringComparison.CurrentCultureIgnoreCase) _
                                            And t2.ClientCode.Equals(CompanyCode, StringComparison.InvariantCultureIgnoreCase) _
                                            And t.Deleted = 0 Select t, t2).Single
 
-                If uxVar.t.State = 100 Then
+                If userAndClient.t.State = 100 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User is currently pending creation and cannot be updated."))
                 End If
 
-                If uxVar.t.State = 0 Then
+                If userAndClient.t.State = 0 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User is currently being created and cannot be updated."))
                 End If
 
-                If uxVar.t.State = -1 Then
+                If userAndClient.t.State = -1 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User failed to create and cannot be updated."))
                 End If
 
                 'pending update
-                If uxVar.t.State = 103 Then
+                If userAndClient.t.State = 103 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User is currently pending an update and cannot be updated."))
                 End If
 
-                If uxVar.t.State = 105 Then
+                If userAndClient.t.State = 105 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User is currently updating and cannot be updated."))
                 End If
 
-                If uxVar.t.State = 104 Then
+                If userAndClient.t.State = 104 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User is pending deletion and cannot be updated."))
                 End If
 
-                If uxVar.t.State = 107 Then
+                If userAndClient.t.State = 107 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User is currently deleting and cannot be updated."))
                 End If
 
-                If uxVar.t.State = -2 Then
+                If userAndClient.t.State = -2 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User failed to delete and cannot be updated."))
                 End If
 
-                Dim clientId As Integer = uxVar.t2.ID
+                Dim clientId As Integer = userAndClient.t2.ID
 
                 Dim mfaEnabled As Boolean? = (From t In dbContext.dradario_ResellerClients.AsNoTracking()
                                               Where t.ID = clientId
@@ -243,38 +243,38 @@ Namespace Controllers
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Failed to update user multi factor authentication."))
                 End Try
 
-                If uxVar.t.Email Is Nothing Then uxVar.t.Email = ""
-                If uxVar.t.Phone Is Nothing Then uxVar.t.Phone = ""
+                If userAndClient.t.Email Is Nothing Then userAndClient.t.Email = ""
+                If userAndClient.t.Phone Is Nothing Then userAndClient.t.Phone = ""
 
                 Dim UpdateRequired As Boolean = False
-                If uxVar.t.FirstName.Equals(User.FirstName, StringComparison.CurrentCultureIgnoreCase) = False Then UpdateRequired = True
-                If uxVar.t.LastName.Equals(User.LastName, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
+                If userAndClient.t.FirstName.Equals(User.FirstName, StringComparison.CurrentCultureIgnoreCase) = False Then UpdateRequired = True
+                If userAndClient.t.LastName.Equals(User.LastName, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
                 If Username.Equals(User.UserName, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
-                If uxVar.t.Email.Equals(User.Email, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
-                If uxVar.t.Phone.Equals(User.Phone, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
+                If userAndClient.t.Email.Equals(User.Email, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
+                If userAndClient.t.Phone.Equals(User.Phone, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
 
                 If UpdateRequired = True Then
-                    uxVar.t.ModifiedBy = User.UpdatedBy
-                    uxVar.t.ModifiedDateTime = Date.UtcNow
-                    uxVar.t.PendingUpdate = 1
-                    uxVar.t.FirstName = User.FirstName.Trim
-                    uxVar.t.LastName = User.LastName.Trim
-                    uxVar.t.Email = User.Email
-                    uxVar.t.Phone = User.Phone
+                    userAndClient.t.ModifiedBy = User.UpdatedBy
+                    userAndClient.t.ModifiedDateTime = Date.UtcNow
+                    userAndClient.t.PendingUpdate = 1
+                    userAndClient.t.FirstName = User.FirstName.Trim
+                    userAndClient.t.LastName = User.LastName.Trim
+                    userAndClient.t.Email = User.Email
+                    userAndClient.t.Phone = User.Phone
 
-                    uxVar.t.State = 103
+                    userAndClient.t.State = 103
 
                     If Username.Equals(User.UserName, StringComparison.InvariantCultureIgnoreCase) = False Then
                         Dim ActivityHistory As New ActivityHistories.ActivityHistoryRecord
                         ActivityHistory.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.UpdateUserName
                         ActivityHistory.PartnerID = PartnerID
-                        ActivityHistory.ClientID = uxVar.t2.ID
-                        ActivityHistory.UserID = uxVar.t.ID
+                        ActivityHistory.ClientID = userAndClient.t2.ID
+                        ActivityHistory.UserID = userAndClient.t.ID
                         ActivityHistory.PreviousUserName = Username
                         ActivityHistory.RequestedBy = User.UpdatedBy
                         ActivityHistories.WriteActivityHistory(ActivityHistory)
 
-                        uxVar.t.UpdatedUserName = User.UserName.Trim
+                        userAndClient.t.UpdatedUserName = User.UserName.Trim
                     End If
 
 
@@ -442,47 +442,47 @@ Namespace Controllers
 
             Using dbContext As New RalmeVanDbContext
 
-                Dim uxVar = (From t In dbContext.dradario_ClientUsers
+                Dim userAndClient = (From t In dbContext.dradario_ClientUsers
                              Join t2 In dbContext.dradario_ResellerClients
                              On t.ClientID Equals t2.ID
                              Where t.UserName.Equals(Username, StringComparison.CurrentCultureIgnoreCase) _
                                            And t2.ClientCode.Equals(CompanyCode, StringComparison.InvariantCultureIgnoreCase) _
                                            And t.Deleted = 0 Select t, t2).Single
 
-                If uxVar.t.State = 100 Then
+                If userAndClient.t.State = 100 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User is currently pending creation and cannot be updated."))
                 End If
 
-                If uxVar.t.State = 0 Then
+                If userAndClient.t.State = 0 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User is currently being created and cannot be updated."))
                 End If
 
-                If uxVar.t.State = -1 Then
+                If userAndClient.t.State = -1 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User failed to create and cannot be updated."))
                 End If
 
                 'pending update
-                If uxVar.t.State = 103 Then
+                If userAndClient.t.State = 103 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User is currently pending an update and cannot be updated."))
                 End If
 
-                If uxVar.t.State = 105 Then
+                If userAndClient.t.State = 105 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User is currently updating and cannot be updated."))
                 End If
 
-                If uxVar.t.State = 104 Then
+                If userAndClient.t.State = 104 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User is pending deletion and cannot be updated."))
                 End If
 
-                If uxVar.t.State = 107 Then
+                If userAndClient.t.State = 107 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User is currently deleting and cannot be updated."))
                 End If
 
-                If uxVar.t.State = -2 Then
+                If userAndClient.t.State = -2 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "User failed to delete and cannot be updated."))
                 End If
 
-                Dim ClientId As Integer = uxVar.t2.ID
+                Dim ClientId As Integer = userAndClient.t2.ID
 
                 Dim mfaEnabled As Boolean? = (From t In dbContext.dradario_ResellerClients.AsNoTracking()
                                               Where t.ID = ClientId
@@ -561,40 +561,40 @@ Namespace Controllers
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Failed to update user multi factor authentication."))
                 End Try
 
-                uxVar.t.WakeOnDemand = User.WakeOnDemand
-                uxVar.t.LocalDriveAccessEnabled = User.LocalDriveAccessEnabled
+                userAndClient.t.WakeOnDemand = User.WakeOnDemand
+                userAndClient.t.LocalDriveAccessEnabled = User.LocalDriveAccessEnabled
                 dbContext.SaveChanges()
 
-                If uxVar.t.Email Is Nothing Then uxVar.t.Email = ""
-                If uxVar.t.Phone Is Nothing Then uxVar.t.Phone = ""
+                If userAndClient.t.Email Is Nothing Then userAndClient.t.Email = ""
+                If userAndClient.t.Phone Is Nothing Then userAndClient.t.Phone = ""
 
                 Dim UpdateRequired As Boolean = False
-                If uxVar.t.FirstName.Equals(User.FirstName, StringComparison.CurrentCultureIgnoreCase) = False Then UpdateRequired = True
-                If uxVar.t.LastName.Equals(User.LastName, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
+                If userAndClient.t.FirstName.Equals(User.FirstName, StringComparison.CurrentCultureIgnoreCase) = False Then UpdateRequired = True
+                If userAndClient.t.LastName.Equals(User.LastName, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
                 If Username.Equals(User.UserName, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
-                If uxVar.t.Email.Equals(User.Email, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
-                If uxVar.t.Phone.Equals(User.Phone, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
-                If uxVar.t.CWPowerUser.Value <> 0 <> User.PowerUser Then UpdateRequired = True
-                If uxVar.t.CloudDrive.Value <> 0 <> User.MobileDrive Then UpdateRequired = True
+                If userAndClient.t.Email.Equals(User.Email, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
+                If userAndClient.t.Phone.Equals(User.Phone, StringComparison.InvariantCultureIgnoreCase) = False Then UpdateRequired = True
+                If userAndClient.t.CWPowerUser.Value <> 0 <> User.PowerUser Then UpdateRequired = True
+                If userAndClient.t.CloudDrive.Value <> 0 <> User.MobileDrive Then UpdateRequired = True
 
                 If UpdateRequired = True Then
 
-                    Dim userId As Integer = uxVar.t.ID
+                    Dim userId As Integer = userAndClient.t.ID
 
                     Dim ActivityHistory As New ActivityHistories.ActivityHistoryRecord
                     ActivityHistory.PartnerID = PartnerID
-                    ActivityHistory.ClientID = uxVar.t2.ID
-                    ActivityHistory.UserID = uxVar.t.ID
+                    ActivityHistory.ClientID = userAndClient.t2.ID
+                    ActivityHistory.UserID = userAndClient.t.ID
                     ActivityHistory.RequestedBy = User.UpdatedBy
 
-                    If uxVar.t.CWPowerUser = 0 AndAlso User.PowerUser = True Then
+                    If userAndClient.t.CWPowerUser = 0 AndAlso User.PowerUser = True Then
                         If String.IsNullOrWhiteSpace(User.PowerUserTemplate) Then
                             Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("PowerUserTemplate is required when PowerUser=True."))
                         End If
                         If String.IsNullOrWhiteSpace(User.PowerUserTemplateStorageType) Then
                             Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("PowerUserTemplateStorageType is required when PowerUser=True."))
                         End If
-                        Dim templates As List(Of Hypervisors.Template) = Hypervisor.GetTemplates(uxVar.t2.DataCenter)
+                        Dim templates As List(Of Hypervisors.Template) = Hypervisor.GetTemplates(userAndClient.t2.DataCenter)
                         Dim template As Hypervisors.Template = templates.Find(Function(f) f.Name.Equals(User.PowerUserTemplate, StringComparison.InvariantCultureIgnoreCase))
                         If template Is Nothing Then
                             Return Request.CreateResponse(HttpStatusCode.BadRequest, New HttpError("The supplied PowerUserTemplate is not valid."))
@@ -609,19 +609,19 @@ Namespace Controllers
                         For Each u In nonLicensedApps
                             u.InstalledOnDedicatedUserServer = 0
                         Next
-                        uxVar.t.PowerUserTemplate = User.PowerUserTemplate
-                        uxVar.t.PowerUserTemplateStorageType = User.PowerUserTemplateStorageType
-                        uxVar.t.UpgradedToPowerUserBy = User.UpdatedBy
-                        uxVar.t.UpgradedToPowerUserDateTime = Date.UtcNow
-                        uxVar.t.CWPowerUser = 1
-                        uxVar.t.CWPowerUserInitialServerAppsInstalled = 0
+                        userAndClient.t.PowerUserTemplate = User.PowerUserTemplate
+                        userAndClient.t.PowerUserTemplateStorageType = User.PowerUserTemplateStorageType
+                        userAndClient.t.UpgradedToPowerUserBy = User.UpdatedBy
+                        userAndClient.t.UpgradedToPowerUserDateTime = Date.UtcNow
+                        userAndClient.t.CWPowerUser = 1
+                        userAndClient.t.CWPowerUserInitialServerAppsInstalled = 0
                         ActivityHistory.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.UpgradeUserToPowerUser
                         ActivityHistories.WriteActivityHistory(ActivityHistory)
-                    ElseIf uxVar.t.CWPowerUser = 1 AndAlso User.PowerUser = False Then
-                        uxVar.t.DowngradedFromPowerUserBy = User.UpdatedBy
-                        uxVar.t.DowngradedFromPowerUserDateTime = Date.UtcNow
-                        uxVar.t.PowerUserTemplate = ""
-                        uxVar.t.CWPowerUser = 0
+                    ElseIf userAndClient.t.CWPowerUser = 1 AndAlso User.PowerUser = False Then
+                        userAndClient.t.DowngradedFromPowerUserBy = User.UpdatedBy
+                        userAndClient.t.DowngradedFromPowerUserDateTime = Date.UtcNow
+                        userAndClient.t.PowerUserTemplate = ""
+                        userAndClient.t.CWPowerUser = 0
                         ActivityHistory.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.DowngradeUserToStandardUser
                         ActivityHistories.WriteActivityHistory(ActivityHistory)
 
@@ -632,47 +632,47 @@ Namespace Controllers
                         Next
                     End If
 
-                    If uxVar.t.CloudDrive = 0 AndAlso User.MobileDrive = True Then
-                        uxVar.t.AddMobileDriveDateTime = Date.UtcNow
-                        uxVar.t.CloudDrive = 1
+                    If userAndClient.t.CloudDrive = 0 AndAlso User.MobileDrive = True Then
+                        userAndClient.t.AddMobileDriveDateTime = Date.UtcNow
+                        userAndClient.t.CloudDrive = 1
                         ActivityHistory.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.AddMobileDrive
                         ActivityHistories.WriteActivityHistory(ActivityHistory)
-                    ElseIf uxVar.t.CloudDrive = 1 AndAlso User.MobileDrive = False Then
-                        uxVar.t.RemovedMobileDriveDateTime = Date.UtcNow
-                        uxVar.t.CloudDrive = 0
+                    ElseIf userAndClient.t.CloudDrive = 1 AndAlso User.MobileDrive = False Then
+                        userAndClient.t.RemovedMobileDriveDateTime = Date.UtcNow
+                        userAndClient.t.CloudDrive = 0
                         ActivityHistory.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.RemoveMobileDrive
                         ActivityHistories.WriteActivityHistory(ActivityHistory)
                     End If
 
-                    uxVar.t.ModifiedBy = User.UpdatedBy
-                    uxVar.t.ModifiedDateTime = Date.UtcNow
-                    uxVar.t.PendingUpdate = 1
-                    uxVar.t.FirstName = User.FirstName.Trim
-                    uxVar.t.LastName = User.LastName.Trim
+                    userAndClient.t.ModifiedBy = User.UpdatedBy
+                    userAndClient.t.ModifiedDateTime = Date.UtcNow
+                    userAndClient.t.PendingUpdate = 1
+                    userAndClient.t.FirstName = User.FirstName.Trim
+                    userAndClient.t.LastName = User.LastName.Trim
 
                     If Username.Equals(User.UserName, StringComparison.InvariantCultureIgnoreCase) = False Then
                         ActivityHistory = New ActivityHistories.ActivityHistoryRecord
                         ActivityHistory.ActivityType = ActivityHistories.ActivityHistoryRecord.ActivityTypes.UpdateUserName
                         ActivityHistory.PartnerID = PartnerID
-                        ActivityHistory.ClientID = uxVar.t2.ID
-                        ActivityHistory.UserID = uxVar.t.ID
+                        ActivityHistory.ClientID = userAndClient.t2.ID
+                        ActivityHistory.UserID = userAndClient.t.ID
                         ActivityHistory.PreviousUserName = Username
                         ActivityHistory.RequestedBy = User.UpdatedBy
                         ActivityHistories.WriteActivityHistory(ActivityHistory)
 
-                        uxVar.t.UpdatedUserName = User.UserName.Trim
+                        userAndClient.t.UpdatedUserName = User.UserName.Trim
                     End If
 
-                    uxVar.t.CloudDrive = IIf(User.MobileDrive = True, 1, 0)
-                    uxVar.t.CWPowerUser = IIf(User.PowerUser = True, 1, 0)
+                    userAndClient.t.CloudDrive = IIf(User.MobileDrive = True, 1, 0)
+                    userAndClient.t.CWPowerUser = IIf(User.PowerUser = True, 1, 0)
 
 
-                    uxVar.t.Email = User.Email
-                    uxVar.t.Phone = User.Phone
+                    userAndClient.t.Email = User.Email
+                    userAndClient.t.Phone = User.Phone
 
 
-                    uxVar.t.CWPowerUserInitialServerAppsInstalled = 1
-                    uxVar.t.State = 103
+                    userAndClient.t.CWPowerUserInitialServerAppsInstalled = 1
+                    userAndClient.t.State = 103
 
                     dbContext.SaveChanges()
 

@@ -43,11 +43,11 @@ Namespace Controllers
             End If
 
             ' Validate the requested siteName
-            Dim wvdF As New WVDv2
+            Dim wvdHost As New WVDv2
             Dim requestedSite As site
 
             ' Only sites returned for this company are accepted, and the name match ignores case.
-            requestedSite = wvdF.getWVDSupportedSites(companyCode).Find(Function(f) f.name.Equals(siteName, StringComparison.InvariantCultureIgnoreCase))
+            requestedSite = wvdHost.getWVDSupportedSites(companyCode).Find(Function(f) f.name.Equals(siteName, StringComparison.InvariantCultureIgnoreCase))
 
             If requestedSite Is Nothing Then
                 Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested site is not found."))
@@ -80,7 +80,7 @@ Namespace Controllers
             ' The management token is for the company's data center. All WVD calls below reuse it.
             Dim accessToken As String = azureAuthHlpr.getAccessToken(AzureAuthenticate.AzureScope.Management, dataCenterID)
 
-            Dim hostPools As List(Of hostpool) = Await wvdF.getHostPools(accessToken, companyCode, requestedSite, hostPoolName)
+            Dim hostPools As List(Of hostpool) = Await wvdHost.getHostPools(accessToken, companyCode, requestedSite, hostPoolName)
 
             ' getHostPools returns Nothing when no pool with this name exists, so any non-Nothing
             ' list, even an empty one, is treated as a name clash.
@@ -98,7 +98,7 @@ Namespace Controllers
             End If
 
             ' Verify or create the WVDv2 workspace.
-            Dim workspaces As List(Of workspace) = Await wvdF.getWorkspaces(accessToken, companyCode, requestedSite, workspaceName)
+            Dim workspaces As List(Of workspace) = Await wvdHost.getWorkspaces(accessToken, companyCode, requestedSite, workspaceName)
 
             ' getWorkspaces also returns Nothing for a missing workspace. An existing workspace is
             ' reused as is, and the new desktop group is added to it further down.
@@ -150,7 +150,7 @@ Namespace Controllers
             If workspaces Is Nothing Then
                 ' The requested workspace does not exist, create it.
                 Dim newWksp As New newWorkspace
-                Await wvdF.postWorkspace(accessToken, requestedSite, companyCode, workspaceName, newWksp)
+                Await wvdHost.postWorkspace(accessToken, requestedSite, companyCode, workspaceName, newWksp)
             End If
 
             Dim cwMgrSvc As QuadaRixSoapClient = QuadaRixWS.CWManager(companyCode)
@@ -172,7 +172,7 @@ Namespace Controllers
             End If
 
             ' Create a new WVDv2 Host Pool
-            Dim newHp As hostpool = Await wvdF.postHostPool(accessToken, companyCode, requestedSite, hostPoolName, hostPool, maxSessionLimit)
+            Dim newHp As hostpool = Await wvdHost.postHostPool(accessToken, companyCode, requestedSite, hostPoolName, hostPool, maxSessionLimit)
 
             ' Create a new default WVDv2 Desktop Application Group and add it as a reference to the WVDv2 workspace
             Dim appGrp As New newApplicationGroup
@@ -181,20 +181,20 @@ Namespace Controllers
             ' The desktop group name is the pool name plus "-DAG", for example "Sales" becomes
             ' "Sales-DAG". The patch and the workspace reference below rebuild the same name, so
             ' all three must stay in step.
-            Await wvdF.postApplicationGroup(accessToken, requestedSite, workspaceName, hostPoolName, hostPoolName & "-DAG", appGrp)
+            Await wvdHost.postApplicationGroup(accessToken, requestedSite, workspaceName, hostPoolName, hostPoolName & "-DAG", appGrp)
 
             'Set the apllication groups friendlyname.
             Dim appGrpDesktop As New updateRMSessionDesktop
             appGrpDesktop.properties = New updateRMSessionDesktopProperties
             ' For a pool named "Sales" the friendly name is "Sales Desktop".
             appGrpDesktop.properties.friendlyName = hostPoolName & " Desktop"
-            Await wvdF.patchrmSessionDesktop(accessToken, requestedSite, hostPoolName & "-DAG", appGrpDesktop)
+            Await wvdHost.patchrmSessionDesktop(accessToken, requestedSite, hostPoolName & "-DAG", appGrpDesktop)
 
             ' Add the Desktop Application Group ID into the Workspace Desktop Application Group ID array
-            Await wvdF.putWorkspaceApplicationGroupReference(accessToken, requestedSite, workspaceName, hostPoolName & "-DAG")
+            Await wvdHost.putWorkspaceApplicationGroupReference(accessToken, requestedSite, workspaceName, hostPoolName & "-DAG")
 
             ' Request registration information
-            Dim regInfo As registrationInfo = Await wvdF.putRegistrationInfo(accessToken, requestedSite, hostPoolName)
+            Dim regInfo As registrationInfo = Await wvdHost.putRegistrationInfo(accessToken, requestedSite, hostPoolName)
 
             ' Create/request new virtual machines
             Dim serverRole As String = ""

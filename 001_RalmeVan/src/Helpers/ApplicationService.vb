@@ -125,8 +125,8 @@ Public Class ApplicationService
                         ' Each company is added to DynamicSecurityCompanyMembers once, compared by
                         ' lowercased code, even when several users or groups of that company
                         ' belong to one or more applications.
-                        Dim appFoundX = appService.DynamicSecurityCompanyMembers.Find(Function(f) f.CompanyCode = appServiceUser.CompanyCode)
-                        If appFoundX Is Nothing Then
+                        Dim companyMember = appService.DynamicSecurityCompanyMembers.Find(Function(f) f.CompanyCode = appServiceUser.CompanyCode)
+                        If companyMember Is Nothing Then
                             appService.DynamicSecurityCompanyMembers.Add(dynamicSecurityCompanyMember)
                         End If
                         ' Each application user is also copied into the service-wide user list. A
@@ -154,8 +154,8 @@ Public Class ApplicationService
                         Dim dynamicSecurityCompanyMember As New ApplicationServices.DynamicSecurityCompanyMember
                         dynamicSecurityCompanyMember.CompanyCode = appServiceGroup.CompanyCode
                         dynamicSecurityCompanyMember.CompanyName = appServiceGroup.CompanyName
-                        Dim appFoundX = appService.DynamicSecurityCompanyMembers.Find(Function(f) f.CompanyCode = appServiceGroup.CompanyCode)
-                        If appFoundX Is Nothing Then
+                        Dim companyMember = appService.DynamicSecurityCompanyMembers.Find(Function(f) f.CompanyCode = appServiceGroup.CompanyCode)
+                        If companyMember Is Nothing Then
                             appService.DynamicSecurityCompanyMembers.Add(dynamicSecurityCompanyMember)
                         End If
                         ' A separate instance goes into the service-wide group list, so setting a

@@ -18,13 +18,13 @@ Namespace Helpers
 
 
     Public Async Function CreatePreProvisionCITenant(email As String, name As String, company As String) As Task(Of ciPreProvisionResult)
-      Dim someCITenant As New ciPreProvisionTenant
-      someCITenant.notification = New ciTenantNotification With {.emailOwner = True, .registration = True}
-      someCITenant.preProvisionOwner = New ciPreProvisionOwner With {.email = email, .name = name, .company = company}
+      Dim preProvisionTenant As New ciPreProvisionTenant
+      preProvisionTenant.notification = New ciTenantNotification With {.emailOwner = True, .registration = True}
+      preProvisionTenant.preProvisionOwner = New ciPreProvisionOwner With {.email = email, .name = name, .company = company}
 
       Dim Serializer As New CommonHelperFunctions
       'CloudInsights Tenants Create
-      Dim SerializedTenant As String = Serializer.Serialize(Of ciPreProvisionTenant)(someCITenant)
+      Dim SerializedTenant As String = Serializer.Serialize(Of ciPreProvisionTenant)(preProvisionTenant)
       Dim FinalURL As New Uri(String.Format("{0}/tenants", APIUrls.CloudInsightsAPI))
       Dim httpHeaders As New Dictionary(Of String, String) From {
             {"Authorization", String.Format("Bearer {0}", System.Configuration.ConfigurationManager.AppSettings("CloudInsightsBlueAPIToken"))}

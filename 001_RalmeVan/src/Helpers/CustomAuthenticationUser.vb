@@ -96,35 +96,35 @@ Namespace Helpers
                     createUserId = xApUser.Id
                 Else
                     'Validate that this account is a valid ActiveDirectory user.
-                    Dim getPartnerAndClientX = (From t In dbContext.dradario_ClientUsers.AsNoTracking
+                    Dim clientUserMatches = (From t In dbContext.dradario_ClientUsers.AsNoTracking
                                                 Join tClient In dbContext.dradario_ResellerClients.AsNoTracking On t.ClientID Equals tClient.ID
                                                 Where t.UserName.[Equals](user.Username, StringComparison.InvariantCultureIgnoreCase) And t.Deleted = 0 And tClient.ResellerID = targetPartnerId
                                                 Select t.ID, tClient.ResellerID, tClient.DataCenter, tClient.ClientCode, t.UserName).ToList()
 
                     ' Matching is case-insensitive and only covers undeleted users of clients
                     ' owned directly by the target partner.
-                    If getPartnerAndClientX.Count = 0 Then
+                    If clientUserMatches.Count = 0 Then
                         Throw New Exception("The specified active directory user does not exist.")
                     End If
 
                     ' Single throws if the name matches more than one such client user.
-                    createUserId = CStr(getPartnerAndClientX.Single().ID)
+                    createUserId = CStr(clientUserMatches.Single().ID)
 
-                    Dim anUserX = (From t In dbContext.CustomAuthenticationUsers.AsNoTracking()
+                    Dim existingUsers = (From t In dbContext.CustomAuthenticationUsers.AsNoTracking()
                                    Where t.UserId = createUserId).ToList()
 
-                    If anUserX.Count > 0 Then
+                    If existingUsers.Count > 0 Then
                         Throw New DuplicateNameException("The specified username already exist.")
                     End If
 
                     ' ResellerID equals targetPartnerId because of the filter above, so it is not
                     ' null here.
-                    targetPartnerId = getPartnerAndClientX.Single().ResellerID.Value
+                    targetPartnerId = clientUserMatches.Single().ResellerID.Value
 
-                    Dim anUserY = From t In dbContext.CustomAuthenticationUsers.AsNoTracking()
+                    Dim linkedUsers = From t In dbContext.CustomAuthenticationUsers.AsNoTracking()
                                   Where t.UserId = createUserId
 
-                    If anUserY.Count() > 0 Then
+                    If linkedUsers.Count() > 0 Then
                         Throw New DuplicateNameException("The specified active directory user already exist.")
                     End If
 
@@ -132,9 +132,9 @@ Namespace Helpers
                     ' the user record is still saved. Delete sends False for the same client user.
                     Dim cwService As QuadaRix.QuadaRixSoapClient = Nothing
                     Try
-                        cwService = QuadaRixWS.CWManager2(getPartnerAndClientX.Single().DataCenter)
-                        cwService.ConfigureCWSAdmin(QuadaRixWS.GetAuthToken2(getPartnerAndClientX.Single().DataCenter), getPartnerAndClientX.Single().ClientCode,
-                                            getPartnerAndClientX.Single().UserName, True)
+                        cwService = QuadaRixWS.CWManager2(clientUserMatches.Single().DataCenter)
+                        cwService.ConfigureCWSAdmin(QuadaRixWS.GetAuthToken2(clientUserMatches.Single().DataCenter), clientUserMatches.Single().ClientCode,
+                                            clientUserMatches.Single().UserName, True)
                         cwService.Close()
                     Catch ex As Exception
                         If cwService IsNot Nothing Then cwService.Abort()
@@ -190,9 +190,9 @@ Namespace Helpers
 }
 
                         'Create primary role relationship with user
-                        Dim userChildRoleX = From t In idContext.CustomAuthenticationUserRoles Where t.UserId = userId And t.CustomAuthenticationRoleId = userRole.CustomAuthenticationRoleId
+                        Dim existingUserRole = From t In idContext.CustomAuthenticationUserRoles Where t.UserId = userId And t.CustomAuthenticationRoleId = userRole.CustomAuthenticationRoleId
 
-                        If userChildRoleX.Count() = 0 Then
+                        If existingUserRole.Count() = 0 Then
                             idContext.CustomAuthenticationUserRoles.Add(userRole)
                         End If
 
@@ -225,13 +225,13 @@ Namespace Helpers
                 ' that the user is not yet linked to, saved or queued, is added. The user therefore
                 ' always ends up with all primary roles, and the roles argument only decides which
                 ' child roles are assigned.
-                Dim roleX = (From t In idContext.CustomAuthenticationRoles Select t).ToList()
+                Dim allRoles = (From t In idContext.CustomAuthenticationRoles Select t).ToList()
 
-                Dim userRoleX = (From t In idContext.CustomAuthenticationUserRoles Where t.UserId = userId).ToList()
-                userRoleX.AddRange(idContext.CustomAuthenticationUserRoles.Local.Where(Function(f) f.UserId = userId))
+                Dim userRoles = (From t In idContext.CustomAuthenticationUserRoles Where t.UserId = userId).ToList()
+                userRoles.AddRange(idContext.CustomAuthenticationUserRoles.Local.Where(Function(f) f.UserId = userId))
 
-                For Each roleItem In roleX
-                    If userRoleX.Find(Function(f) f.CustomAuthenticationRoleId = roleItem.CustomAuthenticationRoleId) Is Nothing Then
+                For Each roleItem In allRoles
+                    If userRoles.Find(Function(f) f.CustomAuthenticationRoleId = roleItem.CustomAuthenticationRoleId) Is Nothing Then
                         Dim userRole As New CustomAuthenticationUserRole() With {
 .UserId = userId,
 .CustomAuthenticationRoleId = roleItem.CustomAuthenticationRoleId
@@ -260,9 +260,9 @@ Namespace Helpers
 }
 
                         'Create primary role relationship with user
-                        Dim userChildRoleX = From t In idContext.CustomAuthenticationUserRoles Where t.UserId = userId And t.CustomAuthenticationRoleId = userRole.CustomAuthenticationRoleId Select t
+                        Dim existingUserRole = From t In idContext.CustomAuthenticationUserRoles Where t.UserId = userId And t.CustomAuthenticationRoleId = userRole.CustomAuthenticationRoleId Select t
 
-                        If userChildRoleX.Count() = 0 Then
+                        If existingUserRole.Count() = 0 Then
                             idContext.CustomAuthenticationUserRoles.Add(userRole)
                         End If
 
@@ -289,13 +289,13 @@ Namespace Helpers
                     Next
                 End If
 
-                Dim roleX = (From t In idContext.CustomAuthenticationRoles Select t).ToList()
+                Dim allRoles = (From t In idContext.CustomAuthenticationRoles Select t).ToList()
 
-                Dim userRoleX = (From t In idContext.CustomAuthenticationUserRoles Where t.UserId = userId).ToList()
-                userRoleX.AddRange(idContext.CustomAuthenticationUserRoles.Local.Where(Function(f) f.UserId = userId))
+                Dim userRoles = (From t In idContext.CustomAuthenticationUserRoles Where t.UserId = userId).ToList()
+                userRoles.AddRange(idContext.CustomAuthenticationUserRoles.Local.Where(Function(f) f.UserId = userId))
 
-                For Each roleItem In roleX
-                    If userRoleX.Find(Function(f) f.CustomAuthenticationRoleId = roleItem.CustomAuthenticationRoleId) Is Nothing Then
+                For Each roleItem In allRoles
+                    If userRoles.Find(Function(f) f.CustomAuthenticationRoleId = roleItem.CustomAuthenticationRoleId) Is Nothing Then
                         Dim userRole As New CustomAuthenticationUserRole() With {
 .UserId = userId,
 .CustomAuthenticationRoleId = roleItem.CustomAuthenticationRoleId
@@ -358,19 +358,19 @@ Namespace Helpers
                 'if the active directory username does not exist in Identity table they may exist in CA Auth table but unable to authenticate
 
                 Using dbContext = New RalmeVanDbContext()
-                    Dim getPartnerAndClientX = From tUser In dbContext.dradario_ClientUsers.AsNoTracking
+                    Dim clientUserMatches = From tUser In dbContext.dradario_ClientUsers.AsNoTracking
                                                Join tClient In dbContext.dradario_ResellerClients.AsNoTracking On tUser.ClientID Equals tClient.ID
                                                Join tPartner In dbContext.dradario_Reseller.AsNoTracking On tClient.ResellerID Equals tPartner.ID
                                                Where tUser.UserName.[Equals](Username, StringComparison.InvariantCultureIgnoreCase) And tUser.Deleted = 0 And (tPartner.ID = partnerId Or tPartner.MasterPartner = partnerId)
 
-                    If getPartnerAndClientX.Count() > 0 Then
+                    If clientUserMatches.Count() > 0 Then
                         ' Single throws if more than one undeleted client user in this scope has
                         ' the name.
-                        Dim createUserId = getPartnerAndClientX.Single().tUser.ID.ToString()
+                        Dim createUserId = clientUserMatches.Single().tUser.ID.ToString()
 
-                        Dim anUserX = From t In dbContext.CustomAuthenticationUsers Where t.UserId = createUserId
+                        Dim existingUsers = From t In dbContext.CustomAuthenticationUsers Where t.UserId = createUserId
 
-                        If anUserX.Count() = 0 Then
+                        If existingUsers.Count() = 0 Then
                             response = "The requested username does not exist."
                         Else
                             'Delete the user from CA Auth user repository table.
@@ -386,9 +386,9 @@ Namespace Helpers
                             ' logged, and the function still returns an empty string.
                             Dim cwService As QuadaRix.QuadaRixSoapClient = Nothing
                             Try
-                                cwService = QuadaRixWS.CWManager2(getPartnerAndClientX.Single().tClient.DataCenter)
-                                cwService.ConfigureCWSAdmin(QuadaRixWS.GetAuthToken2(getPartnerAndClientX.Single().tClient.DataCenter), getPartnerAndClientX.Single().tClient.ClientCode,
-                                    getPartnerAndClientX.Single().tUser.UserName, False)
+                                cwService = QuadaRixWS.CWManager2(clientUserMatches.Single().tClient.DataCenter)
+                                cwService.ConfigureCWSAdmin(QuadaRixWS.GetAuthToken2(clientUserMatches.Single().tClient.DataCenter), clientUserMatches.Single().tClient.ClientCode,
+                                    clientUserMatches.Single().tUser.UserName, False)
                                 cwService.Close()
                             Catch ex As Exception
                                 If cwService IsNot Nothing Then cwService.Abort()

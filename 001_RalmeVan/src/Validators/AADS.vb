@@ -4,25 +4,25 @@ Public Class AADS
 
     Public Shared Function ActiveDirectoryClientCountValidation(ByVal DataCenter As String) As String
 
-        Dim axw As RalmeVan.QuadaRix.QuadaRixSoapClient
-        axw = QuadaRixWS.CWManager2(DataCenter)
+        Dim quadaRixClient As RalmeVan.QuadaRix.QuadaRixSoapClient
+        quadaRixClient = QuadaRixWS.CWManager2(DataCenter)
 
         Dim token = QuadaRixWS.GetAuthToken2(DataCenter)
-        Dim activeDirectoryType = axw.GetActiveDirectoryType(token)
+        Dim activeDirectoryType = quadaRixClient.GetActiveDirectoryType(token)
 
-        axw.Close()
+        quadaRixClient.Close()
 
         ' Only AADDS data centers are limited; other directory types skip the database check.
         If activeDirectoryType = QuadaRix.directoryServiceType.AADDS Then
 
-            Using AAADBC As New RalmeVan.Data.RalmeVanDbContext
+            Using db As New RalmeVan.Data.RalmeVanDbContext
 
-                Dim CCCount As Integer = AAADBC.dradario_ResellerClients.AsNoTracking _
+                Dim clientCount As Integer = db.dradario_ResellerClients.AsNoTracking _
                                                   .Where(Function(t) t.DataCenter.Equals(DataCenter, StringComparison.InvariantCultureIgnoreCase) And t.Deleted = 0) _
                                                   .Count()
 
                 ' One non-deleted client in this data center already blocks creating another.
-                If CCCount > 0 Then
+                If clientCount > 0 Then
                     Return "Maximum clients created. Only one client can be created when using Azure Active Directory Services."
                 End If
             End Using
