@@ -1703,7 +1703,6 @@ CREATE TABLE IF NOT EXISTS `PricingData_Price` (
   PRIMARY KEY (`PricingID`)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
--- issue 8
 CREATE TABLE IF NOT EXISTS `dradario_Departments` (
   `ID` INT NOT NULL AUTO_INCREMENT,
   `ResellerID` INT NULL,
@@ -1746,7 +1745,6 @@ ALTER TABLE `dradario_ResellerClients`
 ALTER TABLE `dradario_DataCenters`
   ADD COLUMN IF NOT EXISTS `ClassRef` LONGTEXT NULL;
 
--- issue 12
 CREATE TABLE IF NOT EXISTS `Environments` (
   `EnvironmentId` INT NOT NULL AUTO_INCREMENT,
   `PartnerId` INT NOT NULL,

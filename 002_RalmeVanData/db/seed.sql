@@ -93,7 +93,6 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (1, '6f1b2d4e-8a3c-4b5d-9e7f-0a1b2c3d4e5f', '981407bf55c08d4cf58e601c0b9eb50d', 1, 0, UTC_TIMESTAMP(), 'seed');
 
--- issue 7
 -- Dashboard back-end API user: dashapi / RalmeVan-Dash-2024! (Identity role Admin, partner rvm),
 -- APIKey b6aea8391216f9fe0a293b700fb7b742; it calls CustomAuthenticationUser/Authenticate.
 -- Dashboard (custom-authentication) user of partner rvm: dash.admin@example.com / RalmeVan-Dashboard-2024!
@@ -134,7 +133,7 @@ INSERT IGNORE INTO `CustomAuthenticationUserChildRoles` (`CustomAuthenticationUs
 
 -- The QuadaRix API version deployed at dc1 (Utilities.GetPartnerAPISupportInfo reads it at sign-in).
 UPDATE `dradario_DataCenters` SET `DeployedQuadaRixAPIVersion` = '1.0.0.0' WHERE `DataCenterId` = 1 AND `DeployedQuadaRixAPIVersion` IS NULL;
--- issue 9: users, groups, ASAP scripts and provisioning collections.
+-- Users, groups, ASAP scripts and provisioning collections.
 --   dc2 (DataCenterId 900) is an AADDS data centre: AzureAD_TenantID is dc1's tenant, whose directory the
 --   graph.microsoft.com stand-in keeps (stubs/OutsideServices/settings.json "graphDirectory"); its default
 --   site has dc1's Graph app. Clients of partner rvm: rv9cw (Cloud Workspace, dc1), rv9ns (No Services, dc1,
@@ -169,21 +168,21 @@ INSERT IGNORE INTO `CompanyCode`
   (`CompanyCodeId`, `CompanyCode`, `CompanyName`, `Active`, `ResellerCode`, `CreatedDate`, `DataCenter`, `ClientType`, `State`,
    `ProvisioningCollectionId`)
 VALUES
-  (900, 'rv9cw', 'Issue9 Workspace Client', 1, 'rvm', UTC_TIMESTAMP(), 'dc1', 1, 200, NULL),
-  (901, 'rv9ns', 'Issue9 Standard Client', 1, 'rvm', UTC_TIMESTAMP(), 'dc1', 4, 200, NULL),
-  (902, 'rvad', 'Issue9 AADDS Client', 1, 'rvm', UTC_TIMESTAMP(), 'dc2', 1, 200, NULL),
-  (903, 'rv9cache', 'Issue9 Cached Company', 0, 'rvm', UTC_TIMESTAMP(), 'dc1', 1, 1, 900);
+  (900, 'rv9cw', 'Seeded Workspace Client', 1, 'rvm', UTC_TIMESTAMP(), 'dc1', 1, 200, NULL),
+  (901, 'rv9ns', 'Seeded Standard Client', 1, 'rvm', UTC_TIMESTAMP(), 'dc1', 4, 200, NULL),
+  (902, 'rvad', 'Seeded AADDS Client', 1, 'rvm', UTC_TIMESTAMP(), 'dc2', 1, 200, NULL),
+  (903, 'rv9cache', 'Seeded Cached Company', 0, 'rvm', UTC_TIMESTAMP(), 'dc1', 1, 1, 900);
 
 INSERT IGNORE INTO `dradario_ResellerClients`
   (`ID`, `ResellerID`, `CompanyName`, `ClientCode`, `Address1`, `City`, `State`, `Zip`, `Country`, `Phone`,
    `ClientLoginIdentifier`, `Deleted`, `CreatedBy`, `CreatedDateTime`, `TimeZone`, `AccountCreated`, `PendingDelete`,
    `PendingUpdate`, `DataCenter`, `NewClientType`, `MFAEnabled`)
 VALUES
-  (900, 1, 'Issue9 Workspace Client', 'rv9cw', '9 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0109',
+  (900, 1, 'Seeded Workspace Client', 'rv9cw', '9 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0109',
    '@rv9cw.local', 0, 'seed', UTC_TIMESTAMP(), 'UTC', 1, 0, 0, 'dc1', 1, 0),
-  (901, 1, 'Issue9 Standard Client', 'rv9ns', '9 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0109',
+  (901, 1, 'Seeded Standard Client', 'rv9ns', '9 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0109',
    '@rv9ns.local', 0, 'seed', UTC_TIMESTAMP(), 'UTC', 1, 0, 0, 'dc1', 4, 0),
-  (902, 1, 'Issue9 AADDS Client', 'rvad', '9 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0109',
+  (902, 1, 'Seeded AADDS Client', 'rvad', '9 Main Street', 'Springfield', 'IL', '62701', 'US', '555-0109',
    '@rvad.onmicrosoft.com', 0, 'seed', UTC_TIMESTAMP(), 'UTC', 1, 0, 0, 'dc2', 1, 0);
 
 INSERT IGNORE INTO `dradario_ClientUsers`
@@ -199,7 +198,7 @@ INSERT IGNORE INTO `ProvisioningCollections`
   (`ProvisioningCollectionId`, `Name`, `Description`, `DataCenter`, `DefaultDataShareDrive`, `MinimumCacheLevel`, `Status`,
    `OperatingSystem`, `Version`, `CreatedDateTime`, `PartnerId`, `ProvisioningCollectionTypeId`)
 VALUES
-  (900, 'Issue9 Collection', 'Seeded collection', 'dc1', 'D', 1, 'Available', 'Windows Server 2019', 1, UTC_TIMESTAMP(), 1, 1);
+  (900, 'Seeded Collection', 'Seeded collection', 'dc1', 'D', 1, 'Available', 'Windows Server 2019', 1, UTC_TIMESTAMP(), 1, 1);
 
 INSERT IGNORE INTO `ProvisioningCollectionServers`
   (`ProvisioningCollectionServerId`, `ProvisioningCollectionId`, `HyperVisorTemplateName`, `StorageType`, `ServerRoleId`,
@@ -214,7 +213,7 @@ INSERT IGNORE INTO `ASAPRepositoryScripts`
   (`ASAPRepositoryScriptId`, `PartnerId`, `Name`, `Script`, `Arguments`, `ExecuteWith`, `CreatedDateTime`, `CreatedBy`,
    `ScriptFileName`, `DocumentationURL`)
 VALUES
-  (900, 1, 'Issue9 Disk Cleanup', 'Remove-Item C:\\Temp\\* -Recurse', '-Force', 'PowerShell', UTC_TIMESTAMP(), 'seed',
+  (900, 1, 'Seeded Disk Cleanup', 'Remove-Item C:\\Temp\\* -Recurse', '-Force', 'PowerShell', UTC_TIMESTAMP(), 'seed',
    'cleanup.ps1', 'https://example.com/cleanup');
 
 INSERT IGNORE INTO `ASAPActivities`
@@ -223,9 +222,9 @@ INSERT IGNORE INTO `ASAPActivities`
    `DataCenter`, `Description`, `Name`)
 VALUES
   (900, 1, 900, 900, 900, 1, UTC_TIMESTAMP(), 'seed', 'Recurring', 'Daily', '02:00:00', 'dc1', 'Nightly cleanup',
-   'Issue9 Nightly Cleanup');
+   'Seeded Nightly Cleanup');
 
--- issue 9: a distributor API user i9distributor / RalmeVan-Api-2024! (APIKey 9d15d1b7e8f04c2a9b3e6f7a8c9d0e19,
+-- A distributor API user i9distributor / RalmeVan-Api-2024! (APIKey 9d15d1b7e8f04c2a9b3e6f7a8c9d0e19,
 -- distributor 900) and the distributor's metadata item i9dist/k/color, for MetaDataDictionary/Distributor.
 INSERT IGNORE INTO `AspNetUsers`
   (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
@@ -236,12 +235,11 @@ VALUES
    '9e0d0c0b-0a09-4908-9706-000000000901', 0, 0, NULL, 1, 0, 'i9distributor');
 INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
   SELECT '9e0d0c0b-0a09-4908-9706-000000000900', `Id` FROM `AspNetRoles` WHERE `Name` IN ('PartnerAPIUser', 'Distributor');
-INSERT IGNORE INTO `Distributors` (`DistributorId`, `Name`) VALUES (900, 'Issue9 Distributor');
+INSERT IGNORE INTO `Distributors` (`DistributorId`, `Name`) VALUES (900, 'Seeded Distributor');
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`, `DistributorId`) VALUES
   (900, '9e0d0c0b-0a09-4908-9706-000000000900', '9d15d1b7e8f04c2a9b3e6f7a8c9d0e19', 1, 0, UTC_TIMESTAMP(), 'seed', 900);
 INSERT IGNORE INTO `MetaDataDictionaries` (`MetaDataDictionaryId`, `AttributeValue`, `Context`, `Key`, `PartnerId`, `AttributeName`, `DistributorId`) VALUES
   (900, 'green', 'i9dist', 'k', NULL, 'color', 900);
--- issue 11
 -- Report and activity-history rows over 1-3 March 2024: a client `rvsc` of the sub-partner rvs, an
 -- application service `rvas` of rvm with one application, entity counts (none on 2 March), activity
 -- of each kind the ActivityHistory reports read, admin sign-ins, and an admin role with a child role.
@@ -313,7 +311,6 @@ INSERT IGNORE INTO `CustomAuthenticationRoles` (`CustomAuthenticationRoleId`, `R
 INSERT IGNORE INTO `CustomAuthenticationChildRoles` (`CustomAuthenticationChildRoleId`, `CustomAuthenticationRoleId`, `RoleName`) VALUES
   (1100, 1100, 'View Reports');
 
--- issue 10
 -- API users (password RalmeVan-Api-2024!, the hash above): rvadmin10 (Admin; custom role
 -- AdminRemoteTechnician with child WriteAccess), rvdistributor10 (Distributor of distributor 1000,
 -- which may make sub-partners), rvpam10 (PartnerAPIUser of rvm with the custom role
@@ -392,7 +389,7 @@ VALUES
 INSERT IGNORE INTO `cwbradeza_ResellerConfiguredDataCenter` (`ResellerConfiguredDataCenterId`, `ResellerID`, `DataCenterCode`) VALUES
   (1000, 1, 'dc10');
 
--- issue 8: data centre dc8 (QuadaRix API 5.4 at the stand-in) with a shared, available provisioning
+-- Data centre dc8 (QuadaRix API 5.4 at the stand-in) with a shared, available provisioning
 -- collection (800) for new Cloud Workspace clients and application services (the tests add the cached
 -- companies, State 1, that these take); catalogue applications 800 and 801; API user apiadmin8 (roles PartnerAPIUser and Admin,
 -- password as apiuser's, API key 8a8d7b2c0e1f4a5b9c3d6e7f8a9b0c18) of master partner rv8 (ID 800, custom
@@ -434,8 +431,8 @@ INSERT IGNORE INTO `dradario_Applications`
    `MultipleVersionsAllowed`, `HideFromPartners`, `AppMustBeAssociated`, `LicenseRequired`, `NoUserDesktopIcon`, `Deleted`,
    `ResellerID`, `VisibleToAllSubPartners`)
 VALUES
-  (800, 'Issue8 Editor', 'seed', 0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
-  (801, 'Issue8 Viewer', 'seed', 0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1);
+  (800, 'Catalogue Editor', 'seed', 0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+  (801, 'Catalogue Viewer', 'seed', 0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1);
 
 INSERT IGNORE INTO `AspNetUsers`
   (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
@@ -451,17 +448,17 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (800, '6f1b2d4e-8a3c-4b5d-9e7f-0a1b2c3d0800', '8a8d7b2c0e1f4a5b9c3d6e7f8a9b0c18', 800, 0, UTC_TIMESTAMP(), 'seed');
 
--- issue 8: the provisioning steps that new clients and application services list as Pending
+-- The provisioning steps that new clients and application services list as Pending
 -- (Utilities.InsertDefaultProvisioningStatuses; clients without services skip 1 and 2).
 INSERT IGNORE INTO `ProvisioningStatusActions` (`ProvisioningStatusActionId`, `Action`) VALUES
   (1, 'Create Servers'), (2, 'Install Applications'), (3, 'Create Directory'), (4, 'Create Users'),
   (5, 'Create Groups'), (6, 'Configure Access'), (7, 'Configure Remote Apps'), (8, 'Send Notifications');
 
--- issue 8 and 11: the company code row of the application service rvas (GetApplicationService reads it)
+-- The company code row of the application service rvas (GetApplicationService reads it)
 INSERT IGNORE INTO `CompanyCode` (`CompanyCodeId`, `CompanyCode`, `CompanyName`, `Active`, `ResellerCode`, `CreatedDate`, `DataCenter`, `ClientType`, `State`)
 VALUES (899, 'rvas', 'RalmeVan App Service', 1, 'rvm', '2024-03-01 00:00:00', 'dc1', 3, 200);
 
--- issue 13: an API user of partner rvm with the Admin role (same password as apiuser), for the
+-- An API user of partner rvm with the Admin role (same password as apiuser), for the
 -- Admin-only routes (Marketplace, WVD's global administrators).
 INSERT IGNORE INTO `AspNetUsers`
   (`Id`, `Email`, `EmailConfirmed`, `PasswordHash`, `SecurityStamp`, `PhoneNumberConfirmed`, `TwoFactorEnabled`,
@@ -474,15 +471,14 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
   SELECT '6f1b2d4e-8a3c-4b5d-9e7f-000000001300', `Id` FROM `AspNetRoles` WHERE `Name` = 'Admin';
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (1300, '6f1b2d4e-8a3c-4b5d-9e7f-000000001300', 'a13e0c5b7d9f4e21b3c6d8e0f2a4b613', 1, 0, UTC_TIMESTAMP(), 'seed');
--- issue 13: dc1's default site gets the Azure subscription and resource group that the virtual
+-- dc1's default site gets the Azure subscription and resource group that the virtual
 -- desktops (WVDv2) live in, at the Resource Manager stand-in.
 UPDATE `DataCenterSites` SET `SubscriptionId` = '5a1b2c3d-0013-4e5f-8a9b-0c1d2e3f4a13', `ResourceGroup` = 'rg-dc1'
   WHERE `DataCenterSiteId` = 1 AND `SubscriptionId` IS NULL;
--- issue 13: a service-broker authorization key of no single partner (PartnerId 0).
+-- A service-broker authorization key of no single partner (PartnerId 0).
 INSERT IGNORE INTO `ServiceBrokerAuthorizationKeys` (`ServiceBrokerAuthorizationKeyId`, `AuthorizationKey`, `PartnerId`) VALUES
   (1300, 'rv-service-broker-key-1300', 0);
 
--- issue 12
 -- An administrator API user of partner rvm (same password as apiuser, API key below) for the
 -- Admin-only routes (CWAzureRM, CloudInsights pre-provisioning, data-centre provisioning logs).
 INSERT IGNORE INTO `AspNetUsers`
@@ -497,7 +493,6 @@ INSERT IGNORE INTO `AspNetUserRoles` (`UserId`, `RoleId`)
 INSERT IGNORE INTO `APIUsers` (`APIUsersID`, `UserId`, `APIKey`, `PartnerID`, `ReadOnly`, `CreatedDate`, `CreatedBy`) VALUES
   (1200, '1200a0b1-c2d3-4e5f-8a6b-7c8d9e0f1a2b', '12d0c1a2b3c4d5e6f7a8b9c0d1e2f3a4', 1, 0, UTC_TIMESTAMP(), 'seed');
 
--- issue 20
 -- A data-centre provisioning API user of partner rvm (same password as apiuser, API key below), with
 -- the Identity role DataCenterProvisioning only; it signs in with PartnerCode rvm and the
 -- DataCenterProvisioningCode of one of rvm's provisioning requests (the cjDeploy routes).

@@ -23,7 +23,7 @@ Public Class ASAPTests
     <Fact>
     Public Sub RepositoryScriptsAreListedShownAndCloned()
         Assert.Contains(GetJson("ASAP/Repository"), Function(s) CInt(s("ASAPScriptId")) = 900)
-        Assert.Equal("Issue9 Disk Cleanup", GetJson("ASAP/Repository/900")("Name").ToString())
+        Assert.Equal("Seeded Disk Cleanup", GetJson("ASAP/Repository/900")("Name").ToString())
         Dim name = "clone" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim clone = JObject.Parse(Api.Text(Api.Send("POST", "ASAP/Repository/Clone/900/" & name, "", SignIn.WithToken(Token))))
         Assert.NotEqual(900, CInt(clone("ASAPScriptId")))

@@ -1,7 +1,7 @@
 Imports Newtonsoft.Json.Linq
 
 ''' <summary>
-''' The ActivityHistory reports over the activity that seed.sql (issue 11) puts on 1-3 March 2024.
+''' The ActivityHistory reports over the activity that seed.sql puts on 1-3 March 2024.
 ''' </summary>
 Public Class ActivityHistoryTests
 

@@ -63,7 +63,7 @@ Public Class ApplicationServiceTests
         Assert.Equal(HttpStatusCode.OK, license.StatusCode)
         Assert.Single(ClientTests.GetJson(token, "ApplicationService/Application/" & id)("Licenses"))
         Dim report = ClientTests.GetJson(token, "ApplicationService/ApplicationMonitoring/" & codes.Service & "/" & id & "?StartDateUTC=2026-01-01&EndDateUTC=2026-01-31")
-        Assert.Equal("Issue8 Viewer", report("ApplicationName").ToString())
+        Assert.Equal("Catalogue Viewer", report("ApplicationName").ToString())
 
         Using db = Database.Context()
             Dim serviceId = db.ApplicationServices.Single(Function(t) t.ApplicationServiceCode = codes.Service).ApplicationServiceId

@@ -15,7 +15,7 @@ Public Class ApplicationTests
         Assert.Contains(ClientTests.GetJson(token, "Application"), Function(a) CInt(a("ApplicationID")) = 800)
         Assert.Equal(HttpStatusCode.Forbidden, Api.Send("GET", "Application/DefaultList", headers:=SignIn.WithToken(token)).StatusCode)
         Dim admin = SignIn.Token(AdminUser, apiKey:=AdminKey)
-        Assert.Contains(ClientTests.GetJson(admin, "Application/DefaultList"), Function(a) a("ApplicationName").ToString() = "Issue8 Editor")
+        Assert.Contains(ClientTests.GetJson(admin, "Application/DefaultList"), Function(a) a("ApplicationName").ToString() = "Catalogue Editor")
         Dim code = ClientTests.NewCloudWorkspaceClient(token)
         Assert.Equal(JTokenType.Array, ClientTests.GetJson(token, "Application/Paths?CompanyCodeOrApplicationServiceCode=" & code).Type)
         Assert.NotEmpty(ClientTests.GetJson(token, "Application/Paths?ProvisioningCollectionId=800"))

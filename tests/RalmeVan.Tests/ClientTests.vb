@@ -192,7 +192,7 @@ Public Class ClientTests
         End Using
 
         Dim report = GetJson(token, "Client/CloudWorkspace/Application/Monitoring/" & code & "/" & id & "?StartDateUTC=2026-01-01&EndDateUTC=2026-01-31")
-        Assert.Equal("Issue8 Viewer", report("ApplicationName").ToString())
+        Assert.Equal("Catalogue Viewer", report("ApplicationName").ToString())
         Assert.Equal(JTokenType.Array, GetJson(token, "Client/CloudWorkspace/Application/AppLocker/" & code & "/" & id).Type)
         Assert.Equal(JTokenType.Boolean, GetJson(token, "Client/Imported/" & code).Type)
         Assert.True(CInt(GetJson(token, "Client/DelayedDelete/" & code)) >= 0)

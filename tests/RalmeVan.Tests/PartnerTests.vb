@@ -5,7 +5,7 @@ Public Class PartnerTests
     Friend Const Password As String = "Passw0rd!x"
 
     Friend Shared Function Body(ParamArray pairs As Object()) As String
-        Dim json As New JObject From {{"CompanyName", "Issue10 Partner"}, {"Address1", "1 Road"}, {"City", "Town"}, {"State", "IL"}, {"Zip", "62701"},
+        Dim json As New JObject From {{"CompanyName", "Seeded Test Partner"}, {"Address1", "1 Road"}, {"City", "Town"}, {"State", "IL"}, {"Zip", "62701"},
             {"Country", "US"}, {"Phone", "555-0110"}, {"WebSite", "https://x.example"}, {"ContactFirstName", "Ann"}, {"ContactLastName", "Lee"},
             {"ContactEmailAddress", "ann@example.com"}, {"UpdatedBy", "test"}, {"CreatedBy", "test"}}
         For i = 0 To pairs.Length - 1 Step 2

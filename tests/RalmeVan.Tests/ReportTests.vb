@@ -1,7 +1,7 @@
 Imports Newtonsoft.Json.Linq
 
 ''' <summary>
-''' The Report routes over the rows that seed.sql (issue 11) puts on 1-3 March 2024.
+''' The Report routes over the rows that seed.sql puts on 1-3 March 2024.
 ''' </summary>
 Public Class ReportTests
 

@@ -1,6 +1,6 @@
 Imports Newtonsoft.Json.Linq
 
-''' <summary>Users of the seeded issue 9 clients: rv9ns (No Services), rv9cw (Cloud Workspace, dc1), rvad (Cloud Workspace on the AADDS data centre dc2).</summary>
+''' <summary>Users of the seeded clients rv9ns (No Services), rv9cw (Cloud Workspace, dc1), rvad (Cloud Workspace on the AADDS data centre dc2).</summary>
 Public Class UserTests
 
     Private ReadOnly Token As String = SignIn.Token()
