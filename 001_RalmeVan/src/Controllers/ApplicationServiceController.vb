@@ -308,7 +308,7 @@ Namespace Controllers
 				' An existing company code in state 1 for this data center and collection is
 				' reused before asking the remote service for a new one.
 				Dim tCompCode = (From t In db.CompanyCodes.AsNoTracking Where t.DataCenter.Equals(AppService.DataCenter, StringComparison.InvariantCultureIgnoreCase) And
-										 t.ProvisioningCollectionId = AppService.ProvisioningCollectionId And t.State = 1).ToList
+										 t.ProvisioningCollectionId = AppService.ProvisioningCollectionId And t.State = Helpers.States.State.InCompanyCache).ToList
 				Dim tAppService As New RalmeVan.Data.ApplicationService
 
 				'Obtain the CWMX application service code.
@@ -368,8 +368,8 @@ Namespace Controllers
 				tCompanyCode.CompanyName = AppService.Name
 				tCompanyCode.ResellerCode = partnerCode
 				' State 100 is the pending-creation state rejected by PutAppService.
-				tCompanyCode.ClientType = 3
-				tCompanyCode.State = 100
+				tCompanyCode.ClientType = Helpers.ClientTypes.ClientType.ApplicationServiceProvider
+				tCompanyCode.State = Helpers.States.State.PendingCreation
 				tCompanyCode.ProvisioningCollectionId = AppService.ProvisioningCollectionId
 
 				Try
@@ -545,39 +545,39 @@ Namespace Controllers
 								   Where t.ApplicationServiceCode.Equals(ApplicationServiceCode, StringComparison.InvariantCultureIgnoreCase)).Single
 
 				'Do not allow this application service to be updated if it is in any of the following states.
-				If tAppService.tCompCode.State = 100 Then
+				If tAppService.tCompCode.State = Helpers.States.State.PendingCreation Then
 					Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Application service is currently pending creation and cannot be updated."))
 				End If
 
-				If tAppService.tCompCode.State = 0 Then
+				If tAppService.tCompCode.State = Helpers.States.State.Creating Then
 					Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Application service is currently being created and cannot be updated."))
 				End If
 
-				If tAppService.tCompCode.State = -1 Then
+				If tAppService.tCompCode.State = Helpers.States.State.CreationFailed Then
 					Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Application service failed to create and cannot be updated."))
 				End If
 
-				If tAppService.tCompCode.State = 103 Then
+				If tAppService.tCompCode.State = Helpers.States.State.PendingUpdate Then
 					Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Application service is currently pending an update and cannot be updated."))
 				End If
 
-				If tAppService.tCompCode.State = 105 Then
+				If tAppService.tCompCode.State = Helpers.States.State.Updating Then
 					Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Application service is currently updating and cannot be updated."))
 				End If
 
-				If tAppService.tCompCode.State = 106 Then
+				If tAppService.tCompCode.State = Helpers.States.State.UpdateFailed Then
 					Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Application service failed to update and cannot be updated."))
 				End If
 
-				If tAppService.tCompCode.State = 104 Then
+				If tAppService.tCompCode.State = Helpers.States.State.PendingDelete Then
 					Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Application service is pending deletion and cannot be updated."))
 				End If
 
-				If tAppService.tCompCode.State = 107 Then
+				If tAppService.tCompCode.State = Helpers.States.State.Deleting Then
 					Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Application service is currently deleting and cannot be updated."))
 				End If
 
-				If tAppService.tCompCode.State = -2 Then
+				If tAppService.tCompCode.State = Helpers.States.State.DeleteFailed Then
 					Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Application service failed to delete and cannot be updated."))
 				End If
 
@@ -592,7 +592,7 @@ Namespace Controllers
 				tAppService.t.Name = AppService.Name
 
 				'Prepare the company code status for the update.
-				tAppService.tCompCode.State = 103
+				tAppService.tCompCode.State = Helpers.States.State.PendingUpdate
 
 				tAppService.t.UpdatedBy = AppService.UpdatedBy
 				tAppService.t.UpdatedDateTime = DateTime.UtcNow

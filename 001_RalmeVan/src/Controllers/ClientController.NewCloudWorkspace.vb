@@ -328,7 +328,7 @@ Namespace Controllers
                 Dim lstCompanies As List(Of RalmeVan.Data.CompanyCode) = (From t In db.CompanyCodes.AsNoTracking
                                                                             Where t.DataCenter.Equals(NewCloudWorkspaceClient.DataCenter, StringComparison.InvariantCultureIgnoreCase) _
                         And t.ProvisioningCollectionId = NewCloudWorkspaceClient.ProvisioningCollectionId _
-                        And t.State = 1).ToList
+                        And t.State = Helpers.States.State.InCompanyCache).ToList
 
                 Dim manager As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager2(NewCloudWorkspaceClient.DataCenter)
 
@@ -369,11 +369,11 @@ Namespace Controllers
                 ' code returned by GetCompanyCode must already exist in that table. Setting State
                 ' to 100 moves the row out of the State 1 pool queried earlier, so the same code
                 ' is not handed to another client.
-                oCompanyCode.ClientType = 1
+                oCompanyCode.ClientType = Helpers.ClientTypes.ClientType.CloudWorkspace
                 oCompanyCode.Active = True
                 oCompanyCode.CompanyName = NewCloudWorkspaceClient.CompanyName
                 oCompanyCode.ResellerCode = strPartnerCode
-                oCompanyCode.State = 100
+                oCompanyCode.State = Helpers.States.State.PendingCreation
                 oCompanyCode.ProvisioningCollectionId = NewCloudWorkspaceClient.ProvisioningCollectionId
 
                 ' This one save commits the new client and the company code update together. Every

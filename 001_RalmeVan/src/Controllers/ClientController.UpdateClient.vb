@@ -121,21 +121,21 @@ Namespace Controllers
 
                 ' Clients that are being created, updated or deleted, or whose creation or
                 ' deletion failed, are refused. Any other state falls through and can be updated.
-                If cpr.tCompCode.State = 100 Then
+                If cpr.tCompCode.State = Helpers.States.State.PendingCreation Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Client is currently pending creation and cannot be updated."))
-                ElseIf cpr.tCompCode.State = 0 Then
+                ElseIf cpr.tCompCode.State = Helpers.States.State.Creating Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Client is currently being created and cannot be updated."))
-                ElseIf cpr.tCompCode.State = -1 Then
+                ElseIf cpr.tCompCode.State = Helpers.States.State.CreationFailed Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Client failed to create and cannot be updated."))
-                ElseIf cpr.tCompCode.State = 103 Then
+                ElseIf cpr.tCompCode.State = Helpers.States.State.PendingUpdate Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Client is currently pending an update and cannot be updated."))
-                ElseIf cpr.tCompCode.State = 105 Then
+                ElseIf cpr.tCompCode.State = Helpers.States.State.Updating Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Client is currently updating and cannot be updated."))
-                ElseIf cpr.tCompCode.State = 104 Then
+                ElseIf cpr.tCompCode.State = Helpers.States.State.PendingDelete Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Client is pending deletion and cannot be updated."))
-                ElseIf cpr.tCompCode.State = 107 Then
+                ElseIf cpr.tCompCode.State = Helpers.States.State.Deleting Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Client is currently deleting and cannot be updated."))
-                ElseIf cpr.tCompCode.State = -2 Then
+                ElseIf cpr.tCompCode.State = Helpers.States.State.DeleteFailed Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Client failed to delete and cannot be updated."))
                 End If
 
@@ -283,7 +283,7 @@ Namespace Controllers
                     clientUpdate.ClientId = cpr.t.ID
                     adc.PendingClientUpdates.Add(clientUpdate)
                     cpr.t.PendingUpdate = 1
-                    cpr.tCompCode.State = 103
+                    cpr.tCompCode.State = Helpers.States.State.PendingUpdate
                 End If
 
                 ' A single SaveChanges commits the field changes, the pending update row and the

@@ -211,11 +211,11 @@ Namespace Controllers
                 Dim companyCodeData = db.CompanyCodes.Single(Function(t) t.CompanyCode1.Equals(companyCode, StringComparison.InvariantCultureIgnoreCase))
                 ' These updates are saved together with the new client record in the single
                 ' SaveChanges below.
-                companyCodeData.ClientType = 4
+                companyCodeData.ClientType = ClientTypes.ClientType.NoServices
                 companyCodeData.Active = True
                 companyCodeData.CompanyName = Client.CompanyName
                 companyCodeData.ResellerCode = partnerCode
-                companyCodeData.State = 100
+                companyCodeData.State = Helpers.States.State.PendingCreation
 
                 ' client_record.ID is read after this save, so the calls that use it must stay
                 ' below it.

@@ -165,22 +165,22 @@ Namespace Controllers
                 'Filter out PAMRequests if completed event exists
                 Requests = (From t In db.PAMRequests.AsNoTracking()
                            Where t.PartnerId = PartnerId And
-                           t.PAMRequestEvents.OrderByDescending(Function(f) f.PAMRequestEventId).FirstOrDefault.EventTypeId <> 7
+                           t.PAMRequestEvents.OrderByDescending(Function(f) f.PAMRequestEventId).FirstOrDefault.EventTypeId <> Helpers.PAM.RequestEventTypes.Revoke
                            Select t).ToList
                 Requests.AddRange(
                     (From t In db.PAMRequests.AsNoTracking()
                            Where t.PartnerId = PartnerId And
-                           t.PAMRequestEvents.OrderByDescending(Function(f) f.PAMRequestEventId).FirstOrDefault.EventTypeId = 2
+                           t.PAMRequestEvents.OrderByDescending(Function(f) f.PAMRequestEventId).FirstOrDefault.EventTypeId = Helpers.PAM.RequestEventTypes.VerifiedEmail
                            Select t).ToList)
                 Requests.AddRange(
                     (From t In db.PAMRequests.AsNoTracking()
                            Where t.PartnerId = PartnerId And
-                           t.PAMRequestEvents.OrderByDescending(Function(f) f.PAMRequestEventId).FirstOrDefault.EventTypeId = 1
+                           t.PAMRequestEvents.OrderByDescending(Function(f) f.PAMRequestEventId).FirstOrDefault.EventTypeId = Helpers.PAM.RequestEventTypes.Submitted
                            Select t).ToList)
                 Requests.AddRange(
                     (From t In db.PAMRequests.AsNoTracking()
                            Where t.PartnerId = PartnerId And
-                           t.PAMRequestEvents.OrderByDescending(Function(f) f.PAMRequestEventId).FirstOrDefault.EventTypeId = 5
+                           t.PAMRequestEvents.OrderByDescending(Function(f) f.PAMRequestEventId).FirstOrDefault.EventTypeId = Helpers.PAM.RequestEventTypes.AccountCreated
                            Select t).ToList)
                 For Each r In Requests.OrderBy(Function(f) f.PAMRequestId)
                     Dim ResponseObj = Helpers.PAM.GetRequest(r)

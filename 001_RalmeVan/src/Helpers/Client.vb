@@ -521,13 +521,13 @@ Public Class Client
                     ' Rows created here have ClientType 1, the only type
                     ' GetCloudWorkspaceClientDetail accepts.
                     Dim companyCode As New CompanyCode With {.Active = True,
-                                                         .ClientType = 1,
+                                                         .ClientType = ClientTypes.ClientType.CloudWorkspace,
                                                          .DataCenter = DataCenter,
                                                          .CreatedDate = DateTime.UtcNow,
                                                          .CompanyCode1 = CompanyCode2,
                                                          .CompanyName = CompanyName,
                                                          .ResellerCode = PartnerCode,
-                                                         .State = 100}
+                                                         .State = States.State.PendingCreation}
                     ' The row is saved inside the loop, so the returned code has already been
                     ' written to CompanyCodes. If SaveChanges throws, no code is returned.
                     bradeZaDbContext.CompanyCodes.Add(companyCode)

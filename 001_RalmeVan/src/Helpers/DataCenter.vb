@@ -276,7 +276,7 @@ Public Class DataCenter
                 ' Each client must have exactly one company code row. Otherwise Single throws and
                 ' the clients saved before it stay deleted.
                 Dim CompanyCode = (From t In db.CompanyCodes Where t.CompanyCode1.Equals(Client.ClientCode, StringComparison.InvariantCultureIgnoreCase)).Single
-                CompanyCode.State = 300
+                CompanyCode.State = States.State.Deleted
                 CompanyCode.DeactiveDate = Date.UtcNow
                 CompanyCode.Active = False
                 db.SaveChanges()
@@ -290,7 +290,7 @@ Public Class DataCenter
                 AppService.DeletedBy = RequestedBy
                 AppService.DeletedDateTime = Date.UtcNow
                 Dim AppServiceCode = (From t In db.CompanyCodes Where t.CompanyCode1.Equals(AppService.ApplicationServiceCode, StringComparison.InvariantCultureIgnoreCase)).Single
-                AppServiceCode.State = 300
+                AppServiceCode.State = States.State.Deleted
                 AppServiceCode.DeactiveDate = Date.UtcNow
                 AppServiceCode.Active = False
                 db.SaveChanges()
@@ -324,7 +324,7 @@ Public Class DataCenter
             db.ProvisioningCollections.RemoveRange(ProvisioningCollection)
 
             '** Delete any unused company codes
-            Dim CompanyCodes = (From t In db.CompanyCodes Where (t.DataCenter.Equals(DataCenterCode, StringComparison.CurrentCultureIgnoreCase) And t.State = 1) = True).ToList
+            Dim CompanyCodes = (From t In db.CompanyCodes Where (t.DataCenter.Equals(DataCenterCode, StringComparison.CurrentCultureIgnoreCase) And t.State = States.State.InCompanyCache) = True).ToList
             db.CompanyCodes.RemoveRange(CompanyCodes)
 
             '** Delete the datacenter
