@@ -47,10 +47,7 @@ Namespace Controllers
                 End Using
             End Try
 
-            Dim uiReturnObj As Models.CWAzureRM.UserInfo = userInfo
-            uiReturnObj.userType = Await azure.GetAccountTypeAsync(accessToken)
-            'Clean up memory
-            uiReturnObj = Nothing
+            userInfo.userType = Await azure.GetAccountTypeAsync(accessToken)
             userInfo.DistributorPartner = False
             userInfo.RequireOrderCode = False
 

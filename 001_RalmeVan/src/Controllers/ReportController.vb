@@ -651,7 +651,7 @@ Namespace Controllers
                         End If
                     End Using
 
-                    Dim tempw As List(Of CloudWorkspaceUser) = Await CWS.getCWUsers(mc.CompanyCode, False)
+                    Await CWS.getCWUsers(mc.CompanyCode, False)
 
                     returnvalue.Add(tempResult)
                 Next
