@@ -126,4 +126,16 @@ Public Class QuadaRixWS
         End Using
 
     End Function
+
+    ''' <summary>
+    ''' Aborts a faulted client and closes an open one; a missing or closed client is left alone.
+    ''' </summary>
+    Public Shared Sub CloseClient(client As RalmeVan.QuadaRix.QuadaRixSoapClient)
+        If client Is Nothing Then Return
+        If client.State = CommunicationState.Faulted Then
+            client.Abort()
+        ElseIf client.State <> CommunicationState.Closed Then
+            client.Close()
+        End If
+    End Sub
 End Class

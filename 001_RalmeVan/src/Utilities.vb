@@ -105,7 +105,7 @@ Partial Public Class Utilities
         End If
         Return New List(Of String)
         Finally
-            If CWM IsNot Nothing AndAlso CWM.State = System.ServiceModel.CommunicationState.Faulted Then CWM.Abort() Else CWM?.Close()
+            QuadaRixWS.CloseClient(CWM)
         End Try
     End Function
 
@@ -150,7 +150,7 @@ Partial Public Class Utilities
         End Using
         Return result
         Finally
-            If CWM IsNot Nothing AndAlso CWM.State = System.ServiceModel.CommunicationState.Faulted Then CWM.Abort() Else CWM?.Close()
+            QuadaRixWS.CloseClient(CWM)
         End Try
     End Function
 

@@ -1,6 +1,5 @@
 Imports System.Net
 Imports System.Net.Http
-Imports System.ServiceModel
 Imports System.Web.Http
 Imports RalmeVan.QuadaRix
 Imports RalmeVan.Validators
@@ -41,7 +40,7 @@ Namespace Controllers
 
 			cwx.Close()
 			Finally
-				CloseClient(cwx)
+				QuadaRixWS.CloseClient(cwx)
 			End Try
 
 			If list.CommandSuccessful Then
@@ -108,17 +107,8 @@ Namespace Controllers
 			Catch ex As Exception When Not TypeOf ex Is HttpResponseException
 				Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.InternalServerError, "Error getting folder permissions."))
 			Finally
-				CloseClient(cwx)
+				QuadaRixWS.CloseClient(cwx)
 			End Try
 		End Function
-
-		Private Shared Sub CloseClient(cwx As QuadaRix.QuadaRixSoapClient)
-			If cwx Is Nothing Then Return
-			If cwx.State = CommunicationState.Faulted Then
-				cwx.Abort()
-			ElseIf cwx.State <> CommunicationState.Closed Then
-				cwx.Close()
-			End If
-		End Sub
 	End Class
 End Namespace

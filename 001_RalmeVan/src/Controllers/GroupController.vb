@@ -1,7 +1,6 @@
 Imports System.Data.Entity.Infrastructure
 Imports System.Net
 Imports System.Net.Http
-Imports System.ServiceModel
 Imports System.Web.Http
 Imports System.Web.Http.Description
 Imports RalmeVan.authServices
@@ -77,11 +76,7 @@ Namespace Controllers
             Try
                 status = cwx.CreateSecurityGroup(QuadaRixWS.GetAuthToken(CompanyCode), Group, CompanyCode, newMembers, "", RequestedBy)
             Finally
-                If cwx.State = CommunicationState.Faulted Then
-                    cwx.Abort()
-                Else
-                    cwx.Close()
-                End If
+                QuadaRixWS.CloseClient(cwx)
             End Try
 
             ' A false result from the remote service becomes a 400 response rather than an
@@ -273,11 +268,7 @@ Namespace Controllers
             Try
                 returnGroups = cwx.GetAllGroups(QuadaRixWS.GetAuthToken2(DataCenter))
             Finally
-                If cwx.State = CommunicationState.Faulted Then
-                    cwx.Abort()
-                Else
-                    cwx.Close()
-                End If
+                QuadaRixWS.CloseClient(cwx)
             End Try
 
             Dim response As List(Of String) = returnGroups.ToList()

@@ -260,11 +260,7 @@ Namespace Controllers
 
             Return newHp
             Finally
-                If cwMgrSvc.State = System.ServiceModel.CommunicationState.Faulted Then
-                    cwMgrSvc.Abort()
-                Else
-                    cwMgrSvc.Close()
-                End If
+                QuadaRixWS.CloseClient(cwMgrSvc)
             End Try
         End Function
     End Class

@@ -157,11 +157,7 @@ Namespace Helpers
                         If String.IsNullOrWhiteSpace(CraftWorkToken) Then Return New List(Of Groups.Group)
                         CraftWorkGroups = client.ListSecurityGroups(CraftWorkToken, CompanyCode)
                     Finally
-                        If client.State = System.ServiceModel.CommunicationState.Faulted Then
-                            client.Abort()
-                        Else
-                            client.Close()
-                        End If
+                        QuadaRixWS.CloseClient(client)
                     End Try
                     For Each craftworkgroup As QuadaRix.SecurityGroup In CraftWorkGroups
                         ' Dictionary.Add throws if the service returns the same group name twice.
