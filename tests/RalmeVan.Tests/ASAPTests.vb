@@ -34,6 +34,8 @@ Public Class ASAPTests
     Public Sub EventsAndTheirDetailsComeFromQuadaRix()
         Assert.NotEmpty(GetJson("ASAP/Events/900?StartDateUTC=2024-01-01&EndDateUTC=2030-01-01"))
         Assert.NotEmpty(GetJson("ASAP/EventDetails/1?ASAPActivityId=900"))
+        ' Event 2 is not among activity 900's events.
+        Assert.Equal(HttpStatusCode.NotFound, Api.Send("GET", "ASAP/EventDetails/2?ASAPActivityId=900", Nothing, SignIn.WithToken(Token)).StatusCode)
     End Sub
 
     <Fact>

@@ -283,6 +283,10 @@ Namespace Controllers
                 Dim AuthToken = QuadaRixWS.GetAuthToken2(l.Single.DataCenter)
                 Dim lEventDetails As ASAPActivityEventDetail()
                 Try
+                    'make sure the requested event is one of this activity's events
+                    If Not quadaRix.GetASAPActivityEvents(AuthToken, l.Single.ASAPActivityId, l.Single.CreatedDateTime, DateTime.UtcNow).Any(Function(e) e.ASAPActivityEventId = ASAPActivityEventId) Then
+                        Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "ASAPActivityEventId " & ASAPActivityEventId.ToString & " not found."))
+                    End If
                     lEventDetails = quadaRix.GetASAPActivityEventDetails(AuthToken, ASAPActivityEventId)
                     quadaRix.Close()
                 Catch
