@@ -29,6 +29,12 @@ Public Class CloudInsightsTests
     Public Sub VirtualMachinesOfACompanyAndTheirStatistics()
         UseTenant(Tenant)
         Assert.Equal({"rvclts1"}, JArray.Parse(Api.Text(Ci("rvcl"))).Select(Function(v) CStr(v("name"))).ToArray())
+        ' rvclts1 is a server of rvcl, not of a company rvc whose code is a prefix of rvcl.
+        Using db = Database.Context()
+            If Not db.dradario_ResellerClients.Any(Function(t) t.ClientCode = "rvc") Then db.dradario_ResellerClients.Add(New Data.dradario_ResellerClients With {.ClientCode = "rvc", .ResellerID = 1, .Deleted = 0, .CloudInsightsTenantId = Tenant})
+            db.SaveChanges()
+        End Using
+        Assert.Empty(JArray.Parse(Api.Text(Ci("rvc"))))
         Assert.Equal(12, CInt(JObject.Parse(Api.Text(Ci("dc1/dc1cwmgr1/Performance")))("performance")("cpuUtilization")("total")("avg")))
         Assert.Equal("dc1-disks", CStr(JObject.Parse(Api.Text(Ci("dc1/dc1cwmgr1/DataStore")))("dataStore")("name")))
         Assert.Equal("ds-1", CStr(JObject.Parse(Api.Text(Ci("dc1/dc1cwmgr1/DataSources")))("datasources")(0)("id")))

@@ -132,9 +132,12 @@ Namespace Controllers
             If Not Validators.Client.isValidPartnerCompany(partnerId, companyCode, False) Then Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.NotFound, "The requested company code is not valid."))
 
             Dim tenantId As String = Nothing
+            Dim longerCodes As List(Of String)
 
             Dim db As New Data.RalmeVanDbContext
             Using db
+                ' Codes that begin with this company's code, whose servers' names begin with it too.
+                longerCodes = db.CompanyCodes.AsNoTracking.Where(Function(t) t.CompanyCode1.Length > companyCode.Length And t.CompanyCode1.Substring(0, companyCode.Length) = companyCode).Select(Function(t) t.CompanyCode1.ToLower).ToList
                 ' The client's own tenant takes precedence. Single throws when no client row, or
                 ' more than one, matches the code, which surfaces as a server error rather than
                 ' the 404 below.
@@ -189,10 +192,10 @@ Namespace Controllers
             Dim result As List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse) = Await insights.GETciVirtualMachines(accessToken, ciStatus.hostname, fromDate, toDate, limit, sort, offset)
 
             For Each virtualmachine In result
-                ' Ownership is decided by name prefix alone, compared in lower case. Any VM whose
-                ' name begins with the company code is returned. A VM with a null name throws
-                ' here.
-                If virtualmachine.name.ToLower.StartsWith(companyCode.ToLower) Then
+                ' Ownership is decided by name prefix, compared in lower case: a VM whose name
+                ' begins with the company code is returned, unless it begins with a longer code
+                ' too. A VM with a null name throws here.
+                If virtualmachine.name.ToLower.StartsWith(companyCode.ToLower) AndAlso Not longerCodes.Any(Function(c) virtualmachine.name.ToLower.StartsWith(c)) Then
                     response.Add(virtualmachine)
                 End If
             Next
