@@ -40,6 +40,7 @@ Public Class WVDTests
         Assert.Equal("Renamed", CStr(JObject.Parse(Api.Text(Api.Send("GET", route, headers:=headers)))("FriendlyName")))
         Assert.Equal(HttpStatusCode.OK, Api.Send("DELETE", route, headers:=headers).StatusCode)
         Assert.Equal(HttpStatusCode.BadRequest, Api.Send("GET", route, headers:=headers).StatusCode)
+        Assert.Equal(HttpStatusCode.BadRequest, Api.Send("DELETE", route, headers:=headers).StatusCode)
     End Sub
 
     <Fact>
@@ -102,6 +103,15 @@ Public Class WVDTests
         Assert.Equal(HttpStatusCode.OK, Api.Send("GET", pool & "/AppGroup/StartMenuApps", headers:=headers).StatusCode)
         Assert.Equal(HttpStatusCode.OK, Api.Send("DELETE", pool & "/AppGroup/apps", headers:=headers).StatusCode)
         Assert.Single(JArray.Parse(Api.Text(Api.Send("GET", pool & "/AppGroup", headers:=headers))))
+        ' More app groups than one page of the broker (1000): the desktop group on the second page keeps its desktop.
+        For i = 1 To 1000
+            AdminSignIn.StandIn("POST", Broker & tenant & "/HostPools/hp1/AppGroups/g" & i.ToString("0000"), "{""resourceType"":0}")
+        Next
+        AdminSignIn.StandIn("POST", Broker & tenant & "/HostPools/hp1/AppGroups/paged", "{""resourceType"":1}")
+        AdminSignIn.StandIn("POST", Broker & tenant & "/HostPools/hp1/AppGroups/paged/desktop", "{""friendlyName"":""Paged""}")
+        Dim groups = JArray.Parse(Api.Text(Api.Send("GET", pool & "/AppGroup", headers:=headers)))
+        Assert.Equal(1002, groups.Count)
+        Assert.Equal("Paged", CStr(groups.Single(Function(g) CStr(g("AppGroupName")) = "paged")("RemoteDesktopFriendlyName")))
     End Sub
 
     ''' <summary>More broker calls than Web.config's connection limit (48) on one running API: none waits for a connection left open.</summary>

@@ -167,6 +167,9 @@ Public Class WVDController
         Dim WVD As New Helpers.WVD
         Dim AccessToken As String = WVD.GetAccessToken(CompanyCode, Helpers.WVD.AzureScope.WVD, False, "")
         Dim CurrentTenant As Models.WVD.TenantInfo = Await WVD.GetTenant(AccessToken, TenantName, "Default Tenant Group", "")
+        If CurrentTenant Is Nothing Then
+            Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "TenantName is not found."))
+        End If
 
         'make sure there are no SessionHosts in the tenant's HostPools before deleting it.
         For Each hp As Models.WVD.TenantHostPool In CurrentTenant.HostPools

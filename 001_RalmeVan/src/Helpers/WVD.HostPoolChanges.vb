@@ -110,10 +110,10 @@ Partial Public Class WVD
 			' last page.
 			Dim nextRule() As String = TenantGroups.Headers.GetValues("next")
 			If nextRule IsNot Nothing Then
-				' The follow-up call only needs the token and nextPage, since the URL then comes
-				' from the "next" header; any failure on a later page turns the whole result into
-				' Nothing.
-				appGroups.AddRange(Await GetHostPoolAppGroups(wvdAccessToken, "", "", "", nextRule(0)))
+				' The URL then comes from the "next" header, but the later page's groups are looked
+				' up by the same tenant and pool names; any failure on a later page turns the whole
+				' result into Nothing.
+				appGroups.AddRange(Await GetHostPoolAppGroups(wvdAccessToken, tenantName, tenantGroupName, hostPoolName, nextRule(0)))
 			End If
 
 			For Each grp In appGroups
