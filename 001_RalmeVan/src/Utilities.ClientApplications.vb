@@ -189,7 +189,7 @@ Partial Public Class Utilities
                         For Each oGroup In oApp.Groups
 
                             Dim AppGroups = (From t In db.ClientApplicationSecurityGroups.AsNoTracking()
-                                             Where t.ClientApplicationId = ID
+                                             Where t.ClientApplicationId = ID And t.Name = oGroup
                                              Select t)
 
                             If AppGroups.Count = 0 Then

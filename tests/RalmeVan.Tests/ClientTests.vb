@@ -65,8 +65,8 @@ Public Class ClientTests
         Next
         body("Users") = {New With {.FirstName = "Bo", .LastName = "One", .UserName = "bo.one", .CreatedBy = "tests"},
                          New With {.FirstName = "Cy", .LastName = "Two", .UserName = "cy.two", .CreatedBy = "tests"}}
-        body("Groups") = {New With {.Name = "Editors", .Members = {New With {.Name = "bo.one"}}}}
-        body("Applications") = {New With {.ApplicationID = 800, .Version = "1.0", .AddedBy = "tests", .Users = {"cy.two"}, .Groups = {"Editors"}}}
+        body("Groups") = {New With {.Name = "Editors", .Members = {New With {.Name = "bo.one"}}}, New With {.Name = "Viewers", .Members = {New With {.Name = "bo.one"}}}}
+        body("Applications") = {New With {.ApplicationID = 800, .Version = "1.0", .AddedBy = "tests", .Users = {"cy.two"}, .Groups = {"Editors", "Viewers"}}}
         Dim code = If(cached, CachedCompany(), Nothing)
         If Not cached Then
             Using db = Database.Context()
@@ -122,7 +122,7 @@ Public Class ClientTests
         Assert.Equal(800, CInt(apps.Single()("ApplicationID")))
         Assert.Equal({"bo.one", "cy.two"}.Select(Function(u) u & "@" & client("LoginIdentifier").ToString().TrimStart("@"c)),
                      apps.Single()("Users").Select(Function(u) u.ToString()).OrderBy(Function(u) u))
-        Assert.Equal("Editors", apps.Single()("Groups").Single().ToString())
+        Assert.Equal({"Editors", "Viewers"}, apps.Single()("Groups").Select(Function(g) g.ToString()).OrderBy(Function(g) g))
         Assert.Equal(8, GetJson(token, "Client/ProvisioningStatus/" & code).Count())
 
         Using db = Database.Context()
