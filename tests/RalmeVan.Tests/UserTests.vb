@@ -78,6 +78,11 @@ Public Class UserTests
         Assert.Equal(HttpStatusCode.OK, Send("PUT", "User/CloudWorkspace/rv9cw/" & user, update).StatusCode)
         Assert.Equal(1, Row(user).CloudDrive)
         Assert.Equal(103, Row(user).State)
+        ' An upgrade to power user leaves the dedicated server's initial apps to be installed.
+        SetState(user, 200)
+        Assert.Equal(HttpStatusCode.OK, Send("PUT", "User/CloudWorkspace/rv9cw/" & user, update.Replace("""PowerUser"":false", """PowerUser"":true,""PowerUserTemplate"":""Name1"",""PowerUserTemplateStorageType"":""StorageTypes1""")).StatusCode)
+        Assert.Equal(1, Row(user).CWPowerUser)
+        Assert.Equal(0, Row(user).CWPowerUserInitialServerAppsInstalled)
     End Sub
 
     <Fact>

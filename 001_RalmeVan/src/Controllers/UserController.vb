@@ -671,7 +671,7 @@ Namespace Controllers
                     userAndClient.t.Phone = User.Phone
 
 
-                    userAndClient.t.CWPowerUserInitialServerAppsInstalled = 1
+                    If userAndClient.t.CWPowerUser = 0 Then userAndClient.t.CWPowerUserInitialServerAppsInstalled = 1
                     userAndClient.t.State = 103
 
                     dbContext.SaveChanges()
