@@ -39,7 +39,7 @@ Namespace Controllers
                 userInfo.defaultDomainName = defaultDomain.id
             Catch ex As Net.WebException
                 Using response As Net.HttpWebResponse = ex.Response
-                    If response.StatusCode = HttpStatusCode.Unauthorized Then
+                    If response?.StatusCode = HttpStatusCode.Unauthorized Then
                         Throw New Web.Http.HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.Unauthorized, ""))
                     Else
                         Throw New Web.Http.HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, ex.Message))
@@ -525,7 +525,7 @@ Namespace Controllers
                 Return subscriptions
             Catch ex As Net.WebException
                 Using response As Net.HttpWebResponse = ex.Response
-                    If response.StatusCode = HttpStatusCode.Unauthorized Then
+                    If response?.StatusCode = HttpStatusCode.Unauthorized Then
                         Throw New Web.Http.HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "The current account does not have access to any subscriptions."))
                     Else
                         GlobalExceptionLogger.LogManual(ex)

@@ -141,7 +141,7 @@ Namespace Controllers
                 Using response As HttpWebResponse = ex.Response
                     ' Only a 409 from the remote call reaches the caller with its body unchanged. Any
                     ' other WebException is logged, and the caller gets a generic 400 message.
-                    If response.StatusCode = HttpStatusCode.Conflict Then
+                    If response?.StatusCode = HttpStatusCode.Conflict Then
                         Dim responseContent = New StreamReader(ex.Response.GetResponseStream()).ReadToEnd()
                         Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.Conflict, responseContent))
                     End If

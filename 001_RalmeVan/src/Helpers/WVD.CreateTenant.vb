@@ -67,12 +67,14 @@ Partial Public Class WVD
         Catch ex As Net.WebException
             Dim webEx = ex
             Dim response = CType(webEx.Response, Net.HttpWebResponse)
-            ' Only Conflict triggers a retry. Other HTTP errors are logged with the response body
-            ' and rethrown with only the message.
-            If response.StatusCode = Net.HttpStatusCode.Conflict Then
+            ' Only Conflict on the company code's own name triggers a retry. Other HTTP errors are
+            ' logged with the response body and rethrown with only the message.
+            If response?.StatusCode = Net.HttpStatusCode.Conflict AndAlso String.IsNullOrWhiteSpace(newTenantName) Then
                 _RetryFlg = True
                 response.Close()
                 GlobalExceptionLogger.LogManual(New Exception($"Tenant Name: {companyCode} already exist. Will alter tenant name and recreate."))
+            ElseIf response Is Nothing Then
+                Throw New Exception(webEx.Message)
             Else
                 Using errorReader As New StreamReader(webEx.Response.GetResponseStream())
                 Dim _ErrorMessage As String = errorReader.ReadToEnd()

@@ -190,14 +190,16 @@ Partial Public Class WVD
         Catch WebEx As WebException
             Dim httpResponse As HttpWebResponse = WebEx.Response
 
-            If httpResponse.StatusCode <> 404 Then
+            If httpResponse Is Nothing Then
+                GlobalExceptionLogger.LogManual(WebEx)
+            ElseIf httpResponse.StatusCode <> 404 Then
                 GlobalExceptionLogger.LogManual(WebEx)
                 Using errorReader As New StreamReader(WebEx.Response.GetResponseStream())
                 Dim strErr = errorReader.ReadToEnd()
                 GlobalExceptionLogger.LogManual(New Exception(strErr))
                 End Using
             End If
-            httpResponse.Close()
+            httpResponse?.Close()
             Return Nothing
 
         Catch ex As Exception

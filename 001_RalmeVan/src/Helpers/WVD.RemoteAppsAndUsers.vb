@@ -171,7 +171,7 @@ Namespace Helpers
                 Dim httpResponse = CType(e.Response, HttpWebResponse)
 
                 'Throw a 429 error if we are about to exceed the rate limits.
-                If httpResponse.StatusCode = 429 Then
+                If httpResponse?.StatusCode = 429 Then
                     ' Only 429 is rethrown, with the original response attached, so the caller can
                     ' slow down and retry. Other failures are logged below and then swallowed, so
                     ' the method completes normally.
@@ -181,11 +181,13 @@ Namespace Helpers
                     GlobalExceptionLogger.LogManual(e)
                     ' The server's error body is logged as a separate entry so its text is
                     ' recorded next to the exception.
+                    If httpResponse IsNot Nothing Then
                     Using errorReader As New StreamReader(e.Response.GetResponseStream())
                     Dim stringResponse As String = errorReader.ReadToEnd()
                     GlobalExceptionLogger.LogManual(New Exception(stringResponse))
                     End Using
                     httpResponse.Close()
+                    End If
                 End If
             End Try
         End Function
@@ -217,7 +219,7 @@ Namespace Helpers
                 Dim httpResponse = CType(e.Response, HttpWebResponse)
 
                 'Throw a 429 error if we are about to exceed the rate limits.
-                If httpResponse.StatusCode = 429 Then
+                If httpResponse?.StatusCode = 429 Then
                     ' The rethrown exception keeps the original response, so callers can inspect
                     ' the 429 reply.
                     Throw New System.Net.WebException(e.Message, e.InnerException, e.Status, e.Response)
@@ -226,11 +228,13 @@ Namespace Helpers
                     GlobalExceptionLogger.LogManual(e)
                     ' Once the error body is logged, the delete is treated as finished, whether or
                     ' not the user was removed.
+                    If httpResponse IsNot Nothing Then
                     Using errorReader As New StreamReader(e.Response.GetResponseStream())
                     Dim stringResponse As String = errorReader.ReadToEnd()
                     GlobalExceptionLogger.LogManual(New Exception(stringResponse))
                     End Using
                     httpResponse.Close()
+                    End If
                 End If
             End Try
         End Function
