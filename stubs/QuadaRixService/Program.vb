@@ -6,7 +6,8 @@
 ' reply has a member of the same name (other strings: the member's name and 1, or 08:00 for a *Time;
 ' none for SetProfileSharePath and ApplyNewRegistrationToken, whose text is an error message),
 ' lists with one item (for GetSecurityGroups, the members CreateSecurityGroup was given for that
-' company code and group, kept in memory; none for a group it was never given), a token for
+' company code and group, kept in memory; none for a group it was never given), the live-scaling
+' settings last configured for a company or pool (kept in memory), a token for
 ' CWAuthenticateUser, and for GetCompanyCode a new code that it registers in the CompanyCode table
 ' under the data centre whose QuadaRixWebServiceAddress the call came to (each seeded data centre
 ' has its own path here, https://127.0.0.1:8443/{dc}/QuadaRix.asmx).
@@ -31,6 +32,7 @@ Module Program
     Const SoapNs As String = "http://schemas.xmlsoap.org/soap/envelope/"
     ReadOnly Operations As New Dictionary(Of String, MethodInfo)
     ReadOnly GroupMembers As New Concurrent.ConcurrentDictionary(Of String, String())(StringComparer.OrdinalIgnoreCase)
+    ReadOnly LiveScaling As New Concurrent.ConcurrentDictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
     Dim Address As String
     Dim HeartBeat As Threading.Timer
     <ThreadStatic> Dim RequestPath As String
@@ -143,7 +145,11 @@ Module Program
                 Dim a = part.GetCustomAttribute(Of MessageBodyMemberAttribute)()
                 reader.MoveToContent()
                 If reader.IsStartElement(a.Name, a.Namespace) Then
-                    Collect(New DataContractSerializer(part.FieldType, a.Name, a.Namespace).ReadObject(reader), sent, 0)
+                    Dim value = New DataContractSerializer(part.FieldType, a.Name, a.Namespace).ReadObject(reader)
+                    Collect(value, sent, 0)
+                    If op.Name.StartsWith("Configure") AndAlso op.Name.EndsWith("LiveScaling") Then
+                        LiveScaling(sent("CompanyCode") & "/" & If(sent.ContainsKey("ResourcePoolName"), sent("ResourcePoolName"), "")) = value
+                    End If
                 End If
             Next
         End Using
@@ -264,7 +270,24 @@ Module Program
             Dim v = Make(MemberType(m), m.Name, sent, depth + 1)
             If TypeOf m Is FieldInfo Then CType(m, FieldInfo).SetValue(value, v) Else CType(m, PropertyInfo).SetValue(value, v)
         Next
+        Dim company As String = Nothing
+        If sent.TryGetValue("CompanyCode", company) OrElse sent.TryGetValue("CompanyCodeOrAppServiceCode", company) Then
+            If name = "GetLiveScalingResult" Then Recall(company & "/", value)
+            Dim pool = t.GetProperty("ResourcePoolName"), settings = t.GetProperty("LiveScalingSettings")
+            If pool IsNot Nothing AndAlso settings IsNot Nothing Then Recall(company & "/" & pool.GetValue(value), settings.GetValue(value))
+        End If
         Return value
     End Function
+
+    ' Live-scaling settings (of a company, or of a pool under key company/pool) take the values
+    ' last configured for them, where there are any.
+    Sub Recall(key As String, target As Object)
+        Dim stored As Object = Nothing
+        If target Is Nothing OrElse Not LiveScaling.TryGetValue(key, stored) Then Return
+        For Each m In Members(target.GetType()).OfType(Of PropertyInfo)()
+            Dim f = stored.GetType().GetField(m.Name)
+            If f IsNot Nothing Then m.SetValue(target, f.GetValue(stored))
+        Next
+    End Sub
 
 End Module

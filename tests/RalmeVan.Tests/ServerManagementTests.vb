@@ -77,6 +77,7 @@ Public Class ServerManagementTests
         Dim scaling = "{""Enabled"":true,""ExtraPoweredOnServers"":2,""SharedUsersPerServer"":5,""MaxSharedUsersPerServer"":10}"
         Assert.Equal(1, CInt(Call_("GET", "ResourceManagement/LiveScaling/rvcl")("ExtraPoweredOnServers")))
         Assert.Equal(2, CInt(Call_("PUT", "ResourceManagement/LiveScaling/rvcl", scaling)("ExtraPoweredOnServers")))
+        Assert.Equal(2, CInt(Call_("GET", "ResourceManagement/LiveScaling/rvcl")("ExtraPoweredOnServers")))
         Assert.Equal(2, CInt(Call_("PUT", "ResourceManagement/LiveScaling/rvcl/ResourcePoolName1", scaling)("ExtraPoweredOnServers")))
         Assert.Contains("Server Load", Call_("GET", "ResourceManagement/ResourceAllocationTypes").Select(Function(t) t.ToString()))
         Assert.Contains("VDI User", Call_("GET", "ResourceManagement/Types").Select(Function(t) t.ToString()))
@@ -85,7 +86,9 @@ Public Class ServerManagementTests
         Call_("GET", "ResourceManagement/Default/dc1/Gateway", status:=HttpStatusCode.NotFound)
         Assert.Equal(1, CInt(Call_("PUT", "ResourceManagement/Compute/rvcl/ResourcePoolName1", "{""resourceAllocationType"":""Fixed"",""fixedCpu"":2}")("NumServers")))
         Assert.Equal("ServerName1", Call_("GET", "ResourceManagement/rvcl")(0)("Servers")(0)("ServerName").ToString())
-        Assert.Equal("ResourcePoolName1", Call_("GET", "ResourceManagement/rvcl/ResourcePoolName1")("ResourcePoolName").ToString())
+        Dim pool = Call_("GET", "ResourceManagement/rvcl/ResourcePoolName1")
+        Assert.Equal("ResourcePoolName1", pool("ResourcePoolName").ToString())
+        Assert.Equal(5, CInt(pool("LiveScalingSettings")("SharedUsersPerServer")))
     End Sub
 
     <Fact>

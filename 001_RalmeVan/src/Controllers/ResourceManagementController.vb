@@ -496,8 +496,9 @@ Namespace Controllers
             Dim cwmanager As QuadaRix.QuadaRixSoapClient = QuadaRixWS.CWManager(CompanyCodeOrApplicationServiceCode)
             Dim token As String = QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode)
 
-            'Perform live-scaling server spin-up
-            Dim liveScalingSpinUp As Boolean = cwmanager.PerformLiveScalingServerSpinup(token, CompanyCodeOrApplicationServiceCode)
+            'Save the live-scaling settings, then perform live-scaling server spin-up
+            Dim liveScalingConfigured As Boolean = cwmanager.ConfigureLiveScaling(token, CompanyCodeOrApplicationServiceCode, LiveScalingSettings.Enabled, LiveScalingSettings.ExtraPoweredOnServers, LiveScalingSettings.SharedUsersPerServer, LiveScalingSettings.MaxSharedUsersPerServer)
+            Dim liveScalingSpinUp As Boolean = liveScalingConfigured AndAlso cwmanager.PerformLiveScalingServerSpinup(token, CompanyCodeOrApplicationServiceCode)
             cwmanager.Close() 'Release the configuration object on the CWMService
             'Return the result.
             If liveScalingSpinUp Then
@@ -526,7 +527,12 @@ Namespace Controllers
             Dim token As String = QuadaRixWS.GetAuthToken(CompanyCodeOrApplicationServiceCode)
 
 
-            ' Spin-up for the pool is requested only when Enabled is True.
+            ' The pool's settings are saved first. Spin-up for the pool is requested only when
+            ' Enabled is True.
+            If Not cwmanager.ConfigureResourcePoolLiveScaling(token, CompanyCodeOrApplicationServiceCode, ResourcePoolName, LiveScalingSettings.Enabled, LiveScalingSettings.ExtraPoweredOnServers, LiveScalingSettings.SharedUsersPerServer, LiveScalingSettings.MaxSharedUsersPerServer, LiveScalingSettings.UseDefaultConfig) Then
+                cwmanager.Close()
+                Return Request.CreateResponse(HttpStatusCode.BadRequest, "Failed to configure resource pool live scaling.")
+            End If
             If LiveScalingSettings.Enabled = True Then
                 'Spin up some more servers
                 Dim liveScalingSpinUp As Boolean = cwmanager.PerformLiveScalingServerSpinupSAN(token, CompanyCodeOrApplicationServiceCode, ResourcePoolName)
