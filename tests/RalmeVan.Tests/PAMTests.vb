@@ -7,9 +7,9 @@ Public Class PAMTests
         Return SignIn.WithToken(SignIn.Token("rvpam10"))
     End Function
 
-    Friend Shared Function Submit(email As String, Optional type As String = "deployment") As HttpResponseMessage
+    Friend Shared Function Submit(email As String, Optional type As String = "deployment", Optional notes As String = "need access") As HttpResponseMessage
         Return Api.Send("POST", "PAM?RequestType=" & type, New JObject From {{"RequestedBy", "Tech"}, {"RequestorEmail", email}, {"RequestorPhone", "555-0110"},
-            {"RequestorIP", "192.0.2.5"}, {"DurationDays", 3}, {"Notes", "need access"}, {"DataCenterCode", "dc10"}}.ToString(), Requestor())
+            {"RequestorIP", "192.0.2.5"}, {"DurationDays", 3}, {"Notes", notes}, {"DataCenterCode", "dc10"}}.ToString(), Requestor())
     End Function
 
     Friend Shared Function Move(id As Integer, eventType As String, Optional extra As JObject = Nothing) As HttpResponseMessage
@@ -42,6 +42,7 @@ Public Class PAMTests
         Assert.Equal(HttpStatusCode.Conflict, Submit(email).StatusCode)
         Assert.Equal(HttpStatusCode.OK, Submit(email, "cwms").StatusCode)
         Assert.Equal(HttpStatusCode.BadRequest, Submit(email, "other").StatusCode)
+        Assert.Equal(HttpStatusCode.OK, Submit("tech-" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@example.com", notes:=Nothing).StatusCode)
         Assert.Equal(HttpStatusCode.Forbidden, Api.Send("POST", "PAM?RequestType=cwms", "{}", SignIn.WithToken(SignIn.Token())).StatusCode)
     End Sub
 

@@ -177,11 +177,11 @@ Namespace Controllers
 
             Dim accessToken As String = greenToken.token
 
-            ' Long.MaxValue means no end date was given. It is replaced by the current server
-            ' local time as milliseconds since 1970-01-01. TotalMilliseconds is a Double, and
+            ' Long.MaxValue means no end date was given. It is replaced by the current UTC time as
+            ' milliseconds since 1970-01-01. TotalMilliseconds is a Double, and
             ' assigning it to Long rounds it to a whole number; for example, one day after the
             ' epoch gives 86,400,000.
-            If toDate = Long.MaxValue Then toDate = (DateTime.Now - New DateTime(1970, 1, 1)).TotalMilliseconds
+            If toDate = Long.MaxValue Then toDate = (DateTime.UtcNow - New DateTime(1970, 1, 1)).TotalMilliseconds
 
             Dim response As New List(Of RalmeVan.Models.CloudInsights.CIAssetsVMResponse)
 
@@ -243,8 +243,8 @@ Namespace Controllers
             Dim accessToken As String = greenToken.token
 
             ' Same end-date default as GetVirtualMachineStats: Long.MaxValue becomes the current
-            ' local time in epoch milliseconds.
-            If toDate = Long.MaxValue Then toDate = (DateTime.Now - New DateTime(1970, 1, 1)).TotalMilliseconds
+            ' UTC time in epoch milliseconds.
+            If toDate = Long.MaxValue Then toDate = (DateTime.UtcNow - New DateTime(1970, 1, 1)).TotalMilliseconds
 
             ' The name lookup only sees the page chosen by limit, offset and sort. A VM that
             ' exists in the tenant but falls outside that page is reported as not existing. With
@@ -303,8 +303,8 @@ Namespace Controllers
             Dim accessToken As String = greenToken.token
 
             ' Same end-date default as GetVirtualMachineStats: Long.MaxValue becomes the current
-            ' local time in epoch milliseconds.
-            If toDate = Long.MaxValue Then toDate = (DateTime.Now - New DateTime(1970, 1, 1)).TotalMilliseconds
+            ' UTC time in epoch milliseconds.
+            If toDate = Long.MaxValue Then toDate = (DateTime.UtcNow - New DateTime(1970, 1, 1)).TotalMilliseconds
 
             ' As in the performance endpoint, only the page chosen by limit, offset and sort is
             ' searched for the name.
@@ -359,8 +359,8 @@ Namespace Controllers
             Dim accessToken As String = greenToken.token
 
             ' Same end-date default as GetVirtualMachineStats: Long.MaxValue becomes the current
-            ' local time in epoch milliseconds.
-            If toDate = Long.MaxValue Then toDate = (DateTime.Now - New DateTime(1970, 1, 1)).TotalMilliseconds
+            ' UTC time in epoch milliseconds.
+            If toDate = Long.MaxValue Then toDate = (DateTime.UtcNow - New DateTime(1970, 1, 1)).TotalMilliseconds
 
             ' As in the performance endpoint, only the page chosen by limit, offset and sort is
             ' searched for the name.
@@ -902,8 +902,8 @@ Namespace Controllers
             Dim accessToken As String = greenToken.token
 
             ' Same end-date default as GetVirtualMachineStats: Long.MaxValue becomes the current
-            ' local time in epoch milliseconds.
-            If toDate = Long.MaxValue Then toDate = (DateTime.Now - New DateTime(1970, 1, 1)).TotalMilliseconds
+            ' UTC time in epoch milliseconds.
+            If toDate = Long.MaxValue Then toDate = (DateTime.UtcNow - New DateTime(1970, 1, 1)).TotalMilliseconds
 
             ' Uses a fixed page of at most 10 VMs, sorted by processors from offset 0, whatever
             ' the caller passed.

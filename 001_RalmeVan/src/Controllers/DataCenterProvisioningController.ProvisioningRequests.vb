@@ -167,7 +167,7 @@ Partial Public Class DataCenterProvisioningController
         'create the products
         For Each l In Helpers.Utils.GetProducts
             Dim p As New Data.PartnerProducts
-            p.ProductId = 4002
+            p.ProductId = l
             p.CreatedDate = Date.UtcNow
             p.ModifiedDate = Date.UtcNow
             p.EnvironmentCode = "Infrastructure"

@@ -37,7 +37,7 @@ Namespace Controllers
                 End Select
 
                 'validate request
-                If PAMRequest.Notes.Length > 2500 Then
+                If PAMRequest.Notes?.Length > 2500 Then
                     Throw New HttpResponseException(Request.CreateErrorResponse(HttpStatusCode.BadRequest, "Notes cannot exceed 2500 characters."))
                 End If
 

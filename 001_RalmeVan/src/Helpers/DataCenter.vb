@@ -205,10 +205,10 @@ Public Class DataCenter
     ''' <summary>
     ''' Single throws when the code matches no record or more than one.
     ''' </summary>
-    Shared Function GetDataCenterDomain(DataCenterCode As String) As DirectoryType
+    Shared Function GetDataCenterDomain(DataCenterCode As String) As String
         Using db As New Data.RalmeVanDbContext
             Dim Temp = (From t In db.dradario_DataCenters.AsNoTracking Where t.DataCenterCode.Equals(DataCenterCode, StringComparison.InvariantCultureIgnoreCase)).Select(Function(t) t.Domain).Single
-            Return CType(Temp, DirectoryType)
+            Return Temp
         End Using
     End Function
     ''' <summary>

@@ -140,9 +140,9 @@ Partial Public Class WVD
         ' Resource type 0 is the remote-app kind. Each remote app is deleted and awaited one at a
         ' time, and the group DELETE is sent only after all of them finish.
         If AppGroupResourceType = 0 Then ' remoteApps
-            Dim remoteApps = Await GetAppGroupRemoteApps(wvdAccessToken, tenantName, "Default Tenant Group", hostPoolName, appGroupName, "")
+            Dim remoteApps = Await GetAppGroupRemoteApps(wvdAccessToken, tenantName, tenantGroupName, hostPoolName, appGroupName, "")
             For Each ra In remoteApps
-                Await DeleteRDSRemoteApp(wvdAccessToken, tenantName, "Default Tenant Group", hostPoolName, appGroupName, ra.RemoteAppName)
+                Await DeleteRDSRemoteApp(wvdAccessToken, tenantName, tenantGroupName, hostPoolName, appGroupName, ra.RemoteAppName)
             Next
         End If
 
